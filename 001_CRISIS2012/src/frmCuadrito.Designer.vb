@@ -1,0 +1,45 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmCuadrito
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+  <System.Diagnostics.DebuggerStepThrough()> _
+  Private Sub InitializeComponent()
+    Me.SuspendLayout()
+    '
+    'frmCuadrito
+    '
+    Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+    Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+    Me.BackColor = System.Drawing.Color.Coral
+    Me.ClientSize = New System.Drawing.Size(434, 348)
+    Me.ControlBox = False
+    Me.ForeColor = System.Drawing.SystemColors.Control
+    Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
+    Me.MaximizeBox = False
+    Me.MinimizeBox = False
+    Me.Name = "frmCuadrito"
+    Me.Opacity = 0.4R
+    Me.ShowIcon = False
+    Me.ShowInTaskbar = False
+    Me.ResumeLayout(False)
+
+  End Sub
+End Class
