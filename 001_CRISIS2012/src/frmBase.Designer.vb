@@ -328,6 +328,7 @@ Partial Class frmBas
 		'
 		Me.SiteEffectsToolStripMenuItem.Name = "SiteEffectsToolStripMenuItem"
 		Me.SiteEffectsToolStripMenuItem.Size = New System.Drawing.Size(201, 24)
+		Me.SiteEffectsToolStripMenuItem.Tag = "S"
 		Me.SiteEffectsToolStripMenuItem.Text = "Site effects"
 		'
 		'mnuRun

@@ -558,7 +558,7 @@ Public Class frmCAPRA
         Dim ConfigBitmap As New MapDrawingSettings
         Dim BBMapa As BoundingBox
         ConfigBitmap.SetSimpleSettings(True, False, True, True)
-        ConfigBitmap.drawSources = SourcesToDraw.AllSources
+        ConfigBitmap.drawSources = SourcesToDraw.All
         ConfigBitmap.activeRegion = 1
         BBMapa = BoundingBox.Null()
 

@@ -137,7 +137,7 @@ Friend Class frmDS
         Dim DCP As New MapDrawingSettings
         DCP.SetSimpleSettings(True, False, Checkmap.Checked, False)
         If Optactual.Checked Then
-            DCP.drawSources = SourcesToDraw.Selected
+            DCP.drawSources = SourcesToDraw.Active
             DCP.activeRegion = regActiva
         Else
             DCP.drawSources = SourcesToDraw.All

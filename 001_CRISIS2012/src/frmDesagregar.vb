@@ -90,13 +90,13 @@ Partial Public Class frmDesagregar
 
                 Dim item As TipoDistancia = CType(value, TipoDistancia)
                 ' The combo holds enum names as strings (see Load), so the match is by name. If
-                ' nothing matches, the result is R_jb.
+                ' nothing matches, the result is JyB.
                 If (item.ToString = comboDistance.SelectedItem.ToString) Then
                     Return item
                 End If
             Next
 
-            Return TipoDistancia.R_jb
+            Return TipoDistancia.JyB
         End Get
         Set(ByVal value As TipoDistancia)
             comboDistance.SelectedText = value.ToString
@@ -365,8 +365,8 @@ Partial Public Class frmDesagregar
 
         Dim source() As String = System.Enum.GetNames(GetType(TipoDistancia))
         For Each valor In source
-            ' R_hip is never offered as a disaggregation distance.
-            If valor <> TipoDistancia.R_hip.ToString Then : comboDistance.Items.Add(valor) : End If
+            ' Focal is never offered as a disaggregation distance.
+            If valor <> TipoDistancia.Focal.ToString Then : comboDistance.Items.Add(valor) : End If
         Next
 
         'theDistance

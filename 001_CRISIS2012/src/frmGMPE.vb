@@ -96,11 +96,11 @@ Public Class frmGMPE
         ComboDistance.Items.Clear()
         Dim DistanceNames() As String = [Enum].GetNames(GetType(TipoDistancia))
         For Each DisName As String In DistanceNames
-            If DisName <> TipoDistancia.Inalambrica.ToString() Then
+            If DisName <> TipoDistancia.Generalized.ToString() Then
                 ComboDistance.Items.Add(DisName)
             End If
         Next
-        DistanceType = TipoDistancia.Rjb
+        DistanceType = TipoDistancia.JyB
 
         Dibuja()
         Me.ShowDialog()
@@ -226,7 +226,7 @@ Public Class frmGMPE
         MySourceFault = New Hypocenter()
         ' One hypocenter at (DistanciaX, 0, Profundidad) is reused for every model and sample;
         ' magnitude and rupture size are reset on each pass.
-        MySourceFault.FillHypoGeometry(vUnitarios, myDist, 1, TipoRuptura.Unknown, 0, 1, Nothing)
+        MySourceFault.FillHypoGeometry(vUnitarios, myDist, 1, TipoRuptura.Area, 0, 1, Nothing)
 
         For Each Mirow As DataGridViewRow In DataGridView1.Rows
             If CBool(Mirow.Cells("Draw").Value) Then
@@ -301,7 +301,7 @@ Public Class frmGMPE
 
         ' Second probe: an attenuation curve at the model's own minimum valid period and
         ' magnitude, with Rjb distance.
-        Dim MagMedias2() As ProbCurve = DirectCast(Ia, IOuterAttenuationModel).GetProbAttenuationCurve(DirectCast(Ia, IOuterAttenuationModel).MinValidPeriod, DirectCast(Ia, IInnerAttenuationModel).MinimumValidMagnitude, 10, 5, Nothing, 0, TipoDistancia.Rjb)
+        Dim MagMedias2() As ProbCurve = DirectCast(Ia, IOuterAttenuationModel).GetProbAttenuationCurve(DirectCast(Ia, IOuterAttenuationModel).MinValidPeriod, DirectCast(Ia, IInnerAttenuationModel).MinimumValidMagnitude, 10, 5, Nothing, 0, TipoDistancia.JyB)
         If MagMedias2 Is Nothing Then
             Return False
         End If
@@ -393,7 +393,7 @@ Public Class frmGMPE
                     Return Versionado
                 End If
             Next
-            Return TipoDistancia.Rjb
+            Return TipoDistancia.JyB
         End Get
         Set(value As TipoDistancia)
             ComboDistance.SelectedText = value.ToString
@@ -426,7 +426,7 @@ Public Class frmGMPE
         Dibuja()
     End Sub
 
-    Private Sub OpcionCurva(sender As Object, e As EventArgs) Handles optSpectrum.CheckedChanged, optMag.CheckedChanged, optMag.CheckedChanged
+    Private Sub OpcionCurva(sender As Object, e As EventArgs) Handles optSpectrum.CheckedChanged, optCurve.CheckedChanged, optMag.CheckedChanged
         ' Enables only the inputs each graph reads: the spectrum ignores the period index, the
         ' attenuation curve ignores DistanciaX, and magnitude scaling ignores the magnitude box.
         If optSpectrum.Checked Then

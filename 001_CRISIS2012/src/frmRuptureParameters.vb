@@ -22,10 +22,10 @@ Public Class frmRuptureParameters
         If icASRMdo <= 0 Then icASRMdo = 1
         ' Any other rupture type leaves K1 and K2 at their previous values.
         Select Case ruptureType
-            Case Crisis2008.Enumeraciones.Enumeraciones.TipoRuptura.DoBeenDasgupta2003
+            Case Crisis2008.Enumeraciones.Enumeraciones.TipoRuptura.Area
                 K1 = RuptureParameters.K1(icASRMdo)
                 K2 = RuptureParameters.K2(icASRMdo)
-            Case Crisis2008.Enumeraciones.Enumeraciones.TipoRuptura.StrasserBommer2009
+            Case Crisis2008.Enumeraciones.Enumeraciones.TipoRuptura.Line
                 K1 = RuptureParameters.K3(icASRMdo)
                 K2 = RuptureParameters.K4(icASRMdo)
         End Select

@@ -120,7 +120,7 @@ Public Class frmSiteEffects
         ' A layer is drawn only if it is both checked and enabled. The boxes start checked, and
         ' Load disables those whose data is empty.
         MDS.drawCities = chkCities.Checked And chkCities.Enabled
-        MDS.drawSources = IIf(chkSources.Checked And chkSources.Enabled, SourcesToDraw.WELTEZO, SourcesToDraw.None)
+        MDS.drawSources = IIf(chkSources.Checked And chkSources.Enabled, SourcesToDraw.All, SourcesToDraw.None)
         MDS.drawMap = chkMap.Checked And chkMap.Enabled
         MDS.drawGrid = chkGrid.Checked And chkGrid.Enabled
         MDS.drawTsGrid = True

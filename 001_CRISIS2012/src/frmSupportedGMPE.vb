@@ -28,19 +28,19 @@ Public Class frmSupportedGMPE
             DataGridView1.Item(2, i).Value = (CType(modelo, IInnerAttenuationModel).TectonicRegion).ToString
             DataGridView1.Item(3, i).Value = nombre(0) & "." & nombre(1)
             Select Case CType(modelo, IInnerAttenuationModel).TectonicRegion
-                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.SCR
+                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Stable_Continental
                     colorFila = Color.Firebrick
-                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.SUDAMERICA
+                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Subduction
                     colorFila = Color.Navy
-                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.VOLCANICA
+                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Volcanic
                     colorFila = Color.Orange
-                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.ACTIVA
+                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Active_Shallow_Crustal
                     colorFila = Color.Brown
-                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.ESTABLE
+                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Stable_Continental
                     colorFila = Color.Blue
-                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.ATWC
+                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Active_Shallow_Crustal
                     colorFila = Color.RoyalBlue
-                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.STABLECONTINENTALREGION
+                Case Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Stable_Continental
                     colorFila = Color.Red
                 Case Else
                     colorFila = Color.Black

@@ -232,10 +232,10 @@ Friend Class frmatte
         End If
 
         If Me.OptActive.Checked Then
-            drawingSettings.drawSources = SourcesToDraw.ActiveOne
+            drawingSettings.drawSources = SourcesToDraw.Active
             drawingSettings.activeRegion = RegActiva
         Else
-            drawingSettings.drawSources = SourcesToDraw.AllActive
+            drawingSettings.drawSources = SourcesToDraw.All
             drawingSettings.activeRegion = RegActiva
         End If
         ' Attenuation polygons are drawn only while the special-regions tab is selected.

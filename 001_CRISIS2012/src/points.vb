@@ -29,8 +29,8 @@ Friend Class points
 
         HM.TitGen = TxtTITLE.Text
 
-        If optGrid.Checked Then Sitios = Enumeraciones.TipoSitios.RegularGrid
-        If optList.Checked Then Sitios = Enumeraciones.TipoSitios.SitesFromFile
+        If optGrid.Checked Then Sitios = Enumeraciones.TipoSitios.Malla
+        If optList.Checked Then Sitios = Enumeraciones.TipoSitios.Lista
 
         ' Empty boxes are written back as "0" so the numeric conversions below get text they can
         ' parse.
@@ -43,7 +43,7 @@ Friend Class points
 
         ' The message goes at index 1 so the upper bound is 1, which callers read as an error. The
         ' grid in HM is left unchanged.
-        If Sitios = Enumeraciones.TipoSitios.SitesFromFile And txtAddSites.Text = "" Then
+        If Sitios = Enumeraciones.TipoSitios.Lista And txtAddSites.Text = "" Then
             Dim arr(1) As String
             arr(1) = "Please give a filename for the list of sites"
             Return arr
@@ -55,7 +55,7 @@ Friend Class points
     End Function
     Sub Arreglo_a_Pantalla()
 
-        If HM.ComputationalGrid.TipoSites = Enumeraciones.TipoSitios.RegularGrid Then
+        If HM.ComputationalGrid.TipoSites = Enumeraciones.TipoSitios.Malla Then
             optGrid.Checked = True
             frmGrid.Visible = True
             frmList.Visible = False

@@ -55,9 +55,9 @@ Partial Public Class AkkarBommer07
 
         parGround = New ParEnumerated(mvarNombresParametros(3), colE, 0, "")
 
-        Dim parPrimitive4 As New ParPrimitive(mvarNombresParametros(4), TipoParametro.Double, 0, -1.0E+20, 1.0E+20, Nothing)
+        Dim parPrimitive4 As New ParPrimitive(mvarNombresParametros(4), TipoParametro.TDouble, 0, -1.0E+20, 1.0E+20, Nothing)
         ' The lower bound of 1.0E-20 keeps this parameter strictly positive.
-        Dim parPrimitive5 As New ParPrimitive(mvarNombresParametros(5), TipoParametro.Double, 1, 1.0E-20, 1.0E+20, Nothing)
+        Dim parPrimitive5 As New ParPrimitive(mvarNombresParametros(5), TipoParametro.TDouble, 1, 1.0E-20, 1.0E+20, Nothing)
 
         mvarParameters.Add(parDamping.Name, parDamping)
         mvarParameters.Add(parFault.Name, parFault)
@@ -156,7 +156,7 @@ Partial Public Class AkkarBommer07
 
     Public ReadOnly Property DistanceType As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.Rhypo
+            Return TipoDistancia.Focal
         End Get
     End Property
 
@@ -222,7 +222,7 @@ Partial Public Class AkkarBommer07
 
     Public ReadOnly Property TectonicRegion As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.ActiveShallowCrustal3
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
@@ -246,7 +246,7 @@ Partial Public Class AkkarBommer07
 
         M = hypocenter.Magnitud
         ' The formula uses Rjb as its distance.
-        Rjb = hypocenter.GetDistance(Site, TipoDistancia.Rjb)
+        Rjb = hypocenter.GetDistance(Site, TipoDistancia.JyB)
 
         Prof = hypocenter.GetProf(Site)
         dp = paramDamping

@@ -950,7 +950,7 @@ Public Class AkkarBommer10
     ''' </summary>
     Public ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.JoynerBoore
+            Return TipoDistancia.JyB
         End Get
     End Property
 
@@ -1045,7 +1045,7 @@ Public Class AkkarBommer10
         M = hypocenter.Magnitud
         ' Rjb can be 0 for a site over the rupture. The b6 term in the distance keeps the
         ' logarithm finite in that case.
-        Rjb = hypocenter.GetDistance(Site, TipoDistancia.JoynerBoore)
+        Rjb = hypocenter.GetDistance(Site, TipoDistancia.JyB)
 
         Dim VarAleaSA = New VariableAleatoria(TipoDistribucion.Lognormal)
 
@@ -1102,7 +1102,7 @@ Public Class AkkarBommer10
 
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Extensional
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 

@@ -456,13 +456,13 @@ Public Class Arroyoetal10
 
     ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Subduction_Interface
+            Return TectonicRegime.Subduction
         End Get
     End Property
 
     ReadOnly Property DistanceType() As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.Hipocentral
+            Return TipoDistancia.Focal
         End Get
     End Property
 
@@ -528,7 +528,7 @@ Public Class Arroyoetal10
         Dim R As Double 'Hipocentral distance
 
         M = hypocenter.Magnitud
-        R = hypocenter.GetDistance(Site, TipoDistancia.Hipocentral)
+        R = hypocenter.GetDistance(Site, TipoDistancia.Focal)
 
         Dim h_R As Double
         Dim numerador As Double

@@ -39,7 +39,7 @@ Public Class AtkinsonBoore03
 
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegime
         Get
-            Return TectonicRegime.SubductionZone
+            Return TectonicRegime.Subduction
         End Get
     End Property
 
@@ -391,11 +391,11 @@ Public Class AtkinsonBoore03
 
         Dim par3 As ParPrimitive
         ' Bounds of ±1E+20 leave this effectively unbounded.
-        par3 = New ParPrimitive(mvarNombresParametros(4), TipoParametro.Real_, 0, -1.0E+20, 1.0E+20, Nothing)
+        par3 = New ParPrimitive(mvarNombresParametros(4), TipoParametro.TDouble, 0, -1.0E+20, 1.0E+20, Nothing)
 
         Dim par4 As ParPrimitive
         ' The lower bound of 1E-20 keeps this strictly positive.
-        par4 = New ParPrimitive(mvarNombresParametros(5), TipoParametro.Real_, 1, 1.0E-20, 1.0E+20, Nothing)
+        par4 = New ParPrimitive(mvarNombresParametros(5), TipoParametro.TDouble, 1, 1.0E-20, 1.0E+20, Nothing)
 
 
         mvarParameters.Add(par1.Name, par1)

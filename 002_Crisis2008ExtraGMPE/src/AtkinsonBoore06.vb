@@ -732,7 +732,7 @@ Public Class AtkinsonBoore06
     ''' </summary>
     Public ReadOnly Property DistanceType() As Enumeraciones.Enumeraciones.TipoDistancia Implements NewAttenuation.AttenuationInterfaces.IAttenuationModel.DistanceType
         Get
-            DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.Rjb
+            DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.JyB
         End Get
     End Property
 
@@ -786,7 +786,7 @@ Public Class AtkinsonBoore06
 
     Public ReadOnly Property TectonicRegion() As Enumeraciones.Enumeraciones.TectonicRegime Implements NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            TectonicRegion = Enumeraciones.Enumeraciones.TectonicRegime.Global
+            TectonicRegion = Enumeraciones.Enumeraciones.TectonicRegime.Stable_Continental
         End Get
     End Property
 
@@ -798,7 +798,7 @@ Public Class AtkinsonBoore06
         Dim F2 As Double
         Dim Z1 As Double, Z3 As Double, Z4 As Double
         Dim mw As Double = hypocenter.Magnitud
-        Dim Rjb As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rjb)
+        Dim Rjb As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.JyB)
         Dim Rh1 As Double, Rh2 As Double, Rh3 As Double, Vhyp As Double, Vsb As Double, Vo As Double, Rhyp As Double
         Dim ArXLnA As New VariableAleatoria(TipoDistribucion.LogNormal)
         Dim perioddep As Double

@@ -307,7 +307,7 @@ Public Class AtkinsonBoore2008
 
         'Creamos parámetro Vs30
         '----------------------------------
-        Dim parVs30 As Parametros.Parameters.ParPrimitive = New Parametros.Parameters.ParPrimitive(nomVs30, Parametros.Interfases.TipoParametro.Doule, 760, 0.0, 2000.0, Nothing)
+        Dim parVs30 As Parametros.Parameters.ParPrimitive = New Parametros.Parameters.ParPrimitive(nomVs30, Parametros.Interfases.TipoParametro.TDouble, 760, 0.0, 2000.0, Nothing)
         mvarParameters.Add(parVs30.Name, parVs30)
 
 
@@ -468,7 +468,7 @@ Public Class AtkinsonBoore2008
     ''' <remarks></remarks>
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return Enumeraciones.TectonicRegime.Cortical
+            Return Enumeraciones.TectonicRegime.Stable_Continental
         End Get
     End Property
 
@@ -975,7 +975,7 @@ Public Class Campbell03
     ''' <remarks></remarks>
     Public ReadOnly Property TectonicRegion() As Enumeraciones.TectonicRegime Implements AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return Enumeraciones.TectonicRegime.Cortical
+            Return Enumeraciones.TectonicRegime.Stable_Continental
         End Get
     End Property
 
@@ -1020,7 +1020,7 @@ Public Class Campbell03
         Get
             ' Must agree with the distance type that getAccelerationIndexedPeriod passes to
             ' GetDistance.
-            Return Enumeraciones.TipoDistancia.Rseis
+            Return Enumeraciones.TipoDistancia.Rrup
         End Get
     End Property
 
@@ -1129,7 +1129,7 @@ Public Class Campbell03
         Dim LnSAR As Double
         Dim M_ref As Double
         Dim M As Double = hypocenter.Magnitud
-        Dim R As Double = hypocenter.GetDistance(Site, Enumeraciones.TipoDistancia.Rseis)
+        Dim R As Double = hypocenter.GetDistance(Site, Enumeraciones.TipoDistancia.Rrup)
         Dim R1 As Double
         Dim R2 As Double
         Dim R0 As Double

@@ -56,7 +56,7 @@ Public Class BCHydro2012
     mvarParameters.Add(p5.Name, p5)
 
     'par 6 Dc1
-    Dim par6 As New ParPrimitive("Delta C1", TipoParametro.tpDouble, 0.0#, -0.5, 0.5, Nothing)
+    Dim par6 As New ParPrimitive("Delta C1", TipoParametro.TDouble, 0.0#, -0.5, 0.5, Nothing)
     mvarParameters.Add(par6.Name, par6)
 
 
@@ -445,9 +445,9 @@ Public Class BCHydro2012
       If CInt(Me.Parameter("Fault Mechanism").Value) = 0 Then 'interface
         ' This must agree with the distance chosen for d in getAccelerationIndexedPeriod:
         ' rupture distance for interface, hypocentral distance for intraslab.
-        Return TipoDistancia.DistanciaRupturaSuperficie
+        Return TipoDistancia.Rrup
       Else 'intraslab
-        Return TipoDistancia.DistanciaHipocentral
+        Return TipoDistancia.Focal
       End If
     End Get
   End Property
@@ -530,10 +530,10 @@ Public Class BCHydro2012
     'Distance type
     'call functions of the hypocenter class to calculate the different distances
     ' rupture distance and hypocentral distance
-    R = hypocenter.GetDistance(Site, TipoDistancia.DistanciaRupturaSuperficie)
+    R = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
     ' Both distances are computed on every call, but only one of them feeds d, chosen by
     ' mechanism.
-    RHypo = hypocenter.GetDistance(Site, TipoDistancia.DistanciaHipocentral)
+    RHypo = hypocenter.GetDistance(Site, TipoDistancia.Focal)
     Ztor = hypocenter.GetProf(Site)
 
     lny = 0

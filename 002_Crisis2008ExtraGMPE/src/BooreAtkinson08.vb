@@ -868,9 +868,9 @@ Public Class BooreAtkinson08
 
         ' The lower bound of 1.0E-20 keeps the user Vs30 strictly positive. This matters because
         ' the site terms take its logarithm.
-        Dim parVs30 As New ParPrimitive(mvarNombresParametros(5), TipoParametro.Number, 760, 1.0E-20, 1.0E+20)
-        Dim parUnitcoeff As New ParPrimitive(mvarNombresParametros(6), TipoParametro.Number, 1, 1.0E-20, 1.0E+20)
-        Dim parSigmaTruncation As New ParPrimitive(mvarNombresParametros(7), TipoParametro.Number, 0, -1.0E+20, 1.0E+20)
+        Dim parVs30 As New ParPrimitive(mvarNombresParametros(5), TipoParametro.TDouble, 760, 1.0E-20, 1.0E+20)
+        Dim parUnitcoeff As New ParPrimitive(mvarNombresParametros(6), TipoParametro.TDouble, 1, 1.0E-20, 1.0E+20)
+        Dim parSigmaTruncation As New ParPrimitive(mvarNombresParametros(7), TipoParametro.TDouble, 0, -1.0E+20, 1.0E+20)
 
         mvarParameters.Add(parTypeVsoil.Name, parTypeVsoil)
         mvarParameters.Add(parTypeFault.Name, parTypeFault)
@@ -909,13 +909,13 @@ Public Class BooreAtkinson08
 
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.SSCR
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
     Public ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.Rjb
+            Return TipoDistancia.JyB
         End Get
     End Property
 
@@ -995,7 +995,7 @@ Public Class BooreAtkinson08
         Dim M As Double = hypocenter.Magnitud
         Dim Mref, Fr, pga4nl, r As Double
 
-        Dim Rjb As Double = hypocenter.GetDistance(Site, TipoDistancia.Rjb)
+        Dim Rjb As Double = hypocenter.GetDistance(Site, TipoDistancia.JyB)
         Dim RM, PHI, medclin, kappa, etha, PS, FT, vs30min, vs30max, medfnl1aux As Double
 
         Dim tmpVariableAleatoria As New VariableAleatoria(TipoDistribucion.Normal)
@@ -1171,7 +1171,7 @@ Public Class BooreAtkinson08
         Dim j As Integer
         Dim m As Double = hypocenter.Magnitud
         Dim Mref, Fr, Rclin, lnY As Double
-        Dim Rjb As Double = hypocenter.GetDistance(Site, TipoDistancia.Rjb)
+        Dim Rjb As Double = hypocenter.GetDistance(Site, TipoDistancia.JyB)
 
         ' The row is fixed at 1 so that the nonlinear term of every period is driven by the same
         ' rock PGA.

@@ -594,17 +594,17 @@ Public Class Campbell2008
         Me.mvarParameters.Add(hanging_wall.Name, hanging_wall)
 
         'variable 2 : Ztop depth to the top of the rupture plane
-        Dim parZtop As New ParPrimitive("ZTOR", TipoParametro.RealPositivo, 1.0, 0.0, 15.0, Nothing)
+        Dim parZtop As New ParPrimitive("ZTOR", TipoParametro.TDouble, 1.0, 0.0, 15.0, Nothing)
         Me.mvarParameters.Add(parZtop.Name, parZtop)
 
         'dip
-        Dim ParDip As New ParPrimitive("Fault Dip", TipoParametro.RealPositivo, 0.0, 0.0, 360.0, Nothing)
+        Dim ParDip As New ParPrimitive("Fault Dip", TipoParametro.TDouble, 0.0, 0.0, 360.0, Nothing)
         Me.mvarParameters.Add(ParDip.Name, ParDip)
         'Vs30
-        Dim parVs30 As New ParPrimitive("Vs30", TipoParametro.RealPositivo, 1100.0, 1.0E-20, 1.0E+20, Nothing)
+        Dim parVs30 As New ParPrimitive("Vs30", TipoParametro.TDouble, 1100.0, 1.0E-20, 1.0E+20, Nothing)
         Me.mvarParameters.Add(parVs30.Name, parVs30)
         'Z2.5
-        Dim parZ25 As New ParPrimitive("Z2.5", TipoParametro.RealPositivo, 2.0, 0.0, 1.0E+20, Nothing)
+        Dim parZ25 As New ParPrimitive("Z2.5", TipoParametro.TDouble, 2.0, 0.0, 1.0E+20, Nothing)
         Me.mvarParameters.Add(parZ25.Name, parZ25)
 
 
@@ -669,7 +669,7 @@ Public Class Campbell2008
     End Property
     Public ReadOnly Property TectonicRegion As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Activa
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
     Public ReadOnly Property DistanceType As TipoDistancia Implements IAttenuationModel.DistanceType
@@ -679,7 +679,7 @@ Public Class Campbell2008
     End Property
     Public ReadOnly Property ResidualDistribution As TipoDistribucion Implements IAttenuationModel.ResidualDistribution
         Get
-            Return TipoDistribucion.LogNormal_LnSigma
+            Return TipoDistribucion.LogNormal
         End Get
     End Property
 
@@ -719,7 +719,7 @@ Public Class Campbell2008
 
         Mag = hypocenter.Magnitud
         ra = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
-        rjb = hypocenter.GetDistance(Site, TipoDistancia.Rjb)
+        rjb = hypocenter.GetDistance(Site, TipoDistancia.JyB)
 
         FaultMechanism = Me.Parameter("Fault mechanism").Value.ToString
         ' A Boolean True converts to -1 here, not 1, so the hanging-wall test below only tells
@@ -900,7 +900,7 @@ Public Class Campbell2008
 
         ' Central is the median exp(mean ln) in g and Dispersion the standard deviation of its
         ' natural log, as LogNormal_LnSigma expects.
-        result = New VariableAleatoria(TipoDistribucion.LogNormal_LnSigma)
+        result = New VariableAleatoria(TipoDistribucion.LogNormal)
         result.Central = AfMedia
         result.Dispersion = sigma
         Return result

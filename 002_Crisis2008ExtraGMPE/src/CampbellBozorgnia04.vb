@@ -795,10 +795,10 @@ Imports Crisis2008.NewAttenuation.AttenuationInterfaces
         h2.Add(1, "Vertical")
         Dim TipoCom As New Parameters.ParEnumerated(mvarNombresParametros(5), h2, 0, "")
 
-        Dim Sigmatrunc As New Parameters.ParPrimitive(mvarNombresParametros(6), TipoParametro.ptDouble, 0, -1.0E+20, 1.0E+20, Nothing)
+        Dim Sigmatrunc As New Parameters.ParPrimitive(mvarNombresParametros(6), TipoParametro.TDouble, 0, -1.0E+20, 1.0E+20, Nothing)
         ' The units coefficient must be positive, with a lower bound of 1e-20 and a default of
         ' 1.
-        Dim coefUnits As New Parameters.ParPrimitive(mvarNombresParametros(7), TipoParametro.ptDouble, 1, 1.0E-20, 1.0E+20, Nothing)
+        Dim coefUnits As New Parameters.ParPrimitive(mvarNombresParametros(7), TipoParametro.TDouble, 1, 1.0E-20, 1.0E+20, Nothing)
 
         mvarParameters.Add(TipoSuelo.Name, TipoSuelo)
         mvarParameters.Add(TipoFallamiento.Name, TipoFallamiento)
@@ -835,7 +835,7 @@ Imports Crisis2008.NewAttenuation.AttenuationInterfaces
     ''' </summary>
     Public ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.crDisRup
+            Return TipoDistancia.Rrup
         End Get
     End Property
 
@@ -898,7 +898,7 @@ Imports Crisis2008.NewAttenuation.AttenuationInterfaces
     ''' </summary>
     Public ReadOnly Property ResidualDistribution() As TipoDistribucion Implements IAttenuationModel.ResidualDistribution
         Get
-            Return TipoDistribucion.crLogNormal
+            Return TipoDistribucion.LogNormal
         End Get
     End Property
 
@@ -925,7 +925,7 @@ Imports Crisis2008.NewAttenuation.AttenuationInterfaces
     ''' </summary>
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.shallowCrustal
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
@@ -966,11 +966,11 @@ Imports Crisis2008.NewAttenuation.AttenuationInterfaces
 
         Mw = hypocenter.Magnitud
 
-        va = New VariableAleatoria(TipoDistribucion.crLogNormal)
+        va = New VariableAleatoria(TipoDistribucion.LogNormal)
         ' Both distances are needed. Rjb drives var and f5, and RRup is used only by the f2
         ' gate.
-        Rjb = hypocenter.GetDistance(Site, TipoDistancia.crDisJB)
-        RRup = hypocenter.GetDistance(Site, TipoDistancia.crDisRup)
+        Rjb = hypocenter.GetDistance(Site, TipoDistancia.JyB)
+        RRup = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
         ' k selects the table column: 0 for horizontal, 1 for vertical.
         k = paramComponent
         ' A1, A2 and A3 flag very firm soil, soft rock and firm rock. Firm soil is the base

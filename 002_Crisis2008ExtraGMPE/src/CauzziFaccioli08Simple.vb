@@ -2079,7 +2079,7 @@ Public Class CauzziFaccioli08Simple
     Public ReadOnly Property DistanceType() As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.DistanceType
         Get
             ' Same implicit Integer-to-enum conversion. getAccelerationIndexedPeriod names
-            ' TipoDistancia.Hipocentral directly, so this property and the distance actually used
+            ' TipoDistancia.Focal directly, so this property and the distance actually used
             ' are set in two separate places.
             Return 1 'Cauzzi and Faccioli 08 simple models are distance specific
         End Get
@@ -2167,7 +2167,7 @@ Public Class CauzziFaccioli08Simple
         ' log10(d_hyp) needs d_hyp > 0. At zero, Log10 gives negative infinity, and since every
         ' a_3 in the tables is negative the median becomes positive infinity; a negative distance
         ' gives NaN. At T = 1 s, doubling the distance scales the median by 2^-1.3647, about 0.39.
-        d_hyp = hypocenter.GetDistance(Site, TipoDistancia.Hipocentral)
+        d_hyp = hypocenter.GetDistance(Site, TipoDistancia.Focal)
 
         '*** Mean annual acceleration (in *cm/s^2*) for a pair magnitude-distance, in terms of *weighted geometric mean*
         mu = a_1(I) + a_2(I) * m + a_3(I) * Math.Log10(d_hyp)

@@ -3680,7 +3680,7 @@ Public Class CauzziFaccioli08Vertical
 
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Sismos_corticales_en_todo_el_mundo
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 

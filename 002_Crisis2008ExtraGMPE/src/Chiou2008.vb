@@ -29,18 +29,18 @@ Public Class Chiou2008
 
         ' A lower bound above zero keeps Log(vs/1130) and vs ^ 8 defined. At the 1e20 ceiling
         ' vs ^ 8 is 1e160, which still fits in a Double.
-        Dim t1 As New Parameters.ParPrimitive("Vs30", Interfases.TipoParametro.ParDouble, 1100.0, 1.0E-20, 1.0E+20, Nothing)
+        Dim t1 As New Parameters.ParPrimitive("Vs30", Interfases.TipoParametro.TDouble, 1100.0, 1.0E-20, 1.0E+20, Nothing)
         Me.mvarParameters.Add(t1.Name, t1)
 
-        Dim t2 As New Parameters.ParPrimitive("ZTOR", Interfases.TipoParametro.ParDouble, 1.0, 0, 20, Nothing)
+        Dim t2 As New Parameters.ParPrimitive("ZTOR", Interfases.TipoParametro.TDouble, 1.0, 0, 20, Nothing)
         Me.mvarParameters.Add(t2.Name, t2)
 
         ' Dip is entered in degrees and converted with PI/180 at its only use.
-        Dim t3 As New Parameters.ParPrimitive("Fault Dip", Interfases.TipoParametro.ParDouble, 0.0, 0, 360, Nothing)
+        Dim t3 As New Parameters.ParPrimitive("Fault Dip", Interfases.TipoParametro.TDouble, 0.0, 0, 360, Nothing)
         Me.mvarParameters.Add(t3.Name, t3)
 
         ' This value is signed. A negative value flips the sign of the Tanh in Y5.
-        Dim t4 As New Parameters.ParPrimitive("Site Coordinate perpendicular to fault strike", Interfases.TipoParametro.ParDouble, 0, -1.0E+20, 1.0E+20, Nothing)
+        Dim t4 As New Parameters.ParPrimitive("Site Coordinate perpendicular to fault strike", Interfases.TipoParametro.TDouble, 0, -1.0E+20, 1.0E+20, Nothing)
         Me.mvarParameters.Add(t4.Name, t4)
 
         ' ReDim(23) gives slots 0..23, and slot 0 is never filled. Slot k must match slot k of
@@ -848,7 +848,7 @@ Public Class Chiou2008
 
     Public ReadOnly Property TectonicRegion As Enumeraciones.Enumeraciones.TectonicRegime Implements NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return Enumeraciones.Enumeraciones.TectonicRegime.Active_Crust
+            Return Enumeraciones.Enumeraciones.TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
@@ -867,7 +867,7 @@ Public Class Chiou2008
         Dim h As Double = 4
 
         Dim R As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rrup)
-        Dim Rjb As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rjb)
+        Dim Rjb As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.JyB)
         Dim prof As Double = hypocenter.GetProf(Site)
 
         'Prediction error

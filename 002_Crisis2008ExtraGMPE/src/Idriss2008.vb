@@ -36,7 +36,7 @@ Public Class Idriss2008
 
         ' This must stay the same distance type that DistanceType reports. Distance zero is
         ' allowed, because the +10 keeps the logarithm finite at Log(10).
-        rhyp = hypocenter.GetDistance(Site, TipoDistancia.closestDistance)
+        rhyp = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
         Select Case mecanismoFalla
             Case ("1")
                 fN = 1.0
@@ -582,7 +582,7 @@ Public Class Idriss2008
     ''' </summary>
     Public ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.closestDistance
+            Return TipoDistancia.Rrup
         End Get
     End Property
 
@@ -643,7 +643,7 @@ Public Class Idriss2008
 
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.extensional
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 

@@ -466,7 +466,7 @@ Public Class Kanno08
     Public Sub New()
         ' Vs30 defaults to 900. The lower bound is above zero because the site term takes
         ' log10(Vs30), which needs a positive value.
-        Dim par As New ParPrimitive("Vs30", TipoParametro.[Double], 900.0, 1.0E-20, 1.0E+20, Nothing)
+        Dim par As New ParPrimitive("Vs30", TipoParametro.TDouble, 900.0, 1.0E-20, 1.0E+20, Nothing)
         MyBase.mvarParameters.Add(par.Name, par)
 
         ReDim MyBase.mvarPeriodo(38)
@@ -519,8 +519,8 @@ Public Class Kanno08
     Public ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
             ' This must match the distance type requested in getAccelerationIndexedPeriod. Both
-            ' use RhyoDist.
-            Return TipoDistancia.RhyoDist
+            ' use Focal.
+            Return TipoDistancia.Focal
         End Get
     End Property
 
@@ -588,7 +588,7 @@ Public Class Kanno08
         ' Vs30 is read on every call, so a changed parameter value applies from the next call.
         Dim Vs30 As Double = CDbl(Me.Parameter("Vs30").Value)
         M = hypocenter.Magnitud
-        L = hypocenter.GetDistance(Site, TipoDistancia.RhyoDist)
+        L = hypocenter.GetDistance(Site, TipoDistancia.Focal)
         ' This depth alone picks the shallow or the deep equation and dispersion.
         b = hypocenter.GetProf(Site)
         Dim medianIntensit As Double = 0.0

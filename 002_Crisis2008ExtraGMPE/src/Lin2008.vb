@@ -362,7 +362,7 @@ Public Class Lin2008
 
   Public ReadOnly Property DistanceType As Enumeraciones.Enumeraciones.TipoDistancia Implements IAttenuationModel.DistanceType
     Get
-      Return Enumeraciones.Enumeraciones.TipoDistancia.Rhypo
+      Return Enumeraciones.Enumeraciones.TipoDistancia.Focal
     End Get
   End Property
 
@@ -435,7 +435,7 @@ Public Class Lin2008
     profun = hypocenter.GetProf(Site)
 
     ' The Log argument is R plus a positive term, so it stays positive even when RHypo is 0.
-    RHypo = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rhypo)
+    RHypo = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Focal)
 
     IdModelo = CInt(CType(mvarParameters.Item(mvarParname(0)), Parameters.ParEnumerated).Value)
     idsoil = CInt(CType(mvarParameters.Item(mvarParname(1)), Parameters.ParEnumerated).Value)

@@ -51,7 +51,7 @@ Public Class McVerry2006
 
     ' Volcanic path length is bounded to 0–400 km. It is multiplied by C46, which is negative in
     ' every column, so a longer path lowers the median.
-    Dim pr4 As New ParPrimitive("Length of the path in the volcanic zone", TipoParametro.Real, 0.0, 0, 400, Nothing)
+    Dim pr4 As New ParPrimitive("Length of the path in the volcanic zone", TipoParametro.TDouble, 0.0, 0, 400, Nothing)
     Me.mvarParameters.Add(pr4.Name, pr4)
 
 
@@ -1017,7 +1017,7 @@ Public Class McVerry2006
 
   Public ReadOnly Property DistanceType As TipoDistancia Implements IAttenuationModel.DistanceType
     Get
-      Return TipoDistancia.HypocControlDist
+      Return TipoDistancia.Rrup
     End Get
   End Property
 
@@ -1077,7 +1077,7 @@ Public Class McVerry2006
 
   Public ReadOnly Property TectonicRegion As TectonicRegime Implements IAttenuationModel.TectonicRegion
     Get
-      Return TectonicRegime.CrustalAndSubductionInter
+      Return TectonicRegime.Other
     End Get
 
   End Property
@@ -1094,8 +1094,8 @@ Public Class McVerry2006
   Public Overrides Function getAccelerationIndexedPeriod(ByVal I As Integer, ByVal Site As PointType, ByVal hypocenter As Hypocenter) As VariableAleatoria
 
     Dim M As Double = hypocenter.Magnitud
-    ' The distance uses HypocControlDist, the same type that DistanceType reports.
-    Dim Rrup As Double = hypocenter.GetDistance(Site, TipoDistancia.HypocControlDist)
+    ' The distance uses Rrup, the same type that DistanceType reports.
+    Dim Rrup As Double = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
     Dim FaultMechanism As String
     Dim SiteClassMcVerry As Integer
     Dim HorizontalComponent As String

@@ -35,13 +35,13 @@ Public Class PasoliniEtAl08
 
     ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.StableCrust
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
     ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.EpicentralDistance
+            Return TipoDistancia.Epicentral
         End Get
     End Property
 
@@ -82,10 +82,10 @@ Public Class PasoliniEtAl08
         Dim hoC As Double, HoR As Double
         Dim Distancia As Double, LogHo As Double, LogAzero As Double
         Dim Logit As Double
-        Dim IntensidadVA As New VariableAleatoria(TipoDistribucion.Lognormal_MeanModeSigma)
+        Dim IntensidadVA As New VariableAleatoria(TipoDistribucion.Normal)
         ' Epicentral distance in km, matching DistanceType; the valid ranges below are 0 to
         ' 140 km and magnitude 4 to 7.
-        Distancia = hypocenter.GetDistance(SiteKn, TipoDistancia.EpicentralDistance)
+        Distancia = hypocenter.GetDistance(SiteKn, TipoDistancia.Epicentral)
 
         hoC = 3.91
         ' HoR adds the fixed term hoC to the epicentral distance, so at the epicentre HoR
@@ -140,7 +140,7 @@ Public Class PasoliniEtAl08
     End Property
     ReadOnly Property ResidualDistribution() As TipoDistribucion Implements IAttenuationModel.ResidualDistribution
         Get
-            Return TipoDistribucion.Lognormal_MeanModeSigma
+            Return TipoDistribucion.Normal
         End Get
     End Property
 

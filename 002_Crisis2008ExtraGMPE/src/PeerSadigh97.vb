@@ -60,7 +60,7 @@ Public Class PeerSadigh97
 
     ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.StableCrust
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
@@ -72,7 +72,7 @@ Public Class PeerSadigh97
 
     ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.ClosestDistance
+            Return TipoDistancia.Rrup
         End Get
     End Property
 
@@ -93,9 +93,9 @@ Public Class PeerSadigh97
             RakeEffect = 1.2
         End If
 
-        absa = New VariableAleatoria(TipoDistribucion.Lognormal_MedianSigma)
+        absa = New VariableAleatoria(TipoDistribucion.LogNormal)
 
-        distancia = hypocenter.GetDistance(SiteKn, TipoDistancia.ClosestDistance)
+        distancia = hypocenter.GetDistance(SiteKn, TipoDistancia.Rrup)
         ' The two branches meet at M 6.5. There c1 + 6.5*c2 and d1 + 6.5*d2 both give 5.876,
         ' and c5 + 6.5*c6 and d5 + 6.5*d6 both give 2.92149, so the median is continuous
         ' there.
@@ -170,7 +170,7 @@ Public Class PeerSadigh97
     End Property
     ReadOnly Property ResidualDistribution() As TipoDistribucion Implements IAttenuationModel.ResidualDistribution
         Get
-            Return TipoDistribucion.Lognormal_MedianSigma
+            Return TipoDistribucion.LogNormal
         End Get
     End Property
     ReadOnly Property ShortName() As String Implements IAttenuationModel.ShortName

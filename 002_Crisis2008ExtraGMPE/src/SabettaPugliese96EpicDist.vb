@@ -75,10 +75,10 @@ Public Class SabettaPugliese96EpicDist
 
 
         'Sigma truncation
-        Dim par2 As New ParPrimitive(mvarNombresParametros(3), TipoParametro._Double, 0, -1.0E+20, 1.0E+20, Nothing)
+        Dim par2 As New ParPrimitive(mvarNombresParametros(3), TipoParametro.TDouble, 0, -1.0E+20, 1.0E+20, Nothing)
 
         'Ponemos el coeficiente de unidades.
-        Dim par3 As New ParPrimitive(mvarNombresParametros(4), TipoParametro._Double, 1, 1.0E-20, 1.0E+20, Nothing)
+        Dim par3 As New ParPrimitive(mvarNombresParametros(4), TipoParametro.TDouble, 1, 1.0E-20, 1.0E+20, Nothing)
 
         'Añadimos los parámetros al objeto
         mvarParameters = New Hashtable
@@ -115,7 +115,7 @@ Public Class SabettaPugliese96EpicDist
 
     ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.EpicentralDistance
+            Return TipoDistancia.Epicentral
         End Get
     End Property
 
@@ -156,7 +156,7 @@ Public Class SabettaPugliese96EpicDist
     End Property
     ReadOnly Property ResidualDistribution() As TipoDistribucion Implements IAttenuationModel.ResidualDistribution
         Get
-            Return TipoDistribucion.Lognormal_MedianSigma
+            Return TipoDistribucion.LogNormal
         End Get
     End Property
 
@@ -191,7 +191,7 @@ Public Class SabettaPugliese96EpicDist
 #End Region
     ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.StableCrust
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
@@ -208,10 +208,10 @@ Public Class SabettaPugliese96EpicDist
         Dim CoefMagnitud As Double, CoefDistancia As Double, CoefAlluvium As Double, CoefAllDeep As Double
         Dim magni As Double, repi As Double, haypo As Double, Phi As Double
         Dim Delta_TERM2 As Double
-        Dim IntensidadVA As New VariableAleatoria(TipoDistribucion.Lognormal_MedianSigma)
+        Dim IntensidadVA As New VariableAleatoria(TipoDistribucion.LogNormal)
         magni = hypocenter.Magnitud
         ' Epicentral distance in km; the valid range is 1 to 100 km and magnitude 4.6 to 6.8.
-        repi = hypocenter.GetDistance(Site, TipoDistancia.EpicentralDistance)
+        repi = hypocenter.GetDistance(Site, TipoDistancia.Epicentral)
         Phi = 3.14159265358979
 
         'VARIABLES CONDITIONED BY PERIODI

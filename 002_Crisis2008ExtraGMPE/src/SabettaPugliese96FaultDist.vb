@@ -178,7 +178,7 @@ Public Class SabettaPugliese96FaultDist
     Public ReadOnly Property TectonicRegion() As Enumeraciones.TectonicRegime Implements _
      AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Active_Shallow_Crust
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
@@ -202,7 +202,7 @@ Public Class SabettaPugliese96FaultDist
     Public ReadOnly Property DistanceType() As Enumeraciones.TipoDistancia Implements _
         AttenuationInterfaces.IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.Dpr
+            Return TipoDistancia.JyB
         End Get
     End Property
 

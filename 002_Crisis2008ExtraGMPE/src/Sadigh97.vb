@@ -190,7 +190,7 @@ Public Class Sadigh97
 
     ReadOnly Property TectonicRegion As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            TectonicRegion = Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Interplate
+            TectonicRegion = Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
@@ -205,7 +205,7 @@ Public Class Sadigh97
         Get
             ' getAccelerationIndexedPeriod asks the hypocenter for this same distance type, so the
             ' two must change together.
-            DistanceType = Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Joyner_Boore
+            DistanceType = Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JyB
         End Get
     End Property
 
@@ -278,7 +278,7 @@ Public Class Sadigh97
         Mw = hypocenter.Magnitud
         ' r is in the same units as the coefficients and feeds the Log terms directly. A negative
         ' r smaller than the offset would make Log return NaN.
-        r = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Joyner_Boore)
+        r = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JyB)
 
         Dim Median As Double = 0
         Dim Sigma_Total As Double = 0

@@ -306,7 +306,7 @@ Public Class TP05
   'Devuelve la región a la que se aplica la ley de atenuación
   Public ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
     Get
-      TectonicRegion = Enumeraciones.Enumeraciones.TectonicRegime.ENA
+      TectonicRegion = Enumeraciones.Enumeraciones.TectonicRegime.Stable_Continental
     End Get
   End Property
 
@@ -327,7 +327,7 @@ Public Class TP05
   'Tipo de distancia usada en el modelo de atenuación
   Public ReadOnly Property DistanceType() As Enumeraciones.Enumeraciones.TipoDistancia Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.DistanceType
     Get
-      DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.Rupture
+      DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.Rrup
     End Get
   End Property
   'Rango de distancias para el que es válido el modelo
@@ -369,7 +369,7 @@ Public Class TP05
   'Tipo de distribución usada para las variables residuales
   Public ReadOnly Property ResidualDistribution() As WELTEZO.RandomFunctions.TipoDistribucion Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.ResidualDistribution
     Get
-      ResidualDistribution = TipoDistribucion.LogNormalN
+      ResidualDistribution = TipoDistribucion.LogNormal
     End Get
   End Property
 
@@ -381,11 +381,11 @@ Public Class TP05
     Dim Mw As Double = hypocenter.Magnitud
     ' Despite its name, Rjb holds the rupture distance, which matches the DistanceType this model
     ' reports.
-    Dim Rjb As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rupture)
+    Dim Rjb As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rrup)
     Dim Ln_SA As Double
 
 
-    Dim ResultadoSimulacionSA As New WELTEZO.RandomFunctions.VariableAleatoria(TipoDistribucion.LogNormalN)
+    Dim ResultadoSimulacionSA As New WELTEZO.RandomFunctions.VariableAleatoria(TipoDistribucion.LogNormal)
 
     Dim F1, F2, F3, Total As Double
 

@@ -199,7 +199,7 @@ Imports Crisis2008.Parametros.FuentesLineales
 
     Public ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return Enumeraciones.Enumeraciones.TectonicRegime.Stable
+            Return Enumeraciones.Enumeraciones.TectonicRegime.Stable_Continental
         End Get
     End Property
 
@@ -224,7 +224,7 @@ Imports Crisis2008.Parametros.FuentesLineales
     ''' </summary>
     Public ReadOnly Property DistanceType() As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.DistanceType
         Get
-            Return Enumeraciones.Enumeraciones.TipoDistancia.Rjb
+            Return Enumeraciones.Enumeraciones.TipoDistancia.JyB
         End Get
     End Property
 
@@ -279,7 +279,7 @@ Imports Crisis2008.Parametros.FuentesLineales
 
         Dim reg As Integer
         Dim Mag As Double = hypocenter.Magnitud
-        Dim dist As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rjb)
+        Dim dist As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.JyB)
         Dim period As Double
         Dim resultado As WELTEZO.RandomFunctions.VariableAleatoria
         resultado = New WELTEZO.RandomFunctions.VariableAleatoria(WELTEZO.RandomFunctions.TipoDistribucion.LogNormal)

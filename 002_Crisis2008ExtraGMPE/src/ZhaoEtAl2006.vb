@@ -459,7 +459,7 @@ Public Class ZhaoEtAl2006
 #Region "Bibliographic Data"
   Public ReadOnly Property TectonicRegion() As Enumeraciones.Enumeraciones.TectonicRegime Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
     Get
-      Return Enumeraciones.Enumeraciones.TectonicRegime.Interface
+      Return Enumeraciones.Enumeraciones.TectonicRegime.Subduction
     End Get
   End Property
   Public ReadOnly Property ShortName() As String Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.ShortName
@@ -478,7 +478,7 @@ Public Class ZhaoEtAl2006
 #Region "Ranges of validity"
   Public ReadOnly Property DistanceType() As Enumeraciones.Enumeraciones.TipoDistancia Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.DistanceType
     Get
-      DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.Rupture
+      DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.Rrup
     End Get
   End Property
 #End Region
@@ -486,7 +486,7 @@ Public Class ZhaoEtAl2006
 #Region "Functions"
   Public Overrides Function getAccelerationIndexedPeriod(ByVal I As Integer, ByVal SiteKn As PointType, ByVal hypocenter As Seismicity.Hypocenter) As VariableAleatoria
 
-    Dim Rrup As Double = hypocenter.GetDistance(SiteKn, Enumeraciones.Enumeraciones.TipoDistancia.Rupture)
+    Dim Rrup As Double = hypocenter.GetDistance(SiteKn, Enumeraciones.Enumeraciones.TipoDistancia.Rrup)
     ' Both distance and depth come from the hypocenter relative to the same site.
     Dim Prof As Double = hypocenter.GetProf(SiteKn)
     Dim A1, A2 As Double
@@ -558,7 +558,7 @@ Public Class ZhaoEtAl2006
       Case 5 ' 100 < VS30 <= 200 m/s
         Fsite = C4(I)
     End Select
-    Dim vAc = New VariableAleatoria(TipoDistribucion.LogNormalN)
+    Dim vAc = New VariableAleatoria(TipoDistribucion.LogNormal)
 
     ' The exponent is the natural log of the median, in the units reported by OriginalUnits, which
     ' is gal.
@@ -609,7 +609,7 @@ Public Class ZhaoEtAl2006
 
   Public ReadOnly Property ResidualDistribution() As WELTEZO.RandomFunctions.TipoDistribucion Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.ResidualDistribution
     Get
-      Return WELTEZO.RandomFunctions.TipoDistribucion.LogNormalN
+      Return WELTEZO.RandomFunctions.TipoDistribucion.LogNormal
     End Get
   End Property
 

@@ -50,7 +50,7 @@ Public Class FuncionesDibujo
                     If i >= options.initialRegion And i <= options.finalRegion Then
                         DibujaRegion = True
                     End If
-                Case SourcesToDraw.Selected
+                Case SourcesToDraw.Selection
                     If H.Reg(i).IsSelected Then DibujaRegion = True
                 Case SourcesToDraw.All
                     DibujaRegion = True
@@ -414,7 +414,7 @@ Public Class FuncionesDibujo
             ' UTM grids get no hazard colouring here; only the scale, cities, grid, regions
             ' and site effects below are drawn for them.
             Case Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Malla_UTM
-            Case Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Malla_Geografica
+            Case Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Malla
                 ' Sample every third pixel in each direction. Each sample is painted as a
                 ' square of side 2*Iancho+1 = 3 pixels around it.
                 units = 2 * Iancho + 1

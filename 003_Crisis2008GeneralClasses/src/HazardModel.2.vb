@@ -22,7 +22,6 @@ Partial Public Class HazardModel
 
 
 
-    <XmlIgnore()> Public AttMod() As Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel		' Attenuation Models
 #End Region
 #Region "References to Objects External to the Hazard Model"
     <XmlIgnore()> Public Mapa As Mapita        ' Mapa del Modelo
@@ -196,8 +195,8 @@ Partial Public Class HazardModel
 
         'Leo las probabilidades
 
-        If ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Free Then
-            ' Free sites are stored as a grid of NumSites x 1, so the nearest listed site is
+        If ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Lista Then
+            ' List sites are stored as a grid of NumSites x 1, so the nearest listed site is
             ' used with column 1. There is no limit on how far away it may be.
             IndexForSite = ComputationalGrid.Site_List.ClosestSiteIndex(Site)
         End If

@@ -14,8 +14,6 @@ Partial Public Class HazardModel
 #End Region
 
 #Region "Xml Serializable Fields"
-    <XmlIgnore()> _
-    Public AttMod() As NewAttenuation.AttenuationInterfaces.IAttenuationModel  'Attenuation Models
 
 #End Region
 

@@ -63,12 +63,12 @@ Partial Public Class HazardModel
             If np >= 6 Then
                 'Tipos malla
                 If descif(6) = 0 Then
-                    ComputationalGrid.SetType(TipoSitios.CuadradoLatitud)
+                    ComputationalGrid.SetType(TipoSitios.Malla)
                 Else
-                    ComputationalGrid.SetType(TipoSitios.PuntosIndependientes)
+                    ComputationalGrid.SetType(TipoSitios.Lista)
                 End If
             Else
-                ComputationalGrid.SetType(TipoSitios.CuadradoLatitud)
+                ComputationalGrid.SetType(TipoSitios.Malla)
             End If
 
             ' Field 7 is optional and defaults to 0.
@@ -146,17 +146,17 @@ Partial Public Class HazardModel
             ' The grid type chosen from the channel line decides what follows here. A latitude
             ' square reads four bounds and then NGridY before NGridX. Independent points read
             ' a single string, and the bounds and counts are passed as zero.
-            If ComputationalGrid.TipoSites = TipoSitios.CuadradoLatitud Then
+            If ComputationalGrid.TipoSites = TipoSitios.Malla Then
                 Input(nf, LatMin)
                 Input(nf, LonMin)
                 Input(nf, LatMax)
                 Input(nf, LonMax)
                 Input(nf, NGridY)
                 Input(nf, NGridX)
-                ComputationalGrid.LlenaMalla(TipoSitios.CuadradoLatitud, LatMin, LonMin, NGridY, NGridX, LatMax, LonMax, "")
+                ComputationalGrid.LlenaMalla(TipoSitios.Malla, LatMin, LonMin, NGridY, NGridX, LatMax, LonMax, "")
             Else
                 Input(nf, cad)
-                ComputationalGrid.LlenaMalla(TipoSitios.PuntosIndependientes, LatMin, LonMin, NGridY, NGridX, LatMax, LonMax, cad)
+                ComputationalGrid.LlenaMalla(TipoSitios.Lista, LatMin, LonMin, NGridY, NGridX, LatMax, LonMax, cad)
             End If
 
             'Polígonos de sitios
@@ -565,11 +565,6 @@ Partial Public Class HazardModel
 
 #Region "Public members"
 
-    ''' <summary>
-    ''' Mapa and CityList are excluded from XML serialization. ComputationalGrid is not.
-    ''' </summary>
-    <System.Xml.Serialization.XmlIgnore()> Public Mapa As Mapita
-    <System.Xml.Serialization.XmlIgnore()> Public CityList As Lista
 #End Region
 
 End Class

@@ -15,8 +15,6 @@ Imports WELTEZO.RandomFunctions
 Partial Public Class HazardModel
 
 #Region "Model Properties"
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public AttMod As IAttenuationModel()
 
 #End Region
 
@@ -340,7 +338,7 @@ Partial Public Class HazardModel
         If gr Is Nothing Then Return Nothing
 
         Select Case Me.ComputationalGrid.TipoSites
-            Case TipoSitios.Malla_Regular
+            Case TipoSitios.Malla
                 Dim pp As PointType
                 ' Regular grids are indexed by longitude i and latitude j.
                 For i As Integer = 1 To Me.ComputationalGrid.Nlo
@@ -354,7 +352,7 @@ Partial Public Class HazardModel
                         End If
                     Next
                 Next
-            Case TipoSitios.Puntos_Irregulares
+            Case TipoSitios.Lista
                 Dim pp As PointType
                 ' Irregular sites are stored in a single column, so j is always 1.
                 For i As Integer = 1 To Me.ComputationalGrid.TotalNumberOfSites
@@ -449,7 +447,7 @@ Partial Public Class HazardModel
 
         Dim i As Integer, probs() As Double
 
-        If Me.ComputationalGrid.TipoSites = TipoSitios.Puntos_Irregulares Then
+        If Me.ComputationalGrid.TipoSites = TipoSitios.Lista Then
             Dim SiteCercano As Integer
             SiteCercano = Me.ComputationalGrid.Site_List.ClosestSiteIndex(SitioTHR)
             ' For irregular sites, the requested point is snapped to the closest listed site, and
@@ -530,7 +528,7 @@ Partial Public Class HazardModel
 
         Dim SitioTHR As PointType
 
-        If Me.ComputationalGrid.TipoSites = TipoSitios.Puntos_Irregulares Then
+        If Me.ComputationalGrid.TipoSites = TipoSitios.Lista Then
             Dim SiteCercano As Integer
             SiteCercano = Me.ComputationalGrid.Site_List.ClosestSiteIndex(New PointType(X, Y, 0))
             SitioTHR = New PointType(Me.ComputationalGrid.Site_List(SiteCercano).Posicion)

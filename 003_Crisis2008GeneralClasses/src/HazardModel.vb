@@ -144,7 +144,7 @@ Partial Public Class HazardModel
                 PrintLine(numFile, "  ")
                 PrintLine(numFile, "  ")
 
-                If Me.ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.CUADRICULA Then
+                If Me.ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Malla Then
                     Dim ii As Drawing.Point
                     ii = Me.ComputationalGrid.SacaIndices(Sitio, TipoInterpolacion.BILINEAL)
 
@@ -289,18 +289,18 @@ Partial Public Class HazardModel
                         ' Any other distribution type leaves u at its default of 0.
                         Select Case accel.Tipo
 
-                            Case TipoDistribucion.LOGNORMALB
+                            Case TipoDistribucion.LogNormal
                                 ' For the lognormal case epsilon scales the median
                                 ' multiplicatively. For example, Central 0.2, Dispersion 0.5
                                 ' and epsilon 1 give 0.2 * e^0.5 ≈ 0.33.
                                 u = accel.Central * Math.Exp(epsilon * accel.Dispersion)
 
-                            Case TipoDistribucion.NORMAL_TRUNCADA
+                            Case TipoDistribucion.Normal
                                 u = accel.Central + epsilon * accel.Dispersion
                                 ' This result is kept non-negative.
                                 u = Math.Max(u, 0)
 
-                            Case TipoDistribucion.BETA_PERT
+                            Case TipoDistribucion.Beta
                                 u = accel.Central + epsilon * accel.Dispersion
                                 ' Beta PERT values are kept within [0,1].
                                 u = Math.Max(u, 0)
@@ -408,7 +408,7 @@ Partial Public Class HazardModel
         If salida.Count > 0 Then Return salida
 
         'Errores sobre el punto
-        If Me.ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.CUADRICULA Then
+        If Me.ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Malla Then
             ' On grid-type models the site is moved to the closest grid site before the check
             ' and the level computation.
             Dim mid As Integer = Me.ComputationalGrid.Site_List.ClosestSiteIndex(Sitio)

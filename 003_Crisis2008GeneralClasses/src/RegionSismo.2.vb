@@ -1104,7 +1104,7 @@ Public Class RegionSismo
         Dim MagProb As MagProbs
         Dim isSmoothed As Boolean = CType(Geometria, GeometryArea).BreaksAlways
         Dim treatAsFault As Boolean = CType(Geometria, GeometryArea).TreatAsFault
-        If treatAsFault And (DistanceType = TipoDistancia.DistanciaDislocacion Or DistanceType = TipoDistancia.DistanciaRuptura) Then
+        If treatAsFault And (DistanceType = TipoDistancia.JyB Or DistanceType = TipoDistancia.Rrup) Then
             GFDisp = New List(Of Hypocenter)
             Probs = CType(Sismicidad, IInnerSeismicity).GetMagnitudesAndProbabilities(NMagCal, Nothing)
             For Each MagProb In Probs
@@ -1116,7 +1116,7 @@ Public Class RegionSismo
             Return GFDisp
         Else
             GFDisp = New List(Of Hypocenter)
-            If isSmoothed And (DistanceType = TipoDistancia.DistanciaRuptura Or DistanceType = TipoDistancia.DistanciaDislocacion) Then
+            If isSmoothed And (DistanceType = TipoDistancia.Rrup Or DistanceType = TipoDistancia.JyB) Then
                 Dim cente As New Hypocenter
                 ' The single focus is kept only when the closest point lies within Rmax;
                 ' beyond that the event set is empty.
@@ -1155,7 +1155,7 @@ Public Class RegionSismo
         Dim isSmoothed As Boolean = CType(Geometria, GeometryArea).BreaksAlways
         Dim treatAsFault As Boolean = CType(Geometria, GeometryArea).TreatAsFault
         'Genera los focos equiespaciados en el plano
-        If treatAsFault And (DistanceType = TipoDistancia.DistanciaDislocacion Or DistanceType = TipoDistancia.DistanciaRuptura) Then
+        If treatAsFault And (DistanceType = TipoDistancia.JyB Or DistanceType = TipoDistancia.Rrup) Then
             'Si se trata como fallas y debe ser el rango mas cercano entonces
             ' Se genera una coleccion de eventos alineada de falla por cada una
             ' de las magnitudes
@@ -1170,7 +1170,7 @@ Public Class RegionSismo
             ' En tres casos se debe disponer de un conjunto equiespaciado 
             ' de focos sobre el plano de la fuente
             GFDisp = New List(Of Hypocenter)
-            If isSmoothed And (DistanceType = TipoDistancia.DistanciaRuptura Or DistanceType = TipoDistancia.DistanciaDislocacion) Then
+            If isSmoothed And (DistanceType = TipoDistancia.Rrup Or DistanceType = TipoDistancia.JyB) Then
                 Dim cente As New Hypocenter
                 Dim site As PointType = CType(Geometria, IInerGeometry).getClosestSite(SitioActualKn, DistanceType)
                 Dim DToSite As Double = (site - SitioActualKn).Magnitud
@@ -1218,7 +1218,7 @@ Public Class RegionSismo
         Dim isSmoothed As Boolean = CType(Geometria, GeometryArea).BreaksAlways
         Dim treatAsFault As Boolean = CType(Geometria, GeometryArea).TreatAsFault
 
-        If treatAsFault And (DistanceType = TipoDistancia.DistanciaDislocacion Or DistanceType = TipoDistancia.DistanciaRuptura) Then
+        If treatAsFault And (DistanceType = TipoDistancia.JyB Or DistanceType = TipoDistancia.Rrup) Then
             'Si se trata como fallas y debe ser el rango mas cercano entonces
 
             ListaMagnitudes = (CType(Sismicidad, IInnerSeismicity)).GetMagnitudesAndProbabilities(0, 1)
@@ -1244,7 +1244,7 @@ Public Class RegionSismo
             ' En tres casos se debe disponer de un conjunto equiespaciado 
             ' de focos sobre el plano de la fuente
             GFDisp = New List(Of Hypocenter)
-            If isSmoothed And (DistanceType = TipoDistancia.DistanciaRuptura Or DistanceType = TipoDistancia.DistanciaDislocacion) Then
+            If isSmoothed And (DistanceType = TipoDistancia.Rrup Or DistanceType = TipoDistancia.JyB) Then
                 Dim cente As New Hypocenter
                 Dim site As PointType = CType(Geometria, IInerGeometry).getClosestSite(SitioActualKn, DistanceType)
                 Dim DToSite As Double = (site - SitioActualKn).Magnitud
@@ -1287,7 +1287,7 @@ Public Class RegionSismo
         Dim isSmoothed As Boolean = CType(Geometria, GeometryArea).BreaksAlways
         Dim treatAsFault As Boolean = CType(Geometria, GeometryArea).TreatAsFault
 
-        If treatAsFault And (DistanceType = TipoDistancia.DistanciaDislocacion Or DistanceType = TipoDistancia.DistanciaRuptura) Then
+        If treatAsFault And (DistanceType = TipoDistancia.JyB Or DistanceType = TipoDistancia.Rrup) Then
             'Si se trata como fallas y debe ser el rango mas cercano entonces
             Dim ListPoints As List(Of MagProbs) = CType(Sismicidad, IInnerSeismicity).GetMagnitudesAndProbabilities(0, 1)
             Dim myRet As New List(Of Hypocenter)
@@ -1311,7 +1311,7 @@ Public Class RegionSismo
             ' En tres casos se debe disponer de un conjunto equiespaciado 
             ' de focos sobre el plano de la fuente
             GFDisp = New List(Of Hypocenter)
-            If isSmoothed And (DistanceType = TipoDistancia.DistanciaRuptura Or DistanceType = TipoDistancia.DistanciaDislocacion) Then
+            If isSmoothed And (DistanceType = TipoDistancia.Rrup Or DistanceType = TipoDistancia.JyB) Then
                 Dim cente As New Hypocenter
                 Dim site As PointType = CType(Geometria, IInerGeometry).getClosestSite(SitioActualKn, DistanceType)
                 Dim DToSite As Double = (site - SitioActualKn).Magnitud
@@ -1358,7 +1358,7 @@ Public Class RegionSismo
         Dim isSmoothed As Boolean = CType(Geometria, IOutterGeometry).Parameter("BreaksAlways").Value
         GFDisp = New List(Of Hypocenter)
         'Genera los focos equiespaciados en el plano
-        If isSmoothed And (DistanceType = TipoDistancia.DistanciaRuptura Or DistanceType = TipoDistancia.DistanciaDislocacion) Then
+        If isSmoothed And (DistanceType = TipoDistancia.Rrup Or DistanceType = TipoDistancia.JyB) Then
             Dim cente As New Hypocenter
             Dim site As PointType = CType(Geometria, IInerGeometry).getClosestSite(SitioActualKn, DistanceType)
             Dim DToSite As Double = (site - SitioActualKn).Magnitud
@@ -1402,7 +1402,7 @@ Public Class RegionSismo
         GFDisp = New List(Of Hypocenter)
 
         'Genera los focos equiespaciados en el plano
-        If isSmoothed And (DistanceType = TipoDistancia.DistanciaRuptura Or DistanceType = TipoDistancia.DistanciaDislocacion) Then
+        If isSmoothed And (DistanceType = TipoDistancia.Rrup Or DistanceType = TipoDistancia.JyB) Then
             Dim cente As New Hypocenter
             Dim site As PointType = CType(Geometria, IInerGeometry).getClosestSite(SitioActualKn, DistanceType)
             Dim DToSite As Double = (site - SitioActualKn).Magnitud
@@ -1444,7 +1444,7 @@ Public Class RegionSismo
         GFDisp = New List(Of Hypocenter)
 
         'Genera los focos equiespaciados en el plano
-        If isSmoothed And (DistanceType = TipoDistancia.DistanciaRuptura Or DistanceType = TipoDistancia.DistanciaDislocacion) Then
+        If isSmoothed And (DistanceType = TipoDistancia.Rrup Or DistanceType = TipoDistancia.JyB) Then
             Dim cente As New Hypocenter
             Dim site As PointType = CType(Geometria, IInerGeometry).getClosestSite(SitioActualKn, DistanceType)
             Dim DToSite As Double = (site - SitioActualKn).Magnitud
@@ -1490,7 +1490,7 @@ Public Class RegionSismo
         GFDisp = New List(Of Hypocenter)
 
         'Genera los focos equiespaciados en el plano
-        If isSmoothed And (DistanceType = TipoDistancia.DistanciaRuptura Or DistanceType = TipoDistancia.DistanciaDislocacion) Then
+        If isSmoothed And (DistanceType = TipoDistancia.Rrup Or DistanceType = TipoDistancia.JyB) Then
             Dim cente As New Hypocenter
             Dim site As PointType = CType(Geometria, IInerGeometry).getClosestSite(SitioActualKn, DistanceType)
             Dim DToSite As Double = (site - SitioActualKn).Magnitud
@@ -1658,7 +1658,7 @@ Public Class RegionSismo
             a(2) = Triangulo.LlenaConVertices(polAjustadoProjected.Vertice(2), polAjustadoProjected.Vertice(3), polAjustadoProjected.Vertice(4))
 
             'Divide la figura en focos proyectados
-            Dim dista As New DivisionRecursiva.DivisionRecursiva(SiteKn, Rmax, TamMin, Qmin, TipoRuptura.Faults)
+            Dim dista As New DivisionRecursiva.DivisionRecursiva(SiteKn, Rmax, TamMin, Qmin, TipoRuptura.Area)
             Dim GFProy As New List(Of Hypocenter)
 
             GFProy = dista.GetUniformFocii(a, Nothing)
@@ -1666,7 +1666,7 @@ Public Class RegionSismo
                 Dim hip As New Hypocenter
                 ' Each focus keeps its subdivision weight. Its rate is DLambda times that
                 ' weight, and its rupture size is the magnitude's TamRup2.
-                hip.FillHypoGeometry(oHypo.Plano, oHypo.CentroKn, oHypo.Peso, TipoRuptura.Faults, 1, K2, Nothing)
+                hip.FillHypoGeometry(oHypo.Plano, oHypo.CentroKn, oHypo.Peso, TipoRuptura.Area, 1, K2, Nothing)
                 hip.SetRuptureSize(TamRup2)
                 hip.SetMagnitude(Mag)
                 Dim DLambda2t As Double = DLambda * oHypo.Peso

@@ -48,21 +48,21 @@ Partial Public Class HazardModel
         Dim ideb, ifin As Short
         Dim Selected As Boolean = False
         Select Case options.drawSources
-            Case Is = Crisis2008.Enumeraciones.SourcesToDraw.none
+            Case Is = SourcesToDraw.none
                 ideb = 0
                 ifin = 0
-            Case Is = Crisis2008.Enumeraciones.SourcesToDraw.Active
+            Case Is = SourcesToDraw.Active
                 ideb = options.activeRegion
                 ifin = options.activeRegion
-            Case Is = Crisis2008.Enumeraciones.SourcesToDraw.all
+            Case Is = SourcesToDraw.all
                 ideb = 1
                 ' Drawing all regions and drawing selected regions both scan the same range.
                 ' Selected only filters inside the loop.
                 ifin = NumRegions("", False)
-            Case Is = Crisis2008.Enumeraciones.SourcesToDraw.IntervalRegions
+            Case Is = SourcesToDraw.Range
                 ideb = options.initialRegion
                 ifin = options.finalRegion
-            Case Is = Crisis2008.Enumeraciones.SourcesToDraw.SelectedRegions
+            Case Is = SourcesToDraw.Selection
                 ideb = 1
                 ifin = NumRegions("", False)
                 Selected = True

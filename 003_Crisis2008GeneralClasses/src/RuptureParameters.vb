@@ -196,7 +196,7 @@ Public Shared Function RuptureParameterOptions(ByVal RuptureType As TipoRuptura)
   Dim Cadena As String
   Select Case RuptureType
 
-    Case TipoRuptura.Areal
+    Case TipoRuptura.Area
       For i As Integer = 1 To NumParameters
         If mvarK1(i) <> 0 And mvarK2(i) <> 0 Then
           Cadena = mvarAuthor(i) & ", K1= " & Format(mvarK1(i), "0.00000") & ", K2= " & Format(mvarK2(i), "0.00000")
@@ -204,7 +204,7 @@ Public Shared Function RuptureParameterOptions(ByVal RuptureType As TipoRuptura)
         End If
       Next
 
-    Case TipoRuptura.Lineal
+    Case TipoRuptura.Line
       For i As Integer = 1 To NumParameters
         If mvarK3(i) <> 0 And mvarK4(i) <> 0 Then
           Cadena = mvarAuthor(i) & ", K3= " & Format(mvarK3(i), "0.00000") & ", K4= " & Format(mvarK4(i), "0.00000")

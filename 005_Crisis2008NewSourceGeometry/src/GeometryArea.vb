@@ -62,10 +62,10 @@ Imports WELTEZO.FileTypes
         DefaultBehavior = New ParEnumerated("Behavior", Behaviors, 0, "Behavior")
         mvarParametros.Add(DefaultBehavior.Name, DefaultBehavior)
 
-        DefaultK1 = New ParPrimitive("K1", TipoParametro.Absoluto, 0, 0, 1.0E+20, "K1")
+        DefaultK1 = New ParPrimitive("K1", TipoParametro.TDouble, 0, 0, 1.0E+20, "K1")
         mvarParametros.Add(DefaultK1.Name, DefaultK1)
 
-        DefaultK2 = New ParPrimitive("K2", TipoParametro.Absoluto, 0, 0, 1.0E+20, "K2")
+        DefaultK2 = New ParPrimitive("K2", TipoParametro.TDouble, 0, 0, 1.0E+20, "K2")
         mvarParametros.Add(DefaultK2.Name, DefaultK2)
     End Sub
 
@@ -239,7 +239,7 @@ Imports WELTEZO.FileTypes
         For i As Integer = 1 To NumVertex - 2
             Dim OnePoint As New PointType
             Dim wT As Triangulo = mvarKNTri(i)
-            If distanceType = TipoDistancia.Three_Dimensional Then
+            If distanceType = TipoDistancia.JyB Then
                 wT.Vertice(1).z = siteKn.z
                 wT.Vertice(2).z = siteKn.z
                 wT.Vertice(3).z = siteKn.z
@@ -356,7 +356,7 @@ Imports WELTEZO.FileTypes
 
     ReadOnly Property RuptureType() As TipoRuptura Implements IGeometry.RuptureType
         Get
-            Return TipoRuptura.Planar_Rupture
+            Return TipoRuptura.Area
         End Get
     End Property
 
@@ -593,7 +593,7 @@ Imports WELTEZO.FileTypes
             TriRot(1) = Triangulo.LlenaConVertices(wPolAreaRot.Vertice(4), wPolAreaRot.Vertice(1), wPolAreaRot.Vertice(2))
             TriRot(2) = Triangulo.LlenaConVertices(wPolAreaRot.Vertice(2), wPolAreaRot.Vertice(3), wPolAreaRot.Vertice(4))
 
-            Dim DivRecurs As New DivisionRecursiva.DivisionRecursiva(SiteKn, Rmax, TamMin, Qmin, TipoRuptura.Planar_Rupture)
+            Dim DivRecurs As New DivisionRecursiva.DivisionRecursiva(SiteKn, Rmax, TamMin, Qmin, TipoRuptura.Area)
             Dim FocalTemp As New Generic.List(Of Hypocenter)
             FocalTemp = DivRecurs.GetUniformFocii(TriRot, Nothing)
             For Each foco As Hypocenter In FocalTemp

@@ -41,13 +41,13 @@ Imports System.IO
     myPol.AddVertex(New PointType(1, 1, 5))
     newPolygon = New ParPolygon("Vertex", "Vertex", myPol, 3, True)
     mvarParametros.Add(newPolygon.Name, newPolygon)
-    pK1 = New ParPrimitive("K1", TipoParametro.typeReal, 0, 0.0, 1.0E+20, "K1")
+    pK1 = New ParPrimitive("K1", TipoParametro.TDouble, 0, 0.0, 1.0E+20, "K1")
     mvarParametros.Add(pK1.Name, pK1)
-    pK2 = New ParPrimitive("K2", TipoParametro.typeReal, 0, 0.0, 1.0E+20, "K2")
+    pK2 = New ParPrimitive("K2", TipoParametro.TDouble, 0, 0.0, 1.0E+20, "K2")
     mvarParametros.Add(pK2.Name, pK2)
-    pNx = New ParPrimitive("Nx", TipoParametro.typeReal, 0, -1.0E+20, 1.0E+20, "Normal Vector X")
-    pNy = New ParPrimitive("Ny", TipoParametro.typeReal, 0, -1.0E+20, 1.0E+20, "Normal Vector Y")
-    pNz = New ParPrimitive("Nz", TipoParametro.typeReal, 1, -1.0E+20, 1.0E+20, "Normal Vector Z")
+    pNx = New ParPrimitive("Nx", TipoParametro.TDouble, 0, -1.0E+20, 1.0E+20, "Normal Vector X")
+    pNy = New ParPrimitive("Ny", TipoParametro.TDouble, 0, -1.0E+20, 1.0E+20, "Normal Vector Y")
+    pNz = New ParPrimitive("Nz", TipoParametro.TDouble, 1, -1.0E+20, 1.0E+20, "Normal Vector Z")
     mvarParametros.Add(pNx.Name, pNx)
     mvarParametros.Add(pNy.Name, pNy)
     mvarParametros.Add(pNz.Name, pNz)
@@ -213,9 +213,9 @@ Imports System.IO
       Dim KP1 As PointType
       KP1 = New PointType
       With mvarKNTri(i)
-        ' For the seismogenic-boundary distance, the triangle depths are set to the site depth, so
+        ' For the JyB distance, the triangle depths are set to the site depth, so
         ' the vertical offset drops out.
-        If distanceType = TipoDistancia.SeismogenicBoundary Then
+        If distanceType = TipoDistancia.JyB Then
           .Vertice(1).z = siteKn.z
           .Vertice(2).z = siteKn.z
           .Vertice(3).z = siteKn.z
@@ -362,7 +362,7 @@ Imports System.IO
 
   Public ReadOnly Property RuptureType As TipoRuptura Implements CrisisInterfases.IGeometryKN.RuptureType
     Get
-      Return TipoRuptura.xFault
+      Return TipoRuptura.Area
     End Get
   End Property
 

@@ -45,13 +45,13 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
    ' Start from an empty set so the instance holds exactly these thirteen parameters.
    mvarParametros.Clear()
 
-       Dim oParBoundMinX As New ParPrimitive("Xmin", TipoParametro.DblType, 0, -180, 180, "Minimum longitude")
-       Dim oParBoundMaxX As New ParPrimitive("Xmax", TipoParametro.DblType, 1, -180, 180, "Maximum longitude")
-       Dim oParBoundMinY As New ParPrimitive("Ymin", TipoParametro.DblType, 0, -90, 90, "Minimum latitude")
-       Dim oParBoundMaxY As New ParPrimitive("Ymax", TipoParametro.DblType, 1, -90, 90, "Maximum latitude")
-       Dim oParNx As New ParPrimitive("Nx", TipoParametro.IntType, 2, 1, Short.MaxValue, "Number of lines in the longitude direction")
-       Dim oParNy As New ParPrimitive("Ny", TipoParametro.IntType, 2, 1, Short.MaxValue, "Number of lines in the latitude direction")
-       Dim oParDepth As New ParPrimitive("Depth", TipoParametro.DblType, 15, 0.0, 7000.0, "Source depth (Km)")
+       Dim oParBoundMinX As New ParPrimitive("Xmin", TipoParametro.TDouble, 0, -180, 180, "Minimum longitude")
+       Dim oParBoundMaxX As New ParPrimitive("Xmax", TipoParametro.TDouble, 1, -180, 180, "Maximum longitude")
+       Dim oParBoundMinY As New ParPrimitive("Ymin", TipoParametro.TDouble, 0, -90, 90, "Minimum latitude")
+       Dim oParBoundMaxY As New ParPrimitive("Ymax", TipoParametro.TDouble, 1, -90, 90, "Maximum latitude")
+       Dim oParNx As New ParPrimitive("Nx", TipoParametro.TInteger, 2, 1, Short.MaxValue, "Number of lines in the longitude direction")
+       Dim oParNy As New ParPrimitive("Ny", TipoParametro.TInteger, 2, 1, Short.MaxValue, "Number of lines in the latitude direction")
+       Dim oParDepth As New ParPrimitive("Depth", TipoParametro.TDouble, 15, 0.0, 7000.0, "Source depth (Km)")
        Dim filtros As New ArrayList
        filtros.Add("*.shp")
        ' "Empty" is the sentinel for no file. Readers accept "" or any case of "empty".
@@ -62,8 +62,8 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
        Dim oParAnglePathY As New ParFile("AnglePathY", "Empty", "Path of angle grids in the Y direction", filtrosGrd, True)
        Dim oParAnglePathZ As New ParFile("AnglePathZ", "Empty", "Path of angle grids in the Z direction", filtrosGrd, True)
        ' With K1 at its default of 0, RuptureSize returns 0.
-       Dim oParK1 As New ParPrimitive("K1", TipoParametro.DblType, 0, 0, 1.0E+20, "K1")
-       Dim oParK2 As New ParPrimitive("K2", TipoParametro.DblType, 0, 0, 1.0E+20, "K2")
+       Dim oParK1 As New ParPrimitive("K1", TipoParametro.TDouble, 0, 0, 1.0E+20, "K1")
+       Dim oParK2 As New ParPrimitive("K2", TipoParametro.TDouble, 0, 0, 1.0E+20, "K2")
 
        mvarParametros.Add(oParBoundMinX.Name, oParBoundMinX)
        mvarParametros.Add(oParBoundMaxX.Name, oParBoundMaxX)
@@ -358,7 +358,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
                                Dim ID As Integer = (ix - 1) * MyGridHeader.Ny + iy
                                Dim VectoresUnitarios As Triangulo = N.GetUnitVectorsFromNormal
                                Dim oHypo As New Hypocenter()
-                               oHypo.FillHypoGeometry(VectoresUnitarios, pKN, aream2, TipoRuptura.EqualIntensity, ID, 1, p0)
+                               oHypo.FillHypoGeometry(VectoresUnitarios, pKN, aream2, TipoRuptura.Area, ID, 1, p0)
                                Hypos.Add(oHypo)
                            End If
                        End If
@@ -459,7 +459,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <returns></returns>
 ''' <remarks></remarks>
    Public Function getClosestHypocenter(ByVal siteKn As PointType) As Hypocenter
-       Dim siteclKn As PointType = Me.getClosestSite(siteKn, TipoDistancia.ToCenter)
+       Dim siteclKn As PointType = Me.getClosestSite(siteKn, TipoDistancia.Focal)
        Dim m_K As Point = mvarKNGridHeader.SacaIndices(siteclKn, TipoInterpolacion.Bilinear)
        Dim tri As Triangulo = Me.GetPlane(m_K.X, m_K.Y)
        Dim hp As New Hypocenter
@@ -784,7 +784,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 
  Public ReadOnly Property RuptureType() As TipoRuptura Implements IGeometry.RuptureType
    Get
-     Return TipoRuptura.EqualIntensity
+     Return TipoRuptura.Area
    End Get
  End Property
 

@@ -41,11 +41,11 @@ Imports System.Drawing
         mvarParametros.Add(parBA.Name, parBA)
 
         ' K1 parameter of the rupture size regression
-        Dim ParK1 As New ParPrimitive("K1", Interfases.TipoParametro.DOUBLE, 0, 0.0, 1 * 10 ^ 20, "K1")
+        Dim ParK1 As New ParPrimitive("K1", Interfases.TipoParametro.TDouble, 0, 0.0, 1 * 10 ^ 20, "K1")
         mvarParametros.Add(ParK1.Name, ParK1)
 
         ' K2 parameter of the rupture size regression
-        Dim ParK2 As New ParPrimitive("K2", Interfases.TipoParametro.DOUBLE, 0, 0.0, 1 * 10 ^ 20, "K2")
+        Dim ParK2 As New ParPrimitive("K2", Interfases.TipoParametro.TDouble, 0, 0.0, 1 * 10 ^ 20, "K2")
         mvarParametros.Add(ParK2.Name, ParK2)
     End Sub
 #End Region
@@ -277,9 +277,9 @@ Imports System.Drawing
         For n = 1 To NumVertex - 1
             Dim myPtOut As New PointType
             myseg = mvarSegmentoKN(n)
-            ' For XY distance both segment ends are set to the site depth. The vertical offset
+            ' For JyB distance both segment ends are set to the site depth. The vertical offset
             ' then vanishes and only the horizontal distance is compared.
-            If distanceType = Enumeraciones.Enumeraciones.TipoDistancia.XY Then
+            If distanceType = Enumeraciones.Enumeraciones.TipoDistancia.JyB Then
                 myseg.Vertice(1).z = siteKn.z
                 myseg.Vertice(2).z = siteKn.z
             End If
@@ -411,7 +411,7 @@ Imports System.Drawing
 
     Public ReadOnly Property RuptureType() As Enumeraciones.Enumeraciones.TipoRuptura Implements IGeometry.RuptureType
         Get
-            Return Enumeraciones.Enumeraciones.TipoRuptura.LINEA
+            Return Enumeraciones.Enumeraciones.TipoRuptura.Line
         End Get
     End Property
 

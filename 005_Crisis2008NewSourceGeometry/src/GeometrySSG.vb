@@ -65,10 +65,10 @@ Public Class GeometrySSG
         mvarParametros.Add(ppsf.Name, ppsf)
 
         ' Default 0, allowed range 0 to 1e20. Validate repeats the non-negative check.
-        Dim pK1 As New ParPrimitive("K1", TipoParametro.pDouble, 0, 0.0, 1.0E+20, "K1")
+        Dim pK1 As New ParPrimitive("K1", TipoParametro.TDouble, 0, 0.0, 1.0E+20, "K1")
         mvarParametros.Add(pK1.Name, pK1)
 
-        Dim pK2 As New ParPrimitive("K2", TipoParametro.pDouble, 0, 0.0, 1.0E+20, "K2")
+        Dim pK2 As New ParPrimitive("K2", TipoParametro.TDouble, 0, 0.0, 1.0E+20, "K2")
         mvarParametros.Add(pK2.Name, pK2)
     End Sub
     ReadOnly Property Planos As Triangulo() Implements ISourceGeometry.Planos
@@ -337,7 +337,7 @@ Public Class GeometrySSG
         Get
             ' Every rupture from this source is treated as distributed, whatever the point normals
             ' are.
-            Return TipoRuptura.tr_Distributed
+            Return TipoRuptura.Area
         End Get
     End Property
 

@@ -38,10 +38,10 @@ Partial Public Class CauzziFaccioli08SRed
         Dim parFault As New Parameters.ParEnumerated(nomParFault, DampVals, 0, "")
         ' The default of 760 is what the Vs30 branch uses when the user sets nothing. The bounds
         ' accept zero and negatives, which the log term cannot handle.
-        Dim PdamVs30 As New Parameters.ParPrimitive(nomParVS30, Interfases.TipoParametro.Numero, 760, -1.0E+20, 1.0E+20, Nothing)
+        Dim PdamVs30 As New Parameters.ParPrimitive(nomParVS30, Interfases.TipoParametro.TDouble, 760, -1.0E+20, 1.0E+20, Nothing)
         ' The key "SigmaRed" is a literal here and again in getAccelerationIndexedPeriod, so the
         ' two must stay the same.
-        Dim parSigmaRed As New Parameters.ParPrimitive("SigmaRed", Interfases.TipoParametro.Numero, 1, CType(0, Double), CType(5, Double), Nothing)
+        Dim parSigmaRed As New Parameters.ParPrimitive("SigmaRed", Interfases.TipoParametro.TDouble, 1, CType(0, Double), CType(5, Double), Nothing)
         mvarParameters.Add(parDamping.Name, parDamping)
         mvarParameters.Add(parSoil.Name, parSoil)
         mvarParameters.Add(parFault.Name, parFault)
@@ -458,14 +458,14 @@ Partial Public Class CauzziFaccioli08SRed
 
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Active
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
     Public ReadOnly Property DistanceType() As TipoDistancia Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.DistanceType
         Get
             ' This must match the distance type requested in getAccelerationIndexedPeriod.
-            Return TipoDistancia.RJB
+            Return TipoDistancia.JyB
         End Get
     End Property
 
@@ -545,7 +545,7 @@ Partial Public Class CauzziFaccioli08SRed
 
         ' The distance type must match DistanceType, because the coefficients apply to the RJB
         ' metric.
-        Distancia = hypocenter.GetDistance(Site, TipoDistancia.RJB)
+        Distancia = hypocenter.GetDistance(Site, TipoDistancia.JyB)
         ' The damping tables use 1-based columns, so enumerated value 0 (5%) reads column 1 and
         ' value 3 (30%) reads column 4.
         damp = paramDamping + 1

@@ -224,7 +224,7 @@ Public Class DGarcia05Modificada
 
     Public ReadOnly Property DistanceType() As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Hipocentral
+            Return Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Focal
         End Get
     End Property
 
@@ -289,7 +289,7 @@ Public Class DGarcia05Modificada
         C5H = hypocenter.GetProf(Site)
         ' Hypocentral distance, matching DistanceType; Coef_3*d adds anelastic decay that grows
         ' linearly with distance.
-        Dim r As Double = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Hipocentral)
+        Dim r As Double = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Focal)
 
         ' Magnitude-dependent near-source term. For Mw 7, 10^(0.507*7) is about 3540, so hDUR is
         ' about 26.6 km.

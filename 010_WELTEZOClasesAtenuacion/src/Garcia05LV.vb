@@ -183,7 +183,7 @@ Public Class Garcia05LV
     ''' grid as the coefficient tables, with entry k belonging to period mvarPeriodo(k).
     ''' </summary>
     Public Sub New()
-        Dim Eta As New ParPrimitive("Eta", TipoParametro.ParNumeric, 0, 0.0, 1.0, Nothing)
+        Dim Eta As New ParPrimitive("Eta", TipoParametro.TDouble, 0, 0.0, 1.0, Nothing)
         mvarParameters.Add("Eta", Eta)
         mvarUserName = "Empty name"
         ReDim mvarPeriodo(NumPeriodo)
@@ -208,7 +208,7 @@ Public Class Garcia05LV
 
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Subduction_Zone
+            Return TectonicRegime.Subduction
         End Get
     End Property
 
@@ -220,7 +220,7 @@ Public Class Garcia05LV
 
     Public ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.RupDistance
+            Return TipoDistancia.Rrup
         End Get
     End Property
 
@@ -262,7 +262,7 @@ Public Class Garcia05LV
 
     Public ReadOnly Property ResidualDistribution() As TipoDistribucion Implements IAttenuationModel.ResidualDistribution
         Get
-            Return TipoDistribucion.Lognormal_Desv_Tip
+            Return TipoDistribucion.LogNormal
         End Get
     End Property
 
@@ -295,7 +295,7 @@ Public Class Garcia05LV
         Prof = hypocenter.GetProf(Site)
 
         Dim Dist As Double
-        Dist = hypocenter.GetDistance(Site, TipoDistancia.RupDistance)
+        Dist = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
 
         ' This near-source term grows with magnitude. For Mag 7, 10^3.549 ≈ 3540, so Hs ≈
         ' 26.6.
@@ -305,7 +305,7 @@ Public Class Garcia05LV
         ' = 0. With Dist 100, Rhypo ≈ 103.5.
         Rhypo = Math.Sqrt(Math.Pow(Dist, 2) + Math.Pow(Hs, 2))
 
-        Dim Sa As VariableAleatoria = New VariableAleatoria(TipoDistribucion.Lognormal_Desv_Tip)
+        Dim Sa As VariableAleatoria = New VariableAleatoria(TipoDistribucion.LogNormal)
 
         ' The sum is a base-10 logarithm, raised with 10^ below. At period index 1 with Mag 7,
         ' Dist 100 and depth 60: -0.2 + 4.13 - 0.4035 - 2.0148 + 0.48 ≈ 1.992, about 98 cm/s/s

@@ -46,12 +46,12 @@ Public Class Kanno08LV
         ' Eta is a depth-to-distance ratio in [0, 1]. With the default 0 the correction is
         ' applied at every site. A positive value skips the correction when depth / distance
         ' is at or below Eta.
-        Dim Eta As New ParPrimitive("Eta", TipoParametro.ParNumeric, 0, 0.0, 1.0, Nothing)
+        Dim Eta As New ParPrimitive("Eta", TipoParametro.TDouble, 0, 0.0, 1.0, Nothing)
         mvarParameters.Add("Eta", Eta)
 
         ' The default 900 enters the site term as log10(900) ≈ 2.954. The range is positive
         ' only; Math.Log10 of zero or a negative value gives negative infinity or NaN.
-        Dim vs30 As New ParPrimitive("Vs30", TipoParametro.ParNumeric, 900.0, 1.0E-20, 1.0E+20, Nothing)
+        Dim vs30 As New ParPrimitive("Vs30", TipoParametro.TDouble, 900.0, 1.0E-20, 1.0E+20, Nothing)
         mvarParameters.Add(vs30.Name, vs30)
 
         ' There are 38 periods at indices 1 to 38, and index 0 is never filled. Every
@@ -608,7 +608,7 @@ Public Class Kanno08LV
         Vs30 = CDbl(Me.get_Parameter("Vs30").Value)
 
         Mag = hypocenter.Magnitud
-        Dist = hypocenter.GetDistance(Site, TipoDistancia.RupDistance)
+        Dist = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
 
         PROF = hypocenter.GetProf(Site)
         Log10PGA = 0
@@ -636,7 +636,7 @@ Public Class Kanno08LV
         lnCm = p(I) * Math.Log10(Vs30) + q(I)
         Log10PGA = lnCm + Log10PGA
         VLIN = Math.Pow(10, Log10PGA)
-        Sa = New VariableAleatoria(TipoDistribucion.Lognormal_Desv_Tip)
+        Sa = New VariableAleatoria(TipoDistribucion.LogNormal)
 
         Sa.Central = VLIN
         Sa.Dispersion = LogSa
@@ -683,7 +683,7 @@ Public Class Kanno08LV
 
     Public ReadOnly Property DistanceType() As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.RupDistance
+            Return TipoDistancia.Rrup
         End Get
     End Property
 
@@ -739,13 +739,13 @@ Public Class Kanno08LV
 
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Subduction_Zone
+            Return TectonicRegime.Subduction
         End Get
     End Property
 
     Public ReadOnly Property ResidualDistribution() As TipoDistribucion Implements IAttenuationModel.ResidualDistribution
         Get
-            Return TipoDistribucion.Lognormal_Desv_Tip
+            Return TipoDistribucion.LogNormal
         End Get
     End Property
 End Class

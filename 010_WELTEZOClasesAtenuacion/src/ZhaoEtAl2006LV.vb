@@ -49,7 +49,7 @@ Public Class ZhaoEtAl2006LV
         Dim mvarParametroTipoSuelo As ParEnumerated
         Dim mvarParametroTipoFuente As ParEnumerated
         ' Eta is the depth-to-distance threshold read when the regional correction is evaluated.
-        mvarParameters.Add("Eta", New ParPrimitive("Eta", TipoParametro.ParFloat, 0, 0, 1))
+        mvarParameters.Add("Eta", New ParPrimitive("Eta", TipoParametro.TDouble, 0, 0, 1))
         mvarNombreParametro(1) = "Soil type"
         mvarNombreParametro(2) = "Source mechanism"
         mvarListaTipoSueloValor = New Hashtable
@@ -517,7 +517,7 @@ Public Class ZhaoEtAl2006LV
 
         'retrieve focal distance
 
-        DistFocal = hypocenter.GetDistance(SiteKn, TipoDistancia.Rhypo)
+        DistFocal = hypocenter.GetDistance(SiteKn, TipoDistancia.Focal)
         ' Depth is used twice: for the depth term and for the depth-to-distance ratio that gates
         ' the regional correction.
         prof = hypocenter.GetProf(SiteKn)
@@ -662,7 +662,7 @@ Public Class ZhaoEtAl2006LV
 
     Public ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.Rhypo
+            Return TipoDistancia.Focal
         End Get
     End Property
 

@@ -49,6 +49,7 @@ Public Module Enumeraciones
     Public Enum TipoSitios
         Malla = 0
         Lista = 1
+        Malla_UTM = 2
     End Enum
 
 End Module

@@ -1154,8 +1154,8 @@ Imports ClipperLib
         Dim clipperPolygon2 = Polygon2.ToCLipperPolygon(bounds)
 
         Dim c As New ClipperLib.Clipper()
-        c.AddPolygon(clipperPolygon1, ClipperLib.PolyType.ptSubject)
-        c.AddPolygon(clipperPolygon2, ClipperLib.PolyType.ptClip)
+        c.AddPath(clipperPolygon1, ClipperLib.PolyType.ptSubject, True)
+        c.AddPath(clipperPolygon2, ClipperLib.PolyType.ptClip, True)
         Dim result As New List(Of List(Of ClipperLib.IntPoint))
         ' Subject and clip are each filled even-odd, so a self-overlapping input counts its
         ' overlap as outside.
@@ -1214,7 +1214,7 @@ Imports ClipperLib
         Dim clipper As New Clipper
         For Each pol In Poligons
             Dim pointList = pol.ToCLipperPolygon(bounds)
-            clipper.AddPolygon(pointList, PolyType.ptSubject)
+            clipper.AddPath(pointList, PolyType.ptSubject, True)
         Next
 
         Dim resultClipped As New List(Of List(Of IntPoint))
@@ -1260,8 +1260,8 @@ Imports ClipperLib
         Dim clipperPolygon2 = Polygon2.ToCLipperPolygon(bounds)
 
         Dim c As New ClipperLib.Clipper()
-        c.AddPolygon(clipperPolygon1, ClipperLib.PolyType.ptSubject)
-        c.AddPolygon(clipperPolygon2, ClipperLib.PolyType.ptSubject)
+        c.AddPath(clipperPolygon1, ClipperLib.PolyType.ptSubject, True)
+        c.AddPath(clipperPolygon2, ClipperLib.PolyType.ptSubject, True)
         Dim result As New List(Of List(Of ClipperLib.IntPoint))
         Dim res As Boolean = c.Execute(ClipperLib.ClipType.ctUnion, result, ClipperLib.PolyFillType.pftEvenOdd, ClipperLib.PolyFillType.pftEvenOdd)
         If Not res Then

@@ -125,7 +125,7 @@ Public Class AMEParametrico2012
         mvarNumScenarios = br.ReadInt32
         ' Moments and hazard type are fixed here, not read from the file.
         mvarNumMoments = 2
-        mvarHazardType = TipoAmenaza.Deterministic
+        mvarHazardType = TipoAmenaza.Sismo
 
     End Sub
 

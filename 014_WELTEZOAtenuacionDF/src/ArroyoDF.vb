@@ -426,13 +426,13 @@ Imports WELTEZO.MiniGraph
 
     Public ReadOnly Property TectonicRegion As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Subduction_intraslab
+            Return TectonicRegime.Subduction
         End Get
     End Property
 
     Public ReadOnly Property DistanceType As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.Hipocentral
+            Return TipoDistancia.Focal
         End Get
     End Property
 
@@ -497,7 +497,7 @@ Imports WELTEZO.MiniGraph
         Dim expint_R, expint_R0 As Double
         Dim log_mean, mean As Double
         Dim M As Double = hypocenter.Magnitud
-        Dim R As Double = hypocenter.GetDistance(Site, TipoDistancia.Hipocentral)
+        Dim R As Double = hypocenter.GetDistance(Site, TipoDistancia.Focal)
         ' Math.Exp(3.45387 * M) ^ (2 / 3) equals Exp(2.30258 * M), which is 10^M, so Cornerf_km =
         ' 1.4447e-5 * 10^M. For M = 7 that gives 144.47. The value is always positive and grows
         ' tenfold per magnitude unit. It is added to R^2 below, not to R.

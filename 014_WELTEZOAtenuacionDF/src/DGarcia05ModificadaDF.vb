@@ -227,7 +227,7 @@ Imports WELTEZO.MiniGraph
 
     Public ReadOnly Property TectonicRegion As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Subduction_intraslab
+            Return TectonicRegime.Subduction
         End Get
     End Property
 
@@ -239,7 +239,7 @@ Imports WELTEZO.MiniGraph
 
     Public ReadOnly Property DistanceType As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.Hipocentral
+            Return TipoDistancia.Focal
         End Get
     End Property
 
@@ -300,7 +300,7 @@ Imports WELTEZO.MiniGraph
         ' 60 km adds 0.402 to log10 Sa.
         prof_km = hypocenter.GetProf(Site)
 
-        Dim R As Double = hypocenter.GetDistance(Site, TipoDistancia.Hipocentral)
+        Dim R As Double = hypocenter.GetDistance(Site, TipoDistancia.Focal)
         ' C is always positive and Rad >= C, so Math.Log10 never receives zero, even at R = 0. For
         ' M = 7, 10^(0.507 * 7) is about 3540, giving C = 26.55. At R = 100 that makes Rad about
         ' 103.46.

@@ -754,7 +754,7 @@ Public Class Jaimes2005
 
     ''' <summary>
     ''' The reported type is Focal, but getAccelerationIndexedPeriod asks the hypocenter for
-    ''' TipoDistancia._3D itself and does not read this property.
+    ''' TipoDistancia.Focal itself and does not read this property.
     ''' </summary>
     Public ReadOnly Property DistanceType As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
@@ -835,7 +835,7 @@ Public Class Jaimes2005
         Dim mag As Double = hypo.Magnitud - 6
         ' Log(r) below needs r > 0. A zero distance gives an infinite log, so the median
         ' degenerates.
-        Dim r As Double = hypo.GetDistance(SiteKn, TipoDistancia._3D)
+        Dim r As Double = hypo.GetDistance(SiteKn, TipoDistancia.Focal)
         Dim medNS, medEW, media As Double
         ' The coefficients predict the natural log of the median, hence the Exp on the next step.
         ' Worked example at I = 1, magnitude 7, r = 300: 5.9906 + 0.94544 - 0.5*ln 300 -

@@ -21,7 +21,7 @@ Public Class Reyes1999
 
     Public ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return Enumeraciones.TectonicRegime.Subduction_Interface
+            Return Enumeraciones.TectonicRegime.Subduction
         End Get
     End Property
     ReadOnly Property BriefDescription() As String Implements AttenuationInterfaces.IAttenuationModel.BriefDescription
@@ -83,7 +83,7 @@ Public Class Reyes1999
 
     ReadOnly Property ResidualDistribution() As RandomFunctions.TipoDistribucion Implements AttenuationInterfaces.IAttenuationModel.ResidualDistribution
         Get
-            Return RandomFunctions.TipoDistribucion.dLogNormal
+            Return RandomFunctions.TipoDistribucion.LogNormal
         End Get
     End Property
 
@@ -105,14 +105,14 @@ Public Class Reyes1999
         Dim DeltaM As Double = hypo.Magnitud - 6.0#
         ' Math.Log needs distR > 0. At distR = 0 the log is -Infinity, and with A4 = -0.5 the
         ' median becomes +Infinity.
-        Dim distR As Double = hypo.GetDistance(SiteKn, Enumeraciones.TipoDistancia.RJB)
+        Dim distR As Double = hypo.GetDistance(SiteKn, Enumeraciones.TipoDistancia.JyB)
 
         xxm = A1(I) + A2(I) * DeltaM + A3(I) * DeltaM * DeltaM + A4(I) * Math.Log(distR) + A5(I) * distR
         ' The regression is in natural logs, so Exp of the mean log gives the median of the
         ' lognormal. That median is what goes into Central.
         xxm = Math.Exp(xxm)
 
-        Dim Y As New VariableAleatoria(RandomFunctions.TipoDistribucion.dLogNormal)
+        Dim Y As New VariableAleatoria(RandomFunctions.TipoDistribucion.LogNormal)
         Y.Central = xxm
         ' Sigma(I) is passed on unchanged as the dispersion for the same period index.
         Y.Dispersion = Sigma(I)

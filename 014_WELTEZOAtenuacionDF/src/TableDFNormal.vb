@@ -22,7 +22,7 @@ Imports System.Math
     Inherits BaseAttenuation
     Implements IAttenuationModel
 
-    Private mvarTipoDis As TipoDistancia = TipoDistancia.Rhypo
+    Private mvarTipoDis As TipoDistancia = TipoDistancia.Focal
     Private mvarMagMin As Double
     Private mvarDMag As Double
     Private mvarNMag As Integer
@@ -132,7 +132,7 @@ Imports System.Math
     End Sub
 
 
-    Private mvarResDis As TipoDistribucion = TipoDistribucion.NoTruncatedGausian
+    Private mvarResDis As TipoDistribucion = TipoDistribucion.LogNormal
 
     <Serializable()> Private Structure Tabla2d
         Public Value(,) As Double
@@ -178,7 +178,7 @@ Imports System.Math
     Public ReadOnly Property TectonicRegion() As TectonicRegime Implements AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
             ' This is fixed and does not depend on the loaded table.
-            Return TectonicRegime.Active_Shallow
+            Return TectonicRegime.Active_Shallow_Crustal
         End Get
     End Property
 
@@ -198,9 +198,9 @@ Imports System.Math
         Dim H0 As Integer
         Dim H1 As Integer
 
-        Dim VA1 As New VariableAleatoria(TipoDistribucion.NoTruncatedGausian)
-        Dim VA2 As New VariableAleatoria(TipoDistribucion.NoTruncatedGausian)
-        Dim VAF As New VariableAleatoria(TipoDistribucion.NoTruncatedGausian)
+        Dim VA1 As New VariableAleatoria(TipoDistribucion.LogNormal)
+        Dim VA2 As New VariableAleatoria(TipoDistribucion.LogNormal)
+        Dim VAF As New VariableAleatoria(TipoDistribucion.LogNormal)
 
         Dim Per0 As Double
         Dim Per1 As Double
@@ -362,16 +362,16 @@ Imports System.Math
             If mj = 4 Then
                 Select Case CInt(strs(4))
                     Case 0, 1
-                        mvarTipoDis = TipoDistancia.Rhypo
+                        mvarTipoDis = TipoDistancia.Focal
                     Case 2
-                        mvarTipoDis = TipoDistancia.Repi
+                        mvarTipoDis = TipoDistancia.Epicentral
                     Case 3
-                        mvarTipoDis = TipoDistancia.Rdist
+                        mvarTipoDis = TipoDistancia.Rrup
                     Case 4
-                        mvarTipoDis = TipoDistancia.Rjb
+                        mvarTipoDis = TipoDistancia.JyB
                 End Select
             Else
-                mvarTipoDis = TipoDistancia.Rhypo
+                mvarTipoDis = TipoDistancia.Focal
             End If
             ' Distances are kept as natural logs, so nodes are evenly spaced in ln R. For
             ' example, rmin 1, rmax 1000 and Nr 4 give Dr 2.303 and nodes at 1, 10, 100 and
@@ -494,7 +494,7 @@ Imports System.Math
         ' This is added in log space, so the depth term multiplies the intensity by exp(CoefH
         ' * |depth|). A coefficient absent from the file reads as 0 and changes nothing.
         Ac = Ac + mvarCoefH(It) * Math.Abs(Prof)
-        Dim Resultado As New VariableAleatoria(TipoDistribucion.NoTruncatedGausian)
+        Dim Resultado As New VariableAleatoria(TipoDistribucion.LogNormal)
         Resultado.Central = Math.Exp(Ac)
 
         ' A positive sigma on the period line applies to every magnitude. Otherwise the

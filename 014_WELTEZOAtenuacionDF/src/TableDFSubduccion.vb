@@ -58,7 +58,7 @@ Public Class TableDFSubduccion
 
 #Region "Variables privadas"
 
-    Private mvarTipoDis As TipoDistancia = TipoDistancia.DFocal
+    Private mvarTipoDis As TipoDistancia = TipoDistancia.Focal
     Private mvarMagMin, mvarDMag As Double ' Magnitud minima y delta de magnitud
     Private mvarNMag As Integer ' Numero de valores de magnitud
     Private mvarRMin, mvarDr As Double  ' Distancia minima y delta de la distancia
@@ -67,7 +67,7 @@ Public Class TableDFSubduccion
     Private mvarSla() As Tabla2d 'Datos para desviación estándar en función de M
     Private mvarCoefH() As Double 'Coeficiente de dependencia lineal con h(Profundidad)
     Private mvarWAmax() As Double 'Limite maximo para las aceleraciones
-    Private mvarResDis As TipoDistribucion = TipoDistribucion.LogNormaltruncada ' Tipo de distribución del término residual
+    Private mvarResDis As TipoDistribucion = TipoDistribucion.LogNormal ' Tipo de distribución del término residual
     Private mvardescription As String = "Not available"
     Private mvarunits As String = "Not available"
     Private mvardimension As Dimensione = New Acceleration
@@ -116,8 +116,8 @@ Public Class TableDFSubduccion
     ''' </summary>
     Public Overrides Function getAcceleration(ByVal Period As Double, ByVal Site As Crisis.Geometry.PointType, ByVal SiteInDegrees As Crisis.Geometry.PointType, ByVal hypocenter As Crisis2008.Seismicity.Hypocenter) As WELTEZO.RandomFunctions.VariableAleatoria
         Dim Ilow, Ihi As Integer
-        Dim Amedia As New VariableAleatoria(TipoDistribucion.LogNormaltruncada)
-        Dim Acmedia, Aclow As New VariableAleatoria(TipoDistribucion.LogNormaltruncada)
+        Dim Amedia As New VariableAleatoria(TipoDistribucion.LogNormal)
+        Dim Acmedia, Aclow As New VariableAleatoria(TipoDistribucion.LogNormal)
         Dim wlow, whi As Double
         'Obtengo los periodos de interpolacion
         SacaPeriodosInterpolacion(Period, wlow, whi, Ilow, Ihi)
@@ -249,24 +249,24 @@ Public Class TableDFSubduccion
             mvarRMin = CType(Val(nval(1)), Double)
             Xcat2 = CType(Val(nval(2)), Double) : mvarNr = CInt(nval(3))
 
-            ' The optional fourth value selects the distance type: 0 or 1 gives DFocal, 2
-            ' DJB00, 3 DPuntual and 4 DHipoc. Any other code leaves the current type
+            ' The optional fourth value selects the distance type: 0, 1, 3 or 4 gives Focal and 2
+            ' JyB. Any other code leaves the current type
             ' unchanged.
             If DatCol = 4 Then
                 'El parametro opcional
                 Select Case CInt(nval(4))
                     Case 0, 1
-                        mvarTipoDis = TipoDistancia.DFocal
+                        mvarTipoDis = TipoDistancia.Focal
                     Case 2
-                        mvarTipoDis = TipoDistancia.DJB00
+                        mvarTipoDis = TipoDistancia.JyB
                     Case 3
-                        mvarTipoDis = TipoDistancia.DPuntual
+                        mvarTipoDis = TipoDistancia.Focal
                     Case 4
-                        mvarTipoDis = TipoDistancia.DHipoc
+                        mvarTipoDis = TipoDistancia.Focal
                 End Select
             Else
                 'Si no está definido el tipo supongo que es la distancia a la fuente
-                mvarTipoDis = TipoDistancia.DFocal
+                mvarTipoDis = TipoDistancia.Focal
             End If
 
             'Las distancias las uso en logaritmico
@@ -381,7 +381,7 @@ Public Class TableDFSubduccion
 
     Public ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements Crisis2008.NewAttenuation.AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.[Sub]
+            Return Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Subduction
         End Get
     End Property
 
@@ -468,7 +468,7 @@ Public Class TableDFSubduccion
         Dim Amedia As Double, disti, Proft, MagVal, valmagL, valdisL As Double 'disti = distancia del foco al sitio, Proft para guardar la profundidad, Magval para guardar la magnitud del evento, ValmagL valor inferior de la magnitud a interpolar, ValdisL valor inferior de la distancia a interpolar 
         Dim IntMag, Intdis As Integer 'indice 
         Dim xalfa, xdelta, VariosAlfa, VariosDelta As Double ' xalfa variable auxiliar para los valores de la distancia, VariosAlfa-variable auxiliar para los valores de la magnitud, VariosDelta- variable auxiliar para los valores de la distancia
-        Dim Wam As VariableAleatoria = New VariableAleatoria(TipoDistribucion.LogNormaltruncada)
+        Dim Wam As VariableAleatoria = New VariableAleatoria(TipoDistribucion.LogNormal)
 
 
         disti = foco.GetDistance(Sitio, mvarTipoDis) 'guardo en disti la distancia al foco o a la ruptura

@@ -293,7 +293,7 @@ Imports System.Drawing
 
     Public ReadOnly Property TectonicRegion As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Interface
+            Return TectonicRegime.Subduction
         End Get
     End Property
 
@@ -305,7 +305,7 @@ Imports System.Drawing
 
     Public ReadOnly Property DistanceType As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.Hipocentral
+            Return TipoDistancia.Focal
         End Get
     End Property
 
@@ -364,7 +364,7 @@ Imports System.Drawing
         Dim Rta As New VariableAleatoria(LogNormal)
 
         M = hypocenter.Magnitud
-        Dist = hypocenter.GetDistance(Site, TipoDistancia.Hipocentral)
+        Dist = hypocenter.GetDistance(Site, TipoDistancia.Focal)
         D = hypocenter.GetProf(Site)
 
         ' The enumerated index acts as a 0/1 switch. Intraslab adds 0.3846 (rock) or 0.3643 (soil)

@@ -322,7 +322,7 @@ Imports System.Drawing
 
     Public ReadOnly Property TectonicRegion As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Interface
+            Return TectonicRegime.Subduction
         End Get
     End Property
 
@@ -334,7 +334,7 @@ Imports System.Drawing
 
     Public ReadOnly Property DistanceType As TipoDistancia Implements IAttenuationModel.DistanceType
         Get
-            Return TipoDistancia.Hipocentral
+            Return TipoDistancia.Focal
         End Get
     End Property
 
@@ -394,7 +394,7 @@ Imports System.Drawing
         Dim Rta As New VariableAleatoria(LogNormal)
 
         M = hypocenter.Magnitud
-        Dist = hypocenter.GetDistance(Site, TipoDistancia.Hipocentral)
+        Dist = hypocenter.GetDistance(Site, TipoDistancia.Focal)
         D = hypocenter.GetProf(Site)
 
         ' Interface is 0 and Intraslab is 1. Intraslab raises ln PGA by 0.3846 on rock or 0.3643

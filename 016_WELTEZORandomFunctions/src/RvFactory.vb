@@ -34,6 +34,6 @@ Public Class RvFactory
         ClasesIncluidas.Add("WELTEZO.RandomFunctions.RvLognormal", "WELTEZO.RandomFunctions")
         ClasesIncluidas.Add("WELTEZO.RandomFunctions.RvNormal", "WELTEZO.RandomFunctions")
         ClasesIncluidas.Add("WELTEZO.RandomFunctions.RvTruncatedNormal", "WELTEZO.RandomFunctions")
-        ClasesIncluidas.Add("WELTEZO.RandomFunctions.RvStudent3", "WELTEZO.RandomFunctions")
+        ClasesIncluidas.Add("WELTEZO.RandomFunctions.IStudent3", "WELTEZO.RandomFunctions")
     End Sub
 End Class

@@ -21,7 +21,7 @@ Public Class RvNormal
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property DesviacionEstandar() As Double
+    Public ReadOnly Property DesviacionEstandar() As Double Implements IRandom.DesviacionEstandar
         Get
             Return mvarSigma
         End Get
@@ -33,7 +33,7 @@ Public Class RvNormal
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property Media() As Double
+    Public ReadOnly Property Media() As Double Implements IRandom.Media
         Get
             Return mvarMedia
         End Get

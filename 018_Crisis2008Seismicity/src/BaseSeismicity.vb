@@ -30,7 +30,7 @@ Imports Crisis2008.Parametros.Interfases
             Return Me.ToString
         End Get
     End Property
-    Public ReadOnly Property Parameter(ByVal key As String) As Parametros.Interfases.IParameter
+    Public ReadOnly Property Parameter(ByVal key As String) As Parametros.Interfases.IParameter Implements IOutterSeismicity.Parameter
         Get
             If mvarParameters.ContainsKey(key) Then
                 Return CType(mvarParameters.Item(key), Parametros.Interfases.IParameter)
@@ -79,6 +79,12 @@ Imports Crisis2008.Parametros.Interfases
             parametro.Value = valor.Value
         Next
     End Sub
+    ''' <summary>
+    ''' Returns the public property of that name.
+    ''' </summary>
+    Public Overridable Function GetSeismicityParameter(ByVal name As String) As Object Implements IOutterSeismicity.GetSeismicityParameter
+        Return CallByName(Me, name, CallType.Get)
+    End Function
     Public Function SuperClon() As ISeismicity Implements IOutterSeismicity.SuperClon
         ' A deep copy, so the clone shares no parameter objects with this instance.
         Return CType(WELTEZO.CopiaProfunda.CopiaProfunda.SuperClon(Me), ISeismicity)

@@ -22,25 +22,25 @@ Imports System.Drawing
     ''' into a logarithm.
     ''' </summary>
     Public Sub New()
-        Dim EMT As New ParPrimitive("EMT", TipoParametro.PorValor, mvarEMt, 0.00000000000000000001, Double.MaxValue, "Median time between CE")
+        Dim EMT As New ParPrimitive("EMT", TipoParametro.TDouble, mvarEMt, 0.00000000000000000001, Double.MaxValue, "Median time between CE")
         Me.mvarParameters.Add(EMT.Name, EMT)
 
-        Dim smt As New ParPrimitive("SMT", TipoParametro.PorValor, mvarSMt, 0.0, Double.MaxValue, "Standard deviation of the magnitude of CE")
+        Dim smt As New ParPrimitive("SMT", TipoParametro.TDouble, mvarSMt, 0.0, Double.MaxValue, "Standard deviation of the magnitude of CE")
         Me.mvarParameters.Add(smt.Name, smt)
 
-        Dim t0 As New ParPrimitive("T0", TipoParametro.PorValor, mvarT0, 0.00000000000000000001, Double.MaxValue, "Time elapsed since last CE")
+        Dim t0 As New ParPrimitive("T0", TipoParametro.TDouble, mvarT0, 0.00000000000000000001, Double.MaxValue, "Time elapsed since last CE")
         Me.mvarParameters.Add(t0.Name, t0)
 
-        Dim d As New ParPrimitive("D", TipoParametro.PorValor, mvarD, Double.MinValue, Double.MaxValue, "Coefficient D")
+        Dim d As New ParPrimitive("D", TipoParametro.TDouble, mvarD, Double.MinValue, Double.MaxValue, "Coefficient D")
         Me.mvarParameters.Add(d.Name, d)
 
-        Dim f As New ParPrimitive("F", TipoParametro.PorValor, mvarF, Double.MinValue, Double.MaxValue, "Coefficient F")
+        Dim f As New ParPrimitive("F", TipoParametro.TDouble, mvarF, Double.MinValue, Double.MaxValue, "Coefficient F")
         Me.mvarParameters.Add(f.Name, f)
 
-        Dim M0 As New ParPrimitive("M0", TipoParametro.PorValor, mvarM0, Double.MinValue, Double.MaxValue, "Minimum magnitude of CE")
+        Dim M0 As New ParPrimitive("M0", TipoParametro.TDouble, mvarM0, Double.MinValue, Double.MaxValue, "Minimum magnitude of CE")
         Me.mvarParameters.Add(M0.Name, M0)
 
-        Dim MU As New ParPrimitive("MU", TipoParametro.PorValor, mvarMu, Double.MinValue, Double.MaxValue, "Maximum magnitude of CE")
+        Dim MU As New ParPrimitive("MU", TipoParametro.TDouble, mvarMu, Double.MinValue, Double.MaxValue, "Maximum magnitude of CE")
         Me.mvarParameters.Add(MU.Name, MU)
 
     End Sub

@@ -82,6 +82,18 @@ Public Class GeneralizedNP
     End Property
 
     ''' <summary>
+    ''' NumSources and NumMagBins, the names the other file-based model uses, give NumPuntos and
+    ''' NumBins.
+    ''' </summary>
+    Public Overrides Function GetSeismicityParameter(ByVal name As String) As Object
+        Select Case name
+            Case "NumSources" : Return NumPuntos
+            Case "NumMagBins" : Return NumBins
+        End Select
+        Return MyBase.GetSeismicityParameter(name)
+    End Function
+
+    ''' <summary>
     ''' Loads counts, magnitudes and time frames into the fields that every other reader here
     ''' uses, so it must run before data are read. Returns "" on success and the error text
     ''' otherwise, never throwing.
@@ -184,7 +196,7 @@ Public Class GeneralizedNP
         Next
     End Sub
 
-    Public Function GetImage(ByVal width As Integer, ByVal height As Integer) As System.Drawing.Bitmap Implements Seismicity.ISeismicity.GetImage
+    Public Function GetImage(ByVal width As Integer, ByVal height As Integer) As System.Drawing.Bitmap Implements ISeismicity.GetImage
 
         Dim cs As Crisis.Graph2.ColorStructure
         cs = Crisis.Graph2.ColorStructure.RedBlueStructure(255)
@@ -277,7 +289,7 @@ Public Class GeneralizedNP
     ''' <summary>
     ''' Parameters to be written in the results files.
     ''' </summary>
-    Public Function GetParametersForResFile() As String
+    Public Function GetParametersForResFile() As String Implements ISeismicity.GetParametersForResFile
         Return " " & Me.FileName
     End Function
 
@@ -386,11 +398,11 @@ Public Class GeneralizedNP
     ''' This function omits the path name of the file with data in order to avoid problems
     ''' with relative/absolute paths.
     ''' </remarks>
-    Public Function GetParametersForDatFile() As String
+    Public Function GetParametersForDatFile() As String Implements ISeismicity.GetParametersForDatFile
         Return FileName
     End Function
 
-    Public Sub LoadFromDatFile(ByVal sr As IO.StreamReader, ByVal DatFilePath As String)
+    Public Sub LoadFromDatFile(ByVal sr As IO.StreamReader, ByVal DatFilePath As String) Implements ISeismicity.LoadFromDatFile
         Dim KeysLine As String
         Dim SKeysValues As Hashtable
 
@@ -418,7 +430,7 @@ Public Class GeneralizedNP
 
     End Sub
 
-    Public ReadOnly Property MaximumMagnitude() As Double Implements Seismicity.ISeismicity.MaximumMagnitude
+    Public ReadOnly Property MaximumMagnitude() As Double Implements ISeismicity.MaximumMagnitude
         Get
             ' With no bins loaded this returns -1E+20 unchanged.
             Dim mmax As Double = -1.0E+20
@@ -432,7 +444,7 @@ Public Class GeneralizedNP
         End Get
     End Property
 
-    Public ReadOnly Property MinimumMagnitude() As Double Implements Seismicity.ISeismicity.MinimumMagnitude
+    Public ReadOnly Property MinimumMagnitude() As Double Implements ISeismicity.MinimumMagnitude
         Get
             ' With no bins loaded this returns 1E+20 unchanged.
             Dim mmin As Double = 1.0E+20
@@ -445,7 +457,7 @@ Public Class GeneralizedNP
         End Get
     End Property
 
-    Public Function Validate(ByVal TimeFrames() As Double) As ArrayList Implements Seismicity.ISeismicity.Validate
+    Public Function Validate(ByVal TimeFrames() As Double) As ArrayList Implements ISeismicity.Validate
         Dim ReturnValue As New ArrayList
         Dim s As String
 

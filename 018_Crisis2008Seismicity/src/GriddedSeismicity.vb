@@ -33,7 +33,7 @@ Public Class GriddedSeismicity
 
         Dim mivarPar4 As Parametros.Parameters.ParPrimitive
         ' The threshold defaults to 4.5 and is limited to the range -20 to 20.
-        mivarPar4 = New Parametros.Parameters.ParPrimitive("M0", Parametros.Interfases.TipoParametro.Double, 4.5, -20, 20, "Threshold magnitude (M0)")
+        mivarPar4 = New Parametros.Parameters.ParPrimitive("M0", Parametros.Interfases.TipoParametro.TDouble, 4.5, -20, 20, "Threshold magnitude (M0)")
         mvarParameters.Add(mivarPar4.Name, mivarPar4)
     End Sub
     Public ReadOnly Property GridL0() As String

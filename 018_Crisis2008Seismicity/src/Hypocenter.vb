@@ -188,15 +188,15 @@ Public Class Hypocenter
         Return Math.Abs(mvarCentroideKN.z - SitioKn.z) ' Es la suma de la distancia del Hipocentro al zócalo (Mvarprof) más la propia diferencia de cotas; Vale la pena guardar esta distiuncion para futuros desarrollos
     End Function
     ''' <summary>
-    ''' Hypocentral and Focal are the same measure, and any other type falls back to it.
+    ''' Any type other than Epicentral, JyB and Rrup gets the focal distance.
     ''' </summary>
     Public Function GetDistance(ByVal SitioKn As PointType, ByVal TipoDis As TipoDistancia) As Double
         Select Case TipoDis
             Case TipoDistancia.Epicentral
                 Return GetEpicentralDistance(SitioKn)
-            Case TipoDistancia.Hypocentral, TipoDistancia.Focal
+            Case TipoDistancia.Focal
                 Return Me.GetFocalDistance(SitioKn)
-            Case TipoDistancia.JB
+            Case TipoDistancia.JyB
                 Return RJB(SitioKn, mvarRuptureSize, mvarTipoRuptura)
             Case TipoDistancia.Rrup
                 Return RRup(SitioKn, mvarRuptureSize, mvarTipoRuptura)

@@ -137,7 +137,7 @@ Public Class ModifiedGR
 
     End Function
 
-    Public Function GetMomentRate(ByVal Tf() As Double) As Double()
+    Public Function GetMomentRate(ByVal Tf() As Double) As Double() Implements ISeismicity.GetMomentRate
         '_________________________________________________________________
         '   Sets the  ML , expected moment rate,
         '   associated with a seismic source during its TF time-span,
@@ -359,24 +359,24 @@ Public Class ModifiedGR
     Public Sub New()
 
         Dim p1, p2, p3, p4, p5 As Parameters.ParPrimitive
-        Dim p6 As New Parameters.ParPrimitive("M0", TipoParametro.TypeDouble, _
+        Dim p6 As New Parameters.ParPrimitive("M0", TipoParametro.TDouble, _
             mvarM0, -1000, 1000, "Threshold magnitude (M0)")
         ' The defaults come from the field initializers. Concentrations are built only after
         ' all six parameters exist.
         MyBase.mvarParameters.Add(p6.Name, p6)
-        p5 = New Parameters.ParPrimitive("L0", TipoParametro.TypeDouble, _
+        p5 = New Parameters.ParPrimitive("L0", TipoParametro.TDouble, _
                     mvarLambda0, 0, Double.MaxValue, "Lambda(M0)")
         MyBase.mvarParameters.Add(p5.Name, p5)
-        p4 = New Parameters.ParPrimitive("EB", TipoParametro.TypeDouble, _
+        p4 = New Parameters.ParPrimitive("EB", TipoParametro.TDouble, _
                     mvarEbeta, 0, Double.MaxValue, "Expected value of Beta")
         MyBase.mvarParameters.Add(p4.Name, p4)
-        p1 = New Parameters.ParPrimitive("CB", TipoParametro.TypeDouble, _
+        p1 = New Parameters.ParPrimitive("CB", TipoParametro.TDouble, _
                     mvarCbeta, 0, Double.MaxValue, "Coefficient of variation of Beta")
         MyBase.mvarParameters.Add(p1.Name, p1)
-        p2 = New Parameters.ParPrimitive("EMU", TipoParametro.TypeDouble, _
+        p2 = New Parameters.ParPrimitive("EMU", TipoParametro.TDouble, _
                     mvarEmu, -1000, 1000, "Expected value of Mu")
         MyBase.mvarParameters.Add(p2.Name, p2)
-        p3 = New Parameters.ParPrimitive("DMU", TipoParametro.TypeDouble, _
+        p3 = New Parameters.ParPrimitive("DMU", TipoParametro.TDouble, _
                     mvarDmu, 0, Double.MaxValue, "Uncertainty range of Mu (+/-)")
         MyBase.mvarParameters.Add(p3.Name, p3)
 

@@ -63,7 +63,7 @@ Public MustInherit Class AMEGeneral
         End Get
     End Property
 
-    Public ReadOnly Property Metadata() As MetaDatosCAPRA Implements IAMEGeneral.Metadata
+    Public ReadOnly Property Metadata() As MetadatosCAPRA.MetaDatosCAPRA Implements IAMEGeneral.Metadata
         Get
             Return Me.mvarMetaDatos
         End Get
@@ -190,7 +190,7 @@ Public MustInherit Class AMEGeneral
         Return res
     End Function
 
-    Public Overridable Function ComputeHazardMaps(ComputationGrid As MallaCalculo, NumIntensity As Integer, _
+    Public Overridable Function ComputeHazardMaps(ComputationGrid As Crisis2008.GeneralClasses.MallaCalculo, NumIntensity As Integer, _
                               ReturnPeriod() As Double, ByVal NumIntensityPoints As Integer, Zini As Double, Zfin As Double, SiteEffects() As MallaEfectosSitioSismo) As ModGRN() Implements IAMEGeneral.ComputeHazardMaps
 
         Dim installedSiteEffects As Boolean = True

@@ -267,7 +267,7 @@ Public Class AMELineal
         Return mvarEscLin.GetZValueTriangular(Posicion, NumInt, NumMoment)
     End Function
 
-    Public Overrides Function ComputeHazardMaps(ComputationGrid As Clases.MallaCalculo, NumIntensity As Integer, ReturnPeriod() As Double, NumIntensityPoints As Integer, Zini As Double, Zfin As Double, SiteEffects() As MallaEfectosSitioSismo) As ModGRN()
+    Public Overrides Function ComputeHazardMaps(ComputationGrid As Crisis2008.GeneralClasses.MallaCalculo, NumIntensity As Integer, ReturnPeriod() As Double, NumIntensityPoints As Integer, Zini As Double, Zfin As Double, SiteEffects() As MallaEfectosSitioSismo) As ModGRN()
         ' Return periods are read from index 1, and index 0 is ignored. An array declared (0 To 3)
         ' yields three maps.
         Dim NumHazardMaps As Integer = UBound(ReturnPeriod)

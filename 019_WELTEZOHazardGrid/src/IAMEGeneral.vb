@@ -167,7 +167,7 @@ Public Interface IAMEGeneral
     ''' <param name="SiteEffects">Collection of Site Effects maps. It could be nothing in a first instance</param>
     ''' <returns>An array of ModGRN objects for all the return periods, in the same order they where ask to compute.</returns>
     ''' <remarks>An unique ModGrn is returned per return period so to avoid overwhelming the user's computer resources. Site effects (if any) are applied to all the return period scenarios</remarks>
-    Function ComputeHazardMaps(ByVal ComputationGrid As Clases.MallaCalculo, ByVal NumIntensity As Integer, ByVal ReturnPeriod() As Double, ByVal NumIntensityPoints As Integer,
+    Function ComputeHazardMaps(ByVal ComputationGrid As Crisis2008.GeneralClasses.MallaCalculo, ByVal NumIntensity As Integer, ByVal ReturnPeriod() As Double, ByVal NumIntensityPoints As Integer,
                                ByVal Zini As Double, ByVal Zfin As Double, ByVal SiteEffects() As MallaEfectosSitioSismo) As ModGRN()
 
     ''' <summary>

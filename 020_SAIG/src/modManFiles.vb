@@ -621,11 +621,11 @@ Module modManFiles
 
     Public Sub Retardo(ByRef Tiempo As Single, Optional ByRef Eventos As Boolean = False)
         Dim t As Single
-        t = Timer
+        t = DateAndTime.Timer
         ' Busy waiting keeps the CPU busy. If Timer wraps to zero at midnight, Abs makes the
         ' difference large and the wait ends early. With Eventos, DoEvents can re-enter event
         ' handlers during the wait.
-        Do While Math.Abs(Timer - t) < Tiempo
+        Do While Math.Abs(DateAndTime.Timer - t) < Tiempo
             If Eventos Then Application.DoEvents()
         Loop
     End Sub
@@ -633,8 +633,8 @@ Module modManFiles
     Public Function Intervalo(ByVal Tiempo As Single) As Boolean
         ' One LastCall is shared by every caller of this function.
         Static LastCall As Single
-        If Timer - LastCall > Tiempo Then
-            LastCall = Timer
+        If DateAndTime.Timer - LastCall > Tiempo Then
+            LastCall = DateAndTime.Timer
             Intervalo = True
         Else
             Intervalo = False

@@ -239,6 +239,16 @@ Namespace DisplayAttControls
             End Get
         End Property
 
+        ''' <summary>
+        ''' True when the text is a whole number within the parameter's limits; otherwise warns the user.
+        ''' </summary>
+        Private Function validate() As Boolean
+            Dim v As Integer
+            If Integer.TryParse(Me.text_pp.Text, v) AndAlso v >= CDbl(min_value) AndAlso v <= CDbl(max_value) Then Return True
+            MsgBox(parameter.Name & ": an integer between " & min_value.ToString & " and " & max_value.ToString & " is expected", MsgBoxStyle.Exclamation)
+            Return False
+        End Function
+
     End Class
     Partial Friend Class DisplayAttModelPrimitiveParameterDouble : Inherits DisplayAttModelPrimitiveParameter
 
@@ -334,6 +344,16 @@ Namespace DisplayAttControls
                 End If
             End Get
         End Property
+
+        ''' <summary>
+        ''' True when the text is a number within the parameter's limits; otherwise warns the user.
+        ''' </summary>
+        Private Function validate() As Boolean
+            Dim v As Double
+            If Double.TryParse(Me.text_pp.Text, v) AndAlso v >= CDbl(min_value) AndAlso v <= CDbl(max_value) Then Return True
+            MsgBox(parameter.Name & ": a number between " & min_value.ToString & " and " & max_value.ToString & " is expected", MsgBoxStyle.Exclamation)
+            Return False
+        End Function
         ''' <summary>
         ''' Runs validate() when focus leaves the box. Its result is discarded here.
         ''' </summary>

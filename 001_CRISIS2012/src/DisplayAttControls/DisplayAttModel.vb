@@ -27,6 +27,21 @@ Namespace DisplayAttControls
         Private WithEvents labelBF As Label
         Private UserName As TextBox
 
+        ''' <summary>
+        ''' One radio button per model of the factory; selecting it shows the model's description in
+        ''' lblBD and its parameter editors in panelParametros.
+        ''' </summary>
+        Public Sub New(ByVal className As String, ByVal panelParametros As Panel, ByVal lblBD As Label, ByVal UserName As TextBox)
+            MyBase.New()
+            AttModel = AttenuationModelFactory.getAttenuationModel(className)
+            PanelAttModel = panelParametros
+            labelBF = lblBD
+            Me.UserName = UserName
+            Me.Name = className
+            Me.Text = AttModel.ShortName
+            Me.AutoSize = True
+            GetParametros()
+        End Sub
         '-----------------------------------------------------------------------------------------------------------
 
 
@@ -192,7 +207,7 @@ Namespace DisplayAttControls
         '<comment> Si se ha seleccionado 
 
 
-        Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.CheckedChanged
 
             If Me.Checked Then
 
@@ -325,6 +340,33 @@ Namespace DisplayAttControls
         Dim values As Object()
         Dim last_size As Size
         Dim parameter As ParEnumerated
+
+        ''' <summary>
+        ''' A group box named after the parameter, with one radio button per option (ordered by key)
+        ''' and the button of the current value checked.
+        ''' </summary>
+        Public Sub New(ByVal param As ParEnumerated)
+            MyBase.New()
+            parameter = param
+            MyBase.Name = parameter.Name
+            Me.Text = parameter.Name
+            Dim opciones As New SortedList(parameter.getOptions)
+            ReDim radiobuttons(opciones.Count - 1), claves(opciones.Count - 1), values(opciones.Count - 1)
+            Dim ancho As Integer = TextRenderer.MeasureText(Me.Text, Me.Font).Width
+            For i As Integer = 0 To opciones.Count - 1
+                claves(i) = opciones.GetKey(i)
+                values(i) = opciones.GetByIndex(i)
+                radiobuttons(i) = New RadioButton
+                radiobuttons(i).AutoSize = True
+                radiobuttons(i).Text = values(i).ToString
+                Me.Controls.Add(radiobuttons(i))
+                ancho = Math.Max(ancho, radiobuttons(i).PreferredSize.Width)
+            Next
+            radiobuttons(Math.Max(Array.IndexOf(claves, parameter.Value), 0)).Checked = True
+            Me.Size = New Size(ancho + 20, 20 * (opciones.Count + 2))
+            Me.MinimumSize = Me.Size
+            Redistribucion()
+        End Sub
         '----------------------------------------------------------------------------------------------------------------------------
         '<comment>  Devuelve el Parameter seleccionado
         Public ReadOnly Property selected() As Object Implements DisplayParametersModel.selected
@@ -434,7 +476,7 @@ Namespace DisplayAttControls
             radiobuttons(pos).Checked = True
 
         End Sub
-        Private Sub Redistribucion()
+        Private Sub Redistribucion() Handles Me.Resize
             ' Runs only when the height has changed since the last pass. last_size starts empty,
             ' so the first call with a nonzero height lays out.
             If last_size.Height <> Me.Size.Height Then
@@ -472,7 +514,7 @@ Namespace DisplayAttControls
             Me.Size = New Size(Size.Width, Size.Height * 3)
             MinimumSize = Me.Size
             Me.Text = Parameter.Name
-            Me.Name = Parameter.Name
+            MyBase.Name = Parameter.Name
             Me.TextAlign = Drawing.ContentAlignment.MiddleLeft
             ' CBool turns Nothing into False and throws InvalidCastException for a value it cannot
             ' convert. The same holds in setparameter.
@@ -585,7 +627,7 @@ Namespace DisplayAttControls
         Implements DisplayParametersModel
         Public Sub New(ByVal Param As ParFile)
             Me.parameter = Param
-            Me.Name = parameter.Name
+            MyBase.Name = parameter.Name
             Dim param1 As IParameterClass = Param.getParameterClass
 
             Label_pp = New Label()
@@ -740,7 +782,7 @@ Namespace DisplayAttControls
                     ' Builds label and pattern pairs joined by "|". For entries e1 and e2 the
                     ' filter is "e1 Files |e1|e2 Files |e2". With no extensions the filter stays
                     ' empty.
-                    For Each str In extensiones
+                    For Each str As Object In extensiones
                         If i = True Then
                             filter1 = str.ToString + " Files |" + str.ToString
                             i = False

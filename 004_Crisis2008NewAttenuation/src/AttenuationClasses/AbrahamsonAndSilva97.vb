@@ -553,7 +553,7 @@ Namespace AttenuationClasses
 
         Public ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements AttenuationInterfaces.IAttenuationModel.TectonicRegion
             Get
-                TectonicRegion = Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Worldwide_Subduction_Zones
+                TectonicRegion = Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Active_Shallow_Crustal
             End Get
         End Property
         Public ReadOnly Property ShortName() As String Implements AttenuationInterfaces.IAttenuationModel.ShortName
@@ -593,7 +593,7 @@ Namespace AttenuationClasses
         End Function
         Public ReadOnly Property DistanceType() As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements AttenuationInterfaces.IAttenuationModel.DistanceType
             Get
-                DistanceType = Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JoynerBoore
+                DistanceType = Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JyB
             End Get
         End Property
         Public ReadOnly Property OriginalUnits() As String Implements AttenuationInterfaces.IAttenuationModel.OriginalUnits
@@ -656,7 +656,7 @@ Namespace AttenuationClasses
             M = hypocenter.Magnitud
 
             ' Joyner-Boore distance, matching DistanceType.
-            R = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JoynerBoore)
+            R = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JyB)
 
             'actualiza coeficiente que identifica estilo de falla
             Select Case Fault

@@ -73,7 +73,7 @@ Public Class AttenuationTable
     ''' </summary>
     Public ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements AttenuationInterfaces.IAttenuationModel.TectonicRegion
         Get
-            Return TectonicRegime.Europe
+            Return TectonicRegime.CRISIS_Models
         End Get
     End Property
     Public ReadOnly Property ShortName() As String
@@ -290,11 +290,11 @@ Public Class AttenuationTable
                         mvarTipoDis = TipoDistancia.Epicentral
 
                     Case 2
-                        mvarTipoDis = TipoDistancia.Foco
+                        mvarTipoDis = TipoDistancia.Focal
                     Case 3
-                        mvarTipoDis = TipoDistancia.Hipocentral
+                        mvarTipoDis = TipoDistancia.Focal
                     Case 4
-                        mvarTipoDis = TipoDistancia.JoyneBoore
+                        mvarTipoDis = TipoDistancia.JyB
                 End Select
             Else
                 mvarTipoDis = TipoDistancia.Epicentral

@@ -63,10 +63,10 @@ Namespace AttenuationClasses
             Dim LogR2 As Double
 
             Select Case MyModel.DistanceType
-                Case TipoDistancia.RHypoc, TipoDistancia.REpic
+                Case TipoDistancia.Focal, TipoDistancia.Epicentral
                     LogR1 = MyModel.MinimumValidDistance + 0.001
                     LogR2 = MyModel.MaximumValidDistance
-                Case TipoDistancia.RJB, TipoDistancia.RRup
+                Case TipoDistancia.JyB, TipoDistancia.RRup
                     If MyModel.MinimumValidDistance > depth Then
                         ' For RJB and RRup the bounds become horizontal offsets whose slant
                         ' distance to a hypocenter at this depth equals the valid distance limit.
@@ -106,7 +106,7 @@ Namespace AttenuationClasses
 
             'creates the hypocenter
             Dim ptHypo As New Hypocenter
-            ptHypo.FillHypoGeometry(tr, ipcenter, 1, TipoRuptura.Puntual, 0, 0)
+            ptHypo.FillHypoGeometry(tr, ipcenter, 1, TipoRuptura.Point, 0, 0)
 
             ptHypo.SetMagnitude(Mag) 'Magnitude
             ptHypo.SetRuptureSize(0) 'Wells & Coopersmith
@@ -177,12 +177,12 @@ Namespace AttenuationClasses
             Dim xKanamori, zKanamori As Double
 
             Select Case disType
-                Case TipoDistancia.REpic, TipoDistancia.RHypoc
+                Case TipoDistancia.Epicentral, TipoDistancia.Focal
                     ' For epicentral and hypocentral metrics the site offset is the distance
                     ' itself, whatever the depth.
                     xKanamori = rKanamori
                     zKanamori = Depth
-                Case TipoDistancia.RJB, TipoDistancia.RRup
+                Case TipoDistancia.JyB, TipoDistancia.RRup
                     If Depth > rKanamori Then rKanamori = Depth
                     zKanamori = Depth
                     ' Raising the distance to at least the depth keeps the square root real. The
@@ -197,7 +197,7 @@ Namespace AttenuationClasses
             SiteKn = New PointType(xKanamori, 0, 0)
 
 
-            H.FillHypoGeometry(New Crisis.Geometry.Triangulo(), HypoLoc, 1, TipoRuptura.Puntual, 1, 1)
+            H.FillHypoGeometry(New Crisis.Geometry.Triangulo(), HypoLoc, 1, TipoRuptura.Point, 1, 1)
             H.SetMagnitude(Magnitude)
             H.SetRuptureSize(0)
         End Sub

@@ -463,7 +463,7 @@ Namespace AttenuationClasses
 
         Public ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements CrisisSpectral.AttenuationInterfaces.IAttenuationModel.TectonicRegion
             Get
-                Return Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.ActiveShallowCrust
+                Return Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Active_Shallow_Crustal
             End Get
         End Property
 
@@ -472,7 +472,7 @@ Namespace AttenuationClasses
         ''' </summary>
         Public ReadOnly Property DistanceType() As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements CrisisSpectral.AttenuationInterfaces.IAttenuationModel.DistanceType
             Get
-                Return Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Rjb
+                Return Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JyB
             End Get
         End Property
 
@@ -495,7 +495,7 @@ Namespace AttenuationClasses
             Dim ValorTrunca = SigmaTruncation
             Dim Conversion = UnitsCoefficient
 
-            Dim Acel1, Acel2, SaSalida As New VariableAleatoria(TipoDistribucion.tdLogNormal)
+            Dim Acel1, Acel2, SaSalida As New VariableAleatoria(TipoDistribucion.LogNormal)
             ' Period need not be a tabulated value. The model is evaluated at rows PeriodoMenor
             ' and PeriodoMayor, and InterExtraPolate combines the two results using
             ' TransitionPeriod and TransitionWeigth.
@@ -510,7 +510,7 @@ Namespace AttenuationClasses
             SaSalida.Central = SaSalida.Central / Conversion
             ' Tipo is set again so the value passed to Trunca is lognormal, whatever
             ' InterExtraPolate returned.
-            SaSalida.Tipo = TipoDistribucion.tdLogNormal
+            SaSalida.Tipo = TipoDistribucion.LogNormal
             'sin coeficientes malos
             Return Trunca(SaSalida, ValorTrunca)
 
@@ -564,7 +564,7 @@ Namespace AttenuationClasses
 
         Public ReadOnly Property ResidualDistribution() As TipoDistribucion Implements CrisisSpectral.AttenuationInterfaces.IAttenuationModel.ResidualDistribution
             Get
-                Return TipoDistribucion.tdLogNormal
+                Return TipoDistribucion.LogNormal
             End Get
         End Property
 
@@ -584,7 +584,7 @@ Namespace AttenuationClasses
             Dim mu As Double
             Dim M_w As Double = hypocenter.Magnitud
             ' Distance is requested as Rjb to match DistanceType; the two must change together.
-            Dim R_rup As Double = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Rjb)
+            Dim R_rup As Double = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JyB)
 
             ' The damping parameter stores keys 0–3 (5%, 10%, 20%, 30%), while the coefficient
             ' tables use columns 1–4, hence the +1.
@@ -642,7 +642,7 @@ Namespace AttenuationClasses
 
             End Select
 
-            Dim Salida As New VariableAleatoria(TipoDistribucion.tdLogNormal)
+            Dim Salida As New VariableAleatoria(TipoDistribucion.LogNormal)
             Dim log As Double
 
             ' The sum is in base 10. Magnitude enters linearly. Log10 needs a positive distance:

@@ -721,7 +721,7 @@ Namespace AttenuationClasses
 
         Public ReadOnly Property TectonicRegion() As Enumeraciones.TectonicRegime Implements AttenuationInterfaces.IAttenuationModel.TectonicRegion
             Get
-                Return TectonicRegime.NonApplicable
+                Return TectonicRegime.CRISIS_Models
             End Get
         End Property
 
@@ -733,7 +733,7 @@ Namespace AttenuationClasses
 
         Public ReadOnly Property DistanceType() As Enumeraciones.TipoDistancia
             Get
-                Return TipoDistancia.Other
+                Return TipoDistancia.Generalized
             End Get
         End Property
 

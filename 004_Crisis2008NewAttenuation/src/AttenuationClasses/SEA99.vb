@@ -445,7 +445,7 @@ Namespace AttenuationClasses
 
         Public ReadOnly Property TectonicRegion() As Enumeraciones.Enumeraciones.TectonicRegime Implements AttenuationInterfaces.IAttenuationModel.TectonicRegion
             Get
-                TectonicRegion = Enumeraciones.Enumeraciones.TectonicRegime.Extensional
+                TectonicRegion = Enumeraciones.Enumeraciones.TectonicRegime.Active_Shallow_Crustal
             End Get
         End Property
 
@@ -460,7 +460,7 @@ Namespace AttenuationClasses
         ''' </summary>
         Public ReadOnly Property DistanceType() As Enumeraciones.Enumeraciones.TipoDistancia Implements AttenuationInterfaces.IAttenuationModel.DistanceType
             Get
-                DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.Rhypo
+                DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.Focal
             End Get
         End Property
 
@@ -579,7 +579,7 @@ Namespace AttenuationClasses
             Dim RhypoCorr As Double
             Dim distanciaAux As Double
 
-            distanciaAux = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rhypo)
+            distanciaAux = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Focal)
             ' Coef_N is added in quadrature as a period-dependent depth term. RhypoCorr therefore
             ' never falls below Coef_N(I), and Log10 stays finite even at zero distance. Example:
             ' distance 10 with row 1 gives sqrt(100 + 52.85) ≈ 12.36.
@@ -769,7 +769,7 @@ Namespace AttenuationClasses
         Public ReadOnly Property DistanceType() As Enumeraciones.Enumeraciones.TipoDistancia Implements AttenuationInterfaces.IAttenuationModel.DistanceType
             Get
                 ' Must agree with the distance type passed to GetDistance in SacaAcel.
-                DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.RrupSubduction
+                DistanceType = Enumeraciones.Enumeraciones.TipoDistancia.Rrup
             End Get
         End Property
 
@@ -822,7 +822,7 @@ Namespace AttenuationClasses
         ' Parámetro de validez de la ley, esta función se puede implementar o no (el valor que retorna por defecto es -1)
         Public ReadOnly Property MinimumValidDistance() As Double Implements AttenuationInterfaces.IAttenuationModel.MinimumValidDistance
             Get
-                ' Validity bounds in the units GetDistance returns for RrupSubduction: 0.1 to 400.
+                ' Validity bounds in the units GetDistance returns for Rrup: 0.1 to 400.
                 ' Valid magnitudes run from 5 to 8.
                 MinimumValidDistance = 0.1
             End Get
@@ -889,8 +889,8 @@ Namespace AttenuationClasses
             prof = hypocenter.GetProf(Site)
 
             Dim Distancia_Hipo As Double
-            ' Despite its name, this holds the RrupSubduction distance, matching DistanceType.
-            Distancia_Hipo = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.RrupSubduction)
+            ' Despite its name, this holds the Rrup distance, matching DistanceType.
+            Distancia_Hipo = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rrup)
             ' The saturation term grows with magnitude. At magnitude 5 it is 0.0075 × 10^2.535 ≈
             ' 2.57; at magnitude 7 it is 0.0075 × 10^3.549 ≈ 26.6.
             h = 0.0075 * 10 ^ (0.507 * mag)

@@ -246,7 +246,7 @@ Namespace AttenuationClasses
 
 	Public ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements AttenuationInterfaces.IAttenuationModel.TectonicRegion
 		Get
-			Return Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Interplate
+			Return Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Subduction
 		End Get
 	End Property
 
@@ -259,7 +259,7 @@ Namespace AttenuationClasses
 
 	Public ReadOnly Property DistanceType() As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia Implements AttenuationInterfaces.IAttenuationModel.DistanceType
 		Get
-			Return Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Hipocentral
+			Return Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Focal
 		End Get
 	End Property
 
@@ -377,7 +377,7 @@ Namespace AttenuationClasses
 
 		' Z holds the magnitude, and Rrup is filled with hypocentral distance.
 		Z = hypocenter.Magnitud
-		Rrup = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Hipocentral)
+		Rrup = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Focal)
 		H = hypocenter.GetProf(Site)
 
 		Select Case paramSoilType
