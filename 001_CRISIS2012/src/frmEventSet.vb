@@ -80,7 +80,7 @@ Public Class frmEventSet
             Dim sitL As PointType = Sitio.KiloNormaliza(HM.Reg(numRFoc).KNPoint)
             Dim distH As Double = foc.GetDistance(sitL, CType(HM.AttMod(numRAtt), AttenuationInterfaces.IInnerAttenuationModel).DistanceType)
             ' Only the first period in HM.Periods is exported.
-            Dim vAst As VariableAleatoria = CType(HM.AttMod(numRAtt), AttenuationInterfaces.IOuterAttenuationModel).getAcceleration(HM.Periods(1), sitL, Sitio, foc)
+            Dim vAst As VariableAleatoria = CType(HM.AttMod(numRAtt), AttenuationInterfaces.IInnerAttenuationModel).getAcceleration(HM.Periods(1), sitL, Sitio, foc)
             ' Ratio of depth to distance, e.g. z = -20 and distH = 40 give 0.5. A zero distance
             ' gives Infinity or NaN, not an error.
             Dim epRelativo As Double = Math.Abs(lClck.z / distH)

@@ -243,7 +243,7 @@ Public Class frmGMPE
 
                     ' Samples at a period the model does not support are plotted as 0.
                     If DirectCast(HM.AttMod(Ia), IOuterAttenuationModel).IsValidPeriod(HM.Ospec(NumPeriod).T) Then
-                        Dim MyAcc As VariableAleatoria = DirectCast(HM.AttMod(Ia), IOuterAttenuationModel).getAcceleration(HM.Ospec(NumPeriod).T, Origen, Origen, MySourceFault)
+                        Dim MyAcc As VariableAleatoria = DirectCast(HM.AttMod(Ia), IInnerAttenuationModel).getAcceleration(HM.Ospec(NumPeriod).T, Origen, Origen, MySourceFault)
                         coordX(i) = MyAcc.InverseCDF(Percentil / 100)
                     Else
                         coordX(i) = 0

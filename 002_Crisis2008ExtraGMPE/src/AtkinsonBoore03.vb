@@ -37,7 +37,7 @@ Public Class AtkinsonBoore03
     Private Shared num_parametro As Integer
 
 
-    Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegime
+    Public ReadOnly Property TectonicRegion() As TectonicRegime Implements IAttenuationModel.TectonicRegion
         Get
             Return TectonicRegime.Subduction
         End Get
@@ -49,37 +49,37 @@ Public Class AtkinsonBoore03
         End Get
     End Property
 
-    Public ReadOnly Property OriginalUnits() As String Implements IAttenuation.OriginalUnits
+    Public ReadOnly Property OriginalUnits() As String Implements IAttenuationModel.OriginalUnits
         Get
             Return "cm/s/s"
         End Get
     End Property
 
-    Public ReadOnly Property MinimumValidDistance() As Double Implements IAttenuation.MinimumValidDistance
+    Public ReadOnly Property MinimumValidDistance() As Double Implements IAttenuationModel.MinimumValidDistance
         Get
             Return 1
         End Get
     End Property
 
-    Public ReadOnly Property MaximumValidDistance() As Double Implements IAttenuation.MaximumValidDistance
+    Public ReadOnly Property MaximumValidDistance() As Double Implements IAttenuationModel.MaximumValidDistance
         Get
             Return 300
         End Get
     End Property
 
-    Public ReadOnly Property MinimumValidMagnitude() As Double Implements IAttenuation.MinimumValidMagnitude
+    Public ReadOnly Property MinimumValidMagnitude() As Double Implements IAttenuationModel.MinimumValidMagnitude
         Get
             Return 5
         End Get
     End Property
 
-    Public ReadOnly Property MaximumValidMagnitude() As Double Implements IAttenuation.MaximumValidMagnitude
+    Public ReadOnly Property MaximumValidMagnitude() As Double Implements IAttenuationModel.MaximumValidMagnitude
         Get
             Return 8.5
         End Get
     End Property
 
-    Public ReadOnly Property PhysicalDimension() As Dimensione Implements IAttenuation.PhysicalDimension
+    Public ReadOnly Property PhysicalDimension() As Dimensione Implements IAttenuationModel.PhysicalDimension
         Get
             Return New Acceleration
         End Get
@@ -91,13 +91,13 @@ Public Class AtkinsonBoore03
         End Get
     End Property
 
-    Public ReadOnly Property ShortName() As String Implements IAttenuation.ShortName
+    Public ReadOnly Property ShortName() As String Implements IAttenuationModel.ShortName
         Get
             Return "Atkinson and Boore (2003)"
         End Get
     End Property
 
-    Public ReadOnly Property BriefDescription() As String Implements IAttenuation.BriefDescription
+    Public ReadOnly Property BriefDescription() As String Implements IAttenuationModel.BriefDescription
         Get
             Return "Relations for subduction-zone (interface and inslab) " & _
             "earthquakes for the Cascadia and other regions, with  5% damping ratio"

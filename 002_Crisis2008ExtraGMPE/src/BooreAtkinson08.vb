@@ -983,11 +983,11 @@ Public Class BooreAtkinson08
         ' The parameters are read again on every call, so edits take effect on the next
         ' evaluation. paramFault must be set before pga4nl_calc runs, because that function reads
         ' the field rather than taking it as an argument.
-        paramData = get_Parameter(mvarNombresParametros(1)).Value
-        paramFault = get_Parameter(mvarNombresParametros(2)).Value
-        paramGround = get_Parameter(mvarNombresParametros(3)).Value
-        paramGMVs30 = get_Parameter(mvarNombresParametros(4)).Value
-        paramVs30 = get_Parameter(mvarNombresParametros(5)).Value
+        paramData = Parameter(mvarNombresParametros(1)).Value
+        paramFault = Parameter(mvarNombresParametros(2)).Value
+        paramGround = Parameter(mvarNombresParametros(3)).Value
+        paramGMVs30 = Parameter(mvarNombresParametros(4)).Value
+        paramVs30 = Parameter(mvarNombresParametros(5)).Value
 
         'PARAMETROS REFERENCIADOS AL CASO DE ROCA RIGIDA
 

@@ -880,17 +880,17 @@ Public Class Chiou2008
 
         Dim prob_value As Double = 0
 
-        Dim sdas As String = CType(get_Parameter("Fault mechanism").Value, String)
+        Dim sdas As String = CType(Parameter("Fault mechanism").Value, String)
         ' VB converts True to -1 when cast to Integer, so Abs is what turns the hanging-wall
         ' and aftershock switches into 0 or 1. Every term that multiplies by mehanging or
         ' midas depends on that.
-        Dim mehanging As Integer = Abs(CType(get_Parameter("Hanging wall").Value, Integer))
-        Dim midas As Integer = Abs(CType(get_Parameter("Aftershock").Value, Integer))
-        Dim vs As Double = CType(get_Parameter("Vs30").Value, Double)
-        Dim ztor As Double = CType(get_Parameter("ZTOR").Value, Double)
-        Dim dip As Double = CType(get_Parameter("Fault Dip").Value, Double)
+        Dim mehanging As Integer = Abs(CType(Parameter("Hanging wall").Value, Integer))
+        Dim midas As Integer = Abs(CType(Parameter("Aftershock").Value, Integer))
+        Dim vs As Double = CType(Parameter("Vs30").Value, Double)
+        Dim ztor As Double = CType(Parameter("ZTOR").Value, Double)
+        Dim dip As Double = CType(Parameter("Fault Dip").Value, Double)
 
-        Dim xv As Double = CType(get_Parameter("Site Coordinate perpendicular to fault strike").Value, Double)
+        Dim xv As Double = CType(Parameter("Site Coordinate perpendicular to fault strike").Value, Double)
 
         Dim FRV As Double
         Dim FNM As Double

@@ -15,7 +15,7 @@ Public Class McVerry2006
   Implements IAttenuationModel
 
   ''' <summary>
-  ''' The names given to these parameters are the keys read back through Get_Parameter in
+  ''' The names given to these parameters are the keys read back through Parameter in
   ''' getAccelerationIndexedPeriod, so both places must change together. The enumerated values are
   ''' stored as the integer keys and later compared as "1", "2", and so on.
   ''' </summary>
@@ -1120,7 +1120,7 @@ Public Class McVerry2006
     MedianLnPgaBaseHard = 0.0
     R0 = 0.0
 
-    FaultMechanism = Get_Parameter("Fault Mechanism").Value.ToString()
+    FaultMechanism = Parameter("Fault Mechanism").Value.ToString()
 
     ' The enumerated value is compared as text. "1" gives SS = 1, "2" gives RS = −1, "3" gives
     ' SS = 0.5, "4" gives NS = 1 and "5" gives RV = 1. Any other value, including "0", leaves
@@ -1161,7 +1161,7 @@ Public Class McVerry2006
         RV = 0.0
     End Select
 
-    SiteClassMcVerry = CInt(Get_Parameter("Site Class").Value)
+    SiteClassMcVerry = CInt(Parameter("Site Class").Value)
 
     ' Value 1 turns on the C29 term (RockSoil). Value 2 turns on the C30 and C43 terms
     ' (HardSoil). Value 0 and any other value turn on neither, so the base prediction is used
@@ -1183,9 +1183,9 @@ Public Class McVerry2006
 
     ' Only "1" selects the stronger-component tables. Every other value falls to the
     ' geometric-mean tables.
-    HorizontalComponent = Get_Parameter("Horizontal Component").Value.ToString()
-    WaveLengthVolcanic = CDbl(Get_Parameter("Length of the path in the volcanic zone").Value)
-    WaveFlgVolcanic = CInt(Get_Parameter("New Zealand Volcanic Zone").Value)
+    HorizontalComponent = Parameter("Horizontal Component").Value.ToString()
+    WaveLengthVolcanic = CDbl(Parameter("Length of the path in the volcanic zone").Value)
+    WaveFlgVolcanic = CInt(Parameter("New Zealand Volcanic Zone").Value)
 
     If FaultMechanism = "4" Or FaultMechanism = "5" Then  'Terremoto de subducción
 

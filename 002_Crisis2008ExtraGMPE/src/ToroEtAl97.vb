@@ -274,8 +274,8 @@ Imports Crisis2008.Parametros.FuentesLineales
 
         ' Parameters are read on every call so a user change takes effect without rebuilding
         ' the model.
-        paramRegion = get_Parameter(nomRegion).Value
-        paramMagnitude = get_Parameter(nomMagnitude).Value
+        paramRegion = Parameter(nomRegion).Value
+        paramMagnitude = Parameter(nomMagnitude).Value
 
         Dim reg As Integer
         Dim Mag As Double = hypocenter.Magnitud

@@ -531,7 +531,7 @@ Public Class ZhaoEtAl2006
 
     ' Only the selected case sets a term, and the others stay 0. The Log(Rrup) term counts only
     ' when Flag3 is set, which happens in case 2. Case 4 and any unmatched value add nothing.
-    Select Case CInt(get_Parameter(mvarNombreParametro(2)).Value)
+    Select Case CInt(Parameter(mvarNombreParametro(2)).Value)
       Case 1 ' Interface, pg 2503
         Flag1 = Si(I)
       Case 2 ' SS interface and SS large eq
@@ -546,7 +546,7 @@ Public Class ZhaoEtAl2006
     'Site conditions 
     Dim Fsite As Double = 0
     ' A value outside 1 to 5 matches no case and leaves Fsite at 0.
-    Select Case CInt(get_Parameter(mvarNombreParametro(1)).Value)
+    Select Case CInt(Parameter(mvarNombreParametro(1)).Value)
       Case 1 'VS30 > 1100 m/s
         Fsite = Ch(I)
       Case 2 'VS30 > 600 m/s

@@ -41,7 +41,7 @@ Public Class RegionSismo
     ''' New sources start with a ModifiedGR seismicity and an area geometry. The members that
     ''' cast Sismicidad and Geometria therefore have an object before any data is loaded.
     ''' </summary>
-    Private Sismicidad As ISeismicity = New Seismicity.ModifiedGR("")
+    Private Sismicidad As ISeismicity = New Seismicity.ModifiedGR()
     Private Geometria As IGeometry = New GeometryArea()
     ''' <summary>
     ''' Special attenuation polygons are stored from index 1, and slot 0 is not a polygon.

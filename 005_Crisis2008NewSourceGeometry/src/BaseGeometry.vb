@@ -65,7 +65,7 @@ Imports Crisis2008.Exceptions
     End Get
   End Property
 
-  Public ReadOnly Property Parameter(key As String) As IParameter
+  Public ReadOnly Property Parameter(key As String) As IParameter Implements IOutterGeometry.Parameter
     Get
       ' An unknown key throws rather than returning Nothing.
       If mvarParametros.ContainsKey(key) Then
@@ -75,6 +75,10 @@ Imports Crisis2008.Exceptions
       End If
     End Get
   End Property
+
+  Public Overridable Function getParameter(ByVal name As String) As Object Implements IOutterGeometry.getParameter
+    Return Parameter(name).Value
+  End Function
 
   Public ReadOnly Property HasChanged() As Boolean Implements IOutterGeometry.HasChanged
     Get

@@ -120,7 +120,7 @@ Imports WELTEZO.FileTypes
     ''' For K1 = 0.01, K2 = 1 and mag = 6 the size is 0.01*e^6 = 4.03. With the default K1 = 0 every
     ''' magnitude gives 0.
     ''' </summary>
-    Public Function RuptureSize(ByVal mag As Double) As Double
+    Public Function RuptureSize(ByVal mag As Double) As Double Implements IGeometry.RuptureSize
 
         'Devuelve el tamaño de las roturas para la magnitud utilizada
         'The size of ruptures (square root of the area) is computed as L = K1*Exp(K2*Mag)
@@ -253,7 +253,7 @@ Imports WELTEZO.FileTypes
         Return ClosestPoint
     End Function
 
-    Public Function getClosestHypocenter(ByVal siteKn As PointType) As Hypocenter
+    Public Function getClosestHypocenter(ByVal siteKn As PointType) As Hypocenter Implements IGeometry.getClosestHypocenter
         Dim FCentralHypo As Hypocenter
         'Debe devolver el hipocentro de mayor densidad de probabilidad
         Dim wDist, MinDist As Double
@@ -293,7 +293,7 @@ Imports WELTEZO.FileTypes
         Return OutPut
     End Function
 
-    Public ReadOnly Property NumVertex() As Integer
+    Public ReadOnly Property NumVertex() As Integer Implements IGeometry.NumVertex
         Get
             Return Vertex.Nver
         End Get
@@ -338,7 +338,7 @@ Imports WELTEZO.FileTypes
         If triangulated Then DibujoTriangulación(G, iplane, lineColor)
     End Sub
 
-    Public Function WriteToDatFile() As ArrayList
+    Public Function WriteToDatFile() As ArrayList Implements IGeometry.WriteToDatFile
         'Se utiliza en CrisisGIS para guardar el archivo dat
         Dim OutPut As New System.Collections.ArrayList
         ' The layout is the one read by LoadFrom2012DatFile: a count, then "x,y,z" lines,
@@ -360,7 +360,7 @@ Imports WELTEZO.FileTypes
         End Get
     End Property
 
-    Public Sub LoadFrom2008DatFile(ByVal sr As System.IO.StreamReader, ByVal datPath As String, ByVal treatAsFault As Boolean, ByVal breaksAlways As Boolean, ByVal K1 As Double, ByVal K2 As Double)
+    Public Sub LoadFrom2008DatFile(ByVal sr As System.IO.StreamReader, ByVal datPath As String, ByVal treatAsFault As Boolean, ByVal breaksAlways As Boolean, ByVal K1 As Double, ByVal K2 As Double) Implements IGeometry.LoadFrom2008DatFile
 
         Dim splitters() As Char = {" "c, ","c}
         Dim wH As New Hashtable
@@ -394,7 +394,7 @@ Imports WELTEZO.FileTypes
         LoadData(wH, datPath)
     End Sub
 
-    Public Sub LoadFrom2012DatFile(ByVal sr As System.IO.StreamReader, datPath As String)
+    Public Sub LoadFrom2012DatFile(ByVal sr As System.IO.StreamReader, datPath As String) Implements IGeometry.LoadFrom2012DatFile
         Dim splitters() As Char = {" "c, ","c}
         Dim wH As New Hashtable
 
@@ -509,7 +509,7 @@ Imports WELTEZO.FileTypes
 
     ReadOnly Property ShapeType() As TiposShape Implements IGeometry.ShapeType
         Get
-            Return TiposShape.Pol_gono_Z
+            Return TiposShape.Polígono_Z
         End Get
     End Property
 

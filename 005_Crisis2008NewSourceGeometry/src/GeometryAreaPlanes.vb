@@ -156,7 +156,7 @@ Imports System.IO
     Return Vertex.Area
   End Function
 
-  ReadOnly Property KNPoint As Crisis.Geometry.PointType Implements CrisisInterfases.IGeometryKN.KNPoint
+  ReadOnly Property KNPoint As Crisis.Geometry.PointType Implements IGeometry.KNPoint
     Get
       ' The first vertex is the reference point for kilo-normalising; with no vertices this
       ' returns Nothing.
@@ -169,7 +169,7 @@ Imports System.IO
   End Property
 
 
-  ReadOnly Property Bounds As Crisis.Geometry.BoundingBox3D Implements CrisisInterfases.IGeometryKN.Bounds
+  ReadOnly Property Bounds As Crisis.Geometry.BoundingBox3D Implements IGeometry.Bounds
     Get
       Return Vertex.Bounds3D()
     End Get
@@ -178,7 +178,7 @@ Imports System.IO
   '
   '     Gets coord of  the center of gravity of the Area Source Sourc
   '
-  ReadOnly Property KNCentroid() As Crisis.Geometry.PointType Implements CrisisInterfases.IGeometryKN.KNCentroid
+  ReadOnly Property KNCentroid() As Crisis.Geometry.PointType Implements IGeometry.KNCentroid
     Get
       ' This is an area-weighted mean of triangle centroids. Areas 2 and 1 with centroids (0,0,0)
       ' and (3,0,0) give (1,0,0).
@@ -205,7 +205,7 @@ Imports System.IO
   '      If site-source is negative, it is computed the closest site-source distance,
   '     as well as the dip direction  of the area source with respect to this distance.
   '
-  Public Function getClosestSite(ByVal siteKn As Crisis.Geometry.PointType, ByVal distanceType As TipoDistancia) As Crisis.Geometry.PointType Implements CrisisInterfases.IGeometryKN.getClosestSite
+  Public Function getClosestSite(ByVal siteKn As Crisis.Geometry.PointType, ByVal distanceType As TipoDistancia) As Crisis.Geometry.PointType Implements IGeometry.getClosestSite
 
     Dim myCP As Crisis.Geometry.PointType = New Crisis.Geometry.PointType
     Dim minDist As Double = 1.0E+20
@@ -233,7 +233,7 @@ Imports System.IO
   '
   '     returns the nearest hypocenter location to SiteKn (that belongs to the source)
   '
-  Public Function getClosestHypocenter(ByVal siteKn As Crisis.Geometry.PointType) As Hypocenter Implements CrisisInterfases.IGeometryKN.getClosestHypocenter
+  Public Function getClosestHypocenter(ByVal siteKn As Crisis.Geometry.PointType) As Hypocenter Implements IGeometry.getClosestHypocenter
 
     Dim MinDist As Double = 1.0E+20
     Dim MinI As Integer
@@ -257,7 +257,7 @@ Imports System.IO
 
   End Function
 
-  Public Function WriteToResFile() As System.Collections.ArrayList
+  Public Function WriteToResFile() As System.Collections.ArrayList Implements IGeometry.WriteToResFile
     Dim myStrings As ArrayList = New ArrayList
     ' Values are right-justified to width 9 with five decimals.
     Dim Spac As String = "###0.00000"
@@ -286,13 +286,13 @@ Imports System.IO
     Return myStrings
   End Function
 
-  Public ReadOnly Property NumVertex As Integer Implements CrisisInterfases.IGeometryKN.NumVertex
+  Public ReadOnly Property NumVertex As Integer Implements IGeometry.NumVertex
     Get
       Return Vertex.Nver
     End Get
   End Property
 
-  Public Overloads Sub Draw(ByRef G As GraficaWELTEZO, iplane As Short, alive As Boolean, lineColor As Color, fillColor As Color, triangulated As Boolean, drawCircles As Boolean) Implements CrisisInterfases.iDrawable.Draw
+  Public Overloads Sub Draw(ByRef G As GraficaWELTEZO, iplane As Short, alive As Boolean, lineColor As Color, fillColor As Color, triangulated As Boolean, drawCircles As Boolean) Implements IGeometry.Draw
     ' Validate runs on every draw and retriangulates. An invalid source is skipped without
     ' drawing.
     Dim myErr As ArrayList = Me.Validate
@@ -342,7 +342,7 @@ Imports System.IO
   ''' This layout must match LoadFrom2012DatFile: the count, N lines of x,y,z, then K1,K2, then the
   ''' normal. Spaces and commas both split fields there.
   ''' </summary>
-  Public Function WriteToDatFile() As System.Collections.ArrayList
+  Public Function WriteToDatFile() As System.Collections.ArrayList Implements IGeometry.WriteToDatFile
     Dim myStrings As ArrayList = New ArrayList
     myStrings.Add(Vertex.Nver)
     For i = 1 To Vertex.Nver
@@ -360,7 +360,7 @@ Imports System.IO
     Return myStrings
   End Function
 
-  Public ReadOnly Property RuptureType As TipoRuptura Implements CrisisInterfases.IGeometryKN.RuptureType
+  Public ReadOnly Property RuptureType As TipoRuptura Implements IGeometry.RuptureType
     Get
       Return TipoRuptura.Area
     End Get

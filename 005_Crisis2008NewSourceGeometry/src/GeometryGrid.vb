@@ -89,15 +89,24 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <value></value>
 ''' <returns></returns>
 ''' <remarks></remarks>
+ ''' <summary>
+ ''' "GridHeader" gives MyGridHeader (checked against a gridded seismicity); other names give the
+ ''' parameter's value.
+ ''' </summary>
+ Public Overrides Function getParameter(ByVal name As String) As Object
+   If name = "GridHeader" Then Return MyGridHeader
+   Return MyBase.getParameter(name)
+ End Function
+
  Public ReadOnly Property MyGridHeader() As GridHeader
    Get
            ' The parameter bounds stop at Short.MaxValue so these casts cannot overflow.
-           Dim nx As Short = CType(get_Parameter("Nx").Value, Short)
-           Dim ny As Short = CType(get_Parameter("Ny").Value, Short)
-           Dim xmin As Double = CType(get_Parameter("Xmin").Value, Double)
-           Dim xmax As Double = CType(get_Parameter("Xmax").Value, Double)
-           Dim ymin As Double = CType(get_Parameter("Ymin").Value, Double)
-           Dim ymax As Double = CType(get_Parameter("Ymax").Value, Double)
+           Dim nx As Short = CType(Parameter("Nx").Value, Short)
+           Dim ny As Short = CType(Parameter("Ny").Value, Short)
+           Dim xmin As Double = CType(Parameter("Xmin").Value, Double)
+           Dim xmax As Double = CType(Parameter("Xmax").Value, Double)
+           Dim ymin As Double = CType(Parameter("Ymin").Value, Double)
+           Dim ymax As Double = CType(Parameter("Ymax").Value, Double)
            ' Rebuilt from the current parameters on each access, so it always reflects later
            ' parameter changes.
            Return New GridHeader(nx, ny, xmin, xmax, ymin, ymax, -1.0, 1.0)
@@ -113,7 +122,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <remarks></remarks>
  Private ReadOnly Property K1() As Double
    Get
-           Return CType(Me.get_Parameter("K1").Value, Double)
+           Return CType(Me.Parameter("K1").Value, Double)
        End Get
    End Property
 
@@ -126,7 +135,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <remarks></remarks>
  Private ReadOnly Property K2() As Double
    Get
-           Return CType(Me.get_Parameter("K2").Value, Double)
+           Return CType(Me.Parameter("K2").Value, Double)
        End Get
    End Property
 
@@ -138,7 +147,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <remarks></remarks>
  Private ReadOnly Property Depth() As Double
    Get
-           Return CType(Me.get_Parameter("Depth").Value, Double)
+           Return CType(Me.Parameter("Depth").Value, Double)
        End Get
    End Property
 
@@ -151,8 +160,8 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
  Private ReadOnly Property AnglePathX() As String
    Get
      ' Any case of "empty" is normalized to "Empty", which WriteToDatFile then writes out.
-     If LCase(CType(Me.get_Parameter("AnglePathX").Value, String)) <> "empty" Then
-       Return CType(Me.get_Parameter("AnglePathX").Value, String)
+     If LCase(CType(Me.Parameter("AnglePathX").Value, String)) <> "empty" Then
+       Return CType(Me.Parameter("AnglePathX").Value, String)
      Else
        Return "Empty"
      End If
@@ -167,8 +176,8 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <remarks></remarks>
  Private ReadOnly Property AnglePathY() As String
    Get
-     If LCase(CType(Me.get_Parameter("AnglePathY").Value, String)) <> "empty" Then
-       Return CType(Me.get_Parameter("AnglePathY").Value, String)
+     If LCase(CType(Me.Parameter("AnglePathY").Value, String)) <> "empty" Then
+       Return CType(Me.Parameter("AnglePathY").Value, String)
      Else
        Return "Empty"
      End If
@@ -183,8 +192,8 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <remarks></remarks>
  Private ReadOnly Property AnglePathZ() As String
    Get
-     If LCase(CType(Me.get_Parameter("AnglePathZ").Value, String)) <> "empty" Then
-       Return CType(Me.get_Parameter("AnglePathZ").Value, String)
+     If LCase(CType(Me.Parameter("AnglePathZ").Value, String)) <> "empty" Then
+       Return CType(Me.Parameter("AnglePathZ").Value, String)
      Else
        Return "Empty"
      End If
@@ -199,7 +208,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <remarks></remarks>
  Private ReadOnly Property ShapeFile() As String
    Get
-           Return CType(Me.get_Parameter("ShapeFile").Value, String)
+           Return CType(Me.Parameter("ShapeFile").Value, String)
        End Get
    End Property
 
@@ -249,19 +258,19 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
      ' This order fixes the field sequence in the shape attribute record. WriteToShape and
      ' LoadDataFromShape both walk it, so reordering shifts every field.
      Dim l As New List(Of IParameter)
-     l.Add(Me.get_Parameter("Xmin"))
-     l.Add(Me.get_Parameter("Xmax"))
-     l.Add(Me.get_Parameter("Nx"))
-     l.Add(Me.get_Parameter("Ymin"))
-     l.Add(Me.get_Parameter("Ymax"))
-     l.Add(Me.get_Parameter("Ny"))
-     l.Add(Me.get_Parameter("ShapeFile"))
-     l.Add(Me.get_Parameter("Depth"))
-     l.Add(Me.get_Parameter("AnglePathX"))
-     l.Add(Me.get_Parameter("AnglePathY"))
-     l.Add(Me.get_Parameter("AnglePathZ"))
-     l.Add(Me.get_Parameter("K1"))
-     l.Add(Me.get_Parameter("K2"))
+     l.Add(Me.Parameter("Xmin"))
+     l.Add(Me.Parameter("Xmax"))
+     l.Add(Me.Parameter("Nx"))
+     l.Add(Me.Parameter("Ymin"))
+     l.Add(Me.Parameter("Ymax"))
+     l.Add(Me.Parameter("Ny"))
+     l.Add(Me.Parameter("ShapeFile"))
+     l.Add(Me.Parameter("Depth"))
+     l.Add(Me.Parameter("AnglePathX"))
+     l.Add(Me.Parameter("AnglePathY"))
+     l.Add(Me.Parameter("AnglePathZ"))
+     l.Add(Me.Parameter("K1"))
+     l.Add(Me.Parameter("K2"))
 
      Return l
    End Get
@@ -276,7 +285,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <param name="mag"></param>
 ''' <returns></returns>
 ''' <remarks></remarks>
- Public Function RuptureSize(ByVal mag As Double) As Double
+ Public Function RuptureSize(ByVal mag As Double) As Double Implements IGeometry.RuptureSize
    ' Worked example: K1 = 0.01 and K2 = 2.3 at magnitude 5 give 0.01 * exp(11.5), about 987. With
    ' the default K1 of 0 the size is always 0.
    Return K1 * Math.Exp(K2 * mag)
@@ -293,7 +302,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <returns></returns>
 ''' <remarks></remarks>
  Public Function getUniformFocii(ByVal Site As PointType, ByVal SiteKn As PointType, ByVal RMax As Double, _
-                            ByVal TamMin As Double, ByVal FactMin As Double, ByVal poissonSeismicity As Boolean) As List(Of Hypocenter)
+                            ByVal TamMin As Double, ByVal FactMin As Double, ByVal poissonSeismicity As Boolean) As List(Of Hypocenter) Implements IGeometry.getUniformFocii
 
    ' An empty path or any-case "empty" disables clipping, so every node in the sub-box passes the
    ' polygon test.
@@ -345,9 +354,9 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
                            If inPoly Then
                                Dim N As New PointType
                                If Me.AngleGridsExist Then
-                                   N.x = CType(MallaAngX.GetZValue(p0, TipoInterpolacion.NearestNeighbor), Double)
-                                   N.y = CType(MallaAngY.GetZValue(p0, TipoInterpolacion.NearestNeighbor), Double)
-                                   N.z = CType(MallaAngZ.GetZValue(p0, TipoInterpolacion.NearestNeighbor), Double)
+                                   N.x = CType(MallaAngX.GetZValue(p0, TipoInterpolacion.VecinoMasCercano), Double)
+                                   N.y = CType(MallaAngY.GetZValue(p0, TipoInterpolacion.VecinoMasCercano), Double)
+                                   N.z = CType(MallaAngZ.GetZValue(p0, TipoInterpolacion.VecinoMasCercano), Double)
                                Else
                                    ' Without all three angle grids every node gets a horizontal
                                    ' plane, the same default GetPlane uses.
@@ -377,7 +386,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <value></value>
 ''' <returns></returns>
 ''' <remarks></remarks>
-     Public ReadOnly Property Bounds() As BoundingBox3D
+     Public ReadOnly Property Bounds() As BoundingBox3D Implements IGeometry.Bounds
          Get
              Dim ghLL As GridHeader = Me.MyGridHeader
              Dim bb As New BoundingBox3D(ghLL.Xlo, ghLL.Xhi, _
@@ -397,7 +406,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <param name="fillColor"></param>
 ''' <remarks></remarks>
  Public Sub Draw(ByRef G As Crisis.Graph2.GraficaWELTEZO, ByVal iplane As Short, ByVal alive As Boolean, _
-                    ByVal lineColor As Color, ByVal fillColor As Color, ByVal triangulated As Boolean, ByVal drawcircles As Boolean)
+                    ByVal lineColor As Color, ByVal fillColor As Color, ByVal triangulated As Boolean, ByVal drawcircles As Boolean) Implements IGeometry.Draw
    Dim lV As ArrayList
    ' Validate re-reads the map file and the angle grids on every draw. Drawing stops silently if
    ' it reports errors.
@@ -458,9 +467,9 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <param name="siteKn"></param>
 ''' <returns></returns>
 ''' <remarks></remarks>
-   Public Function getClosestHypocenter(ByVal siteKn As PointType) As Hypocenter
+   Public Function getClosestHypocenter(ByVal siteKn As PointType) As Hypocenter Implements IGeometry.getClosestHypocenter
        Dim siteclKn As PointType = Me.getClosestSite(siteKn, TipoDistancia.Focal)
-       Dim m_K As Point = mvarKNGridHeader.SacaIndices(siteclKn, TipoInterpolacion.Bilinear)
+       Dim m_K As Point = mvarKNGridHeader.SacaIndices(siteclKn, TipoInterpolacion.Bilineal)
        Dim tri As Triangulo = Me.GetPlane(m_K.X, m_K.Y)
        Dim hp As New Hypocenter
        hp.FillHypoGeometry(tri, siteclKn, 1, Me.RuptureType, 0, 1, Nothing)
@@ -474,7 +483,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <returns></returns>
    ''' <remarks>This point can be the center of any planar subsource, gven that
    ''' every subsource center is a point that lies in a vertex of the lattice. </remarks>
-   Public Function getClosestSite(ByVal siteKn As PointType, ByVal distanceType As TipoDistancia) As PointType
+   Public Function getClosestSite(ByVal siteKn As PointType, ByVal distanceType As TipoDistancia) As PointType Implements IGeometry.getClosestSite
        'the source is divided in two planar Triangles
        Dim CoverPoints(4) As PointType
 
@@ -504,7 +513,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
        End If
        ' The projection is snapped to node indices and returned as that node's coordinates in the
        ' parameter header.
-       m_K = mvarKNGridHeader.SacaIndices(PointExtreme, TipoInterpolacion.Bilinear)
+       m_K = mvarKNGridHeader.SacaIndices(PointExtreme, TipoInterpolacion.Bilineal)
        Return Me.MyGridHeader.GetCoordinates(m_K.X, m_K.Y)
    End Function
 
@@ -516,7 +525,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
        End Get
    End Property
 
-   Public ReadOnly Property KNPoint() As PointType
+   Public ReadOnly Property KNPoint() As PointType Implements IGeometry.KNPoint
        Get
            ' Origin of the kilometric transform: the lower-left corner at source depth. Validate
            ' and getUniformFocii both use it, so their coordinates agree.
@@ -524,20 +533,20 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
        End Get
    End Property
 
-   Public ReadOnly Property NumVertex() As Integer
+   Public ReadOnly Property NumVertex() As Integer Implements IGeometry.NumVertex
        Get
            ' Counts every node, whether or not it lies inside the clipping polygons.
            Return Me.MyGridHeader.Nx * Me.MyGridHeader.Ny
        End Get
    End Property
 
-   Public Function SourceSizeForSlipRate() As Double
+   Public Function SourceSizeForSlipRate() As Double Implements IGeometry.SourceSizeForSlipRate
        ' Metres are converted to square kilometres. For example, 20000 m by 10000 m gives 200.
        Dim a As Double = Me.MyGridHeader.AnchoEnMetros * Me.MyGridHeader.AltoEnMetros / (1000 ^ 2)
        Return a
    End Function
 
-   Public Function SuperClon() As IGeometry
+   Public Function SuperClon() As IGeometry Implements IGeometry.SuperClon
        ' Deep copy: the clone does not share polygons, angle grids or parameters with this
        ' instance.
        Dim a As GeometryGrid = CopiaProfunda.SuperClon(Me)
@@ -549,7 +558,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
    ''' the given geometry
    ''' </summary>
    ''' <remarks></remarks>
-   Public Function Validate() As ArrayList
+   Public Function Validate() As ArrayList Implements IGeometry.Validate
        Dim l As New ArrayList
        Try
            'valido la grilla
@@ -697,7 +706,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' </summary>
 ''' <returns></returns>
 ''' <remarks></remarks>
- Public Function WriteToDatFile() As ArrayList
+ Public Function WriteToDatFile() As ArrayList Implements IGeometry.WriteToDatFile
    Dim l As New ArrayList
    ' Line order must match LoadFrom2012DatFile: header, map file, angle paths, depth, then K1 and
    ' K2.
@@ -722,7 +731,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
  ''' </summary>
  ''' <returns></returns>
  ''' <remarks></remarks>
- Overloads Function WriteToResFile() As ArrayList
+ Overloads Function WriteToResFile() As ArrayList Implements IGeometry.WriteToResFile
    Dim l As New ArrayList
    l.Add("    Grid header:  " + Me.GrdHeaderToString)
    l.Add("    Shape file:   " + Me.ShapeFile)
@@ -793,7 +802,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
  ''' </summary>
  ''' <param name="sr"></param>
  ''' <remarks></remarks>
- Public Sub LoadFrom2012DatFile(ByVal sr As IO.StreamReader, ByVal DatFilePath As String)
+ Public Sub LoadFrom2012DatFile(ByVal sr As IO.StreamReader, ByVal DatFilePath As String) Implements IGeometry.LoadFrom2012DatFile
    Dim Chars() As Char = New Char() {" "c, ","c}
    Dim Chars2() As Char = New Char() {","c}
    Dim line0, line1, lne2, lne3, lne4 As String
@@ -858,7 +867,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
    Me.LoadData(lH2, DatFilePath)
  End Sub
 
- Public Sub LoadFrom2008DatFile(ByVal sr As IO.StreamReader, ByVal DatFilePath As String, ByVal treatAsFault As Boolean, ByVal breaksalways As Boolean, ByVal K1 As Double, ByVal k2 As Double)
+ Public Sub LoadFrom2008DatFile(ByVal sr As IO.StreamReader, ByVal DatFilePath As String, ByVal treatAsFault As Boolean, ByVal breaksalways As Boolean, ByVal K1 As Double, ByVal k2 As Double) Implements IGeometry.LoadFrom2008DatFile
 
    Dim Chars() As Char = New Char() {","c, " "c}
    Dim Chars2() As Char = New Char() {","c}
@@ -907,7 +916,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
    Me.LoadData(lH2, DatFilePath)
  End Sub
 
- Public Overloads Sub WriteToShape(ByVal InitialField As Integer, ByRef ShRec As ShapeRecord, ByRef DBRec As DBFRecord)
+ Public Overloads Sub WriteToShape(ByVal InitialField As Integer, ByRef ShRec As ShapeRecord, ByRef DBRec As DBFRecord) Implements IGeometry.WriteToShape
    ' The first part is the grid outline, closed by repeating its first corner. Each clipping
    ' polygon follows as its own part, also closed by repeating vertex 1.
    ShRec = New ShapeRecord(TiposShape.Polygon)
@@ -940,7 +949,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
    Next
  End Sub
 
- Public Overloads Sub LoadDataFromShape(ByVal Kini As Integer, ByVal recSHp As ShapeRecord, ByVal dbRec As DBFRecord, ByVal shapePath As String)
+ Public Overloads Sub LoadDataFromShape(ByVal Kini As Integer, ByVal recSHp As ShapeRecord, ByVal dbRec As DBFRecord, ByVal shapePath As String) Implements IGeometry.LoadDataFromShape
    Dim lH As New Hashtable
    Dim K As Integer = Kini
    Dim lParams As IList(Of IParameter) = Me.Parameters
@@ -967,7 +976,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
    End Get
  End Property
 
- Public ReadOnly Property ShortName() As String
+ Public ReadOnly Property ShortName() As String Implements IGeometry.ShortName
    Get
      Return "Grid"
    End Get

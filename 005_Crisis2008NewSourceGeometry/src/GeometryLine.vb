@@ -136,7 +136,7 @@ Imports System.Drawing
             ' This is a length-weighted mean of the segment centroids in KN coordinates. For
             ' vertices (0,0), (3,0), (3,1) in km, lengths 3 and 1 with centroids (1.5,0) and
             ' (3,0.5) give (7.5/4, 0.5/4) = (1.875, 0.125).
-            For io = 1 To NumVertex - 1
+            For io As Integer = 1 To NumVertex - 1
                 Lt = mvarSegmentoKN(io).Length(False)
                 Cs = mvarSegmentoKN(io).Centroide
                 C += Cs * Lt
@@ -159,7 +159,7 @@ Imports System.Drawing
     ''' <value>Puntos en Km</value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property KNSegments() As Segmento() Implements IGeometry.KNSegments
+    Public ReadOnly Property KNSegments() As Segmento()
         Get
             Return mvarSegmentoKN
         End Get
@@ -248,7 +248,7 @@ Imports System.Drawing
             myDist = mvarSegmentoKN(n).MinDistToSite(siteKn, ptClose)
             If myDist < minDist Then
                 minDist = myDist
-                ptClose.IgualaCon(ptOrg)
+                ptOrg.IgualaCon(ptClose)
                 segIndex = n
             End If
         Next
@@ -256,7 +256,7 @@ Imports System.Drawing
         ' The unit vectors of the nearest segment set the orientation of the returned hypocenter.
         Dim junuv As Triangulo = mvarSegmentoKN(segIndex).SacaVectoresUnitarios
         getClosestHypocenter = New Seismicity.Hypocenter()
-        getClosestHypocenter.FillHypoGeometry(junuv, ptClose, 0, RuptureType, 0, 1.0, Nothing)
+        getClosestHypocenter.FillHypoGeometry(junuv, ptOrg, 0, RuptureType, 0, 1.0, Nothing)
     End Function
 
     ''' <summary>
@@ -328,7 +328,7 @@ Imports System.Drawing
     ''' </summary>
     ''' <returns>ArrayList con la descripción de los errores (vacío si no hay errores)</returns>
     ''' <remarks></remarks>
-    Public Function Validate() As System.Collections.ArrayList Implements Interfases.IValidable.Validate
+    Public Function Validate() As System.Collections.ArrayList Implements IGeometry.Validate
         Dim myError As New ArrayList
         Dim PolKn As Poligono
 
@@ -371,7 +371,7 @@ Imports System.Drawing
     ''' Escribe la definición del objeto en el Res
     ''' </summary>
     ''' <remarks></remarks>
-    Public Function WriteToResFile() As ArrayList Implements Interfases.IWriteableToResFile.WriteToResFile
+    Public Function WriteToResFile() As ArrayList Implements IGeometry.WriteToResFile
         ' Four decimals, right-justified in 9 characters, keep the columns aligned under the
         ' header.
         Dim estilo As String = "###0.0000"
@@ -391,7 +391,7 @@ Imports System.Drawing
         Return res
     End Function
 
-    Public Function WriteToDatFile() As ArrayList Implements Interfases.IWriteableToDatFile.WriteToDatFile
+    Public Function WriteToDatFile() As ArrayList Implements IGeometry.WriteToDatFile
         Dim output As New ArrayList
 
         ' The layout is the vertex count, one "x,y,z" line per vertex, BreaksAlways, then "K1,K2".
@@ -428,7 +428,7 @@ Imports System.Drawing
     ''' The parameters treatAsFault and breaksAlways superseed the kod and signo 
     ''' variables in the intensity data file</remarks>
     Public Sub LoadFrom2008DatFile(sr As IO.StreamReader, datpathfile As String,
-                                   treatAsFault As Boolean, breaksAlways As Boolean, K1 As Double, K2 As Double)
+                                   treatAsFault As Boolean, breaksAlways As Boolean, K1 As Double, K2 As Double) Implements IGeometry.LoadFrom2008DatFile
         Dim Nvertex As Integer
         Dim ht As Hashtable
         Dim Vertex As New Poligono(0)

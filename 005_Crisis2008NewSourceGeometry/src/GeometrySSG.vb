@@ -71,22 +71,22 @@ Public Class GeometrySSG
         Dim pK2 As New ParPrimitive("K2", TipoParametro.TDouble, 0, 0.0, 1.0E+20, "K2")
         mvarParametros.Add(pK2.Name, pK2)
     End Sub
-    ReadOnly Property Planos As Triangulo() Implements ISourceGeometry.Planos
+    ReadOnly Property Planos As Triangulo()
         Get
             Planos = mvarPlano
         End Get
     End Property
-    Public ReadOnly Property VerticesKN As Poligono Implements ISourceGeometry.VerticesKN
+    Public ReadOnly Property VerticesKN As Poligono
         Get
             VerticesKN = VerticeKn
         End Get
     End Property
-    ReadOnly Property Bounds As BoundingBox3D Implements ISourceGeometry.Bounds
+    ReadOnly Property Bounds As BoundingBox3D Implements IGeometry.Bounds
         Get
             Return mvarVertices.Bounds3D
         End Get
     End Property
-    Public Sub Draw(ByRef G As Crisis.Graph2.GraficaWELTEZO, ByVal iplane As Short, ByVal alive As Boolean, ByVal lineColor As System.Drawing.Color, ByVal fillColor As Color, ByVal triangulated As Boolean, ByVal drawCircles As Boolean) Implements ISourceGeometry.Draw
+    Public Sub Draw(ByRef G As Crisis.Graph2.GraficaWELTEZO, ByVal iplane As Short, ByVal alive As Boolean, ByVal lineColor As System.Drawing.Color, ByVal fillColor As Color, ByVal triangulated As Boolean, ByVal drawCircles As Boolean) Implements IGeometry.Draw
         Dim m As Integer = Me.NumVertex
         If m = 0 Then Exit Sub
         ' Index 0 is unused. The drawing call reads corners 1 to 4.
@@ -131,7 +131,7 @@ Public Class GeometrySSG
         ' Alpha 10 of 255 keeps the bounding area faint so the point markers drawn afterwards stay
         ' visible.
         Dim clr = Color.FromArgb(10, fillColor.R, fillColor.G, fillColor.B)
-        G.DibujaPoligonoArray(x, y, 4, clr, clr, FillStyle.sdSolid, Not alive, True)
+        G.DibujaPoligonoArray(x, y, 4, clr, clr, Crisis.Graph2.FillStyle.sdSolid, Not alive, True)
         ' The corner values are discarded. Index 0 again stays unused and points fill 1 to m.
         ReDim x(m), y(m)
         Select Case iplane
@@ -155,7 +155,7 @@ Public Class GeometrySSG
             G.DibujaCirculo(x(i), y(i), lineColor, Crisis.Graph2.GraficaWELTEZO.TipoPoint.pCircle)
         Next i
     End Sub
-    Public Function getClosestHypocenter(ByVal siteKn As PointType) As Seismicity.Hypocenter Implements ISourceGeometry.getClosestHypocenter
+    Public Function getClosestHypocenter(ByVal siteKn As PointType) As Seismicity.Hypocenter Implements IGeometry.getClosestHypocenter
         'We first look for the distance to each vertex
         Dim mvarDist As Double = 1.0E+20
         Dim Ver As New PointType
@@ -206,7 +206,7 @@ Public Class GeometrySSG
         Return getClosestSite
     End Function
 
-    Public ReadOnly Property KNCentroid() As PointType Implements ISourceGeometry.KNCentroid
+    Public ReadOnly Property KNCentroid() As PointType Implements IGeometry.KNCentroid
         ' the Kn coordinates centroid
         Get
             KNCentroid = New PointType(0.0, 0.0, 0.0)
@@ -223,25 +223,25 @@ Public Class GeometrySSG
             End If
         End Get
     End Property
-    ReadOnly Property KNPoint As PointType
+    ReadOnly Property KNPoint As PointType Implements IGeometry.KNPoint
         Get
             ' This is the raw first vertex, the origin for all Kn coordinates. At least one vertex
             ' must exist.
             Return mvarVertices.Vertice(1)
         End Get
     End Property
-    ReadOnly Property NumVertex As Integer Implements ISourceGeometry.NumVertex
+    ReadOnly Property NumVertex As Integer Implements IGeometry.NumVertex
         Get
             Return mvarVertices.Nver
         End Get
     End Property
-    Public Function SourceSizeForSlipRate() As Double Implements ISourceGeometry.SourceSizeForSlipRate
+    Public Function SourceSizeForSlipRate() As Double Implements IGeometry.SourceSizeForSlipRate
         Return 0.0
     End Function
-    Public Function SuperClon() As IGeometry Implements ISourceGeometry.SuperClon
+    Public Function SuperClon() As IGeometry Implements IGeometry.SuperClon
         SuperClon = WELTEZO.CopiaProfunda.CopiaProfunda.SuperClon(Me)
     End Function
-    Public Function Validate() As System.Collections.ArrayList Implements IEntity.Validate
+    Public Function Validate() As System.Collections.ArrayList Implements IGeometry.Validate
         Dim FullFileName As String = ""
         Dim gssgdatfile As Integer
         Dim Result As New ArrayList
@@ -317,7 +317,7 @@ Public Class GeometrySSG
             End Try
         End If
     End Function
-    Public Function WriteToResFile() As System.Collections.ArrayList Implements IEntity.WriteToResFile
+    Public Function WriteToResFile() As System.Collections.ArrayList Implements IGeometry.WriteToResFile
         Dim res As New ArrayList
         res.Add("    Smoothed geometry file: " & Me.SSGFile)
         res.Add("    Header:                 " & mvarHeader)
@@ -325,7 +325,7 @@ Public Class GeometrySSG
         res.Add("    Rupture parameter K2: " & Me.K2)
         Return res
     End Function
-    Public Function WriteToDatFile() As ArrayList
+    Public Function WriteToDatFile() As ArrayList Implements IGeometry.WriteToDatFile
         Dim l As New ArrayList
         l.Add(SSGFile)
         ' K1 and K2 go on one line separated by a comma, the form LoadFrom2012DatFile reads back.
@@ -341,7 +341,7 @@ Public Class GeometrySSG
         End Get
     End Property
 
-    Public Sub LoadFrom2008DatFile(ByVal sr As System.IO.StreamReader, ByVal datFilePath As String, ByVal treatAsFault As Boolean, ByVal breaksalways As Boolean, ByVal K1 As Double, ByVal k2 As Double)
+    Public Sub LoadFrom2008DatFile(ByVal sr As System.IO.StreamReader, ByVal datFilePath As String, ByVal treatAsFault As Boolean, ByVal breaksalways As Boolean, ByVal K1 As Double, ByVal k2 As Double) Implements IGeometry.LoadFrom2008DatFile
         Dim ht As Hashtable
         mvarOriginalPath = datFilePath
         ht = New Hashtable
@@ -354,7 +354,7 @@ Public Class GeometrySSG
 
     End Sub
     ' for version 2010. Intended to add the path (wrk) or a link to the dat file.
-    Public Sub LoadFrom2012DatFile(ByVal sr As StreamReader, ByVal datFilePath As String)
+    Public Sub LoadFrom2012DatFile(ByVal sr As StreamReader, ByVal datFilePath As String) Implements IGeometry.LoadFrom2012DatFile
         Dim ht As Hashtable
         Dim SSGFilePath As String
         Dim SiteParms() As Char = {" "c, ","c}
@@ -381,7 +381,7 @@ Public Class GeometrySSG
     Public Function getUniformFocii(ByVal Site As Crisis.Geometry.PointType, _
                                        ByVal SiteKn As Crisis.Geometry.PointType, _
                                        ByVal RMax As Double, ByVal TamMin As Double, _
-                                       ByVal FactMin As Double, ByVal poissonSeismicity As Boolean) As List(Of Seismicity.Hypocenter) Implements Seismicity.IGetUniformFocii.getUniformFocii
+                                       ByVal FactMin As Double, ByVal poissonSeismicity As Boolean) As List(Of Seismicity.Hypocenter) Implements IGeometry.getUniformFocii
         Dim dr As New Crisis2008.DivisionRecursiva.DivisionRecursiva(SiteKn, RMax, TamMin, FactMin, RuptureType)
         ' Kn vertices and planes are passed together, and the division relies on their shared
         ' 1-based indexing.
@@ -414,12 +414,12 @@ Public Class GeometrySSG
         LoadData(ht, shapePath)
     End Sub
 
-    Public ReadOnly Property Description As String Implements ISourceGeometry.Description
+    Public ReadOnly Property Description As String Implements IGeometry.Description
         Get
             Return Me.mvarHeader
         End Get
     End Property
-    Public ReadOnly Property ShortName As String Implements ISourceGeometry.ShortName
+    Public ReadOnly Property ShortName As String Implements IGeometry.ShortName
         Get
             Return "SSG"
         End Get

@@ -16,6 +16,12 @@ Public Interface IOutterGeometry
     ReadOnly Property MyClassName As String
     Function getParameterArray() As ArrayList
     ReadOnly Property HasChanged() As Boolean
+    ReadOnly Property Parameter(ByVal key As String) As IParameter
+    ''' <summary>
+    ''' The value stored under name; a class may also answer names that are not parameters (the
+    ''' grid answers "GridHeader").
+    ''' </summary>
+    Function getParameter(ByVal name As String) As Object
 End Interface 'IOutterGeometry
 
 ''' <summary>
@@ -62,3 +68,20 @@ Public Interface IInerGeometry
 
 
 End Interface 'IInerGeometry
+
+''' <summary>
+''' A source geometry: both halves above plus the centroid in km coordinates.
+''' </summary>
+Public Interface IGeometry
+    Inherits IOutterGeometry, IInerGeometry
+    ReadOnly Property KNCentroid As PointType
+End Interface 'IGeometry
+
+''' <summary>
+''' Drawing planes, numbered as the iplane argument of Draw.
+''' </summary>
+Public Enum TipoPlano
+    planoXY = 1
+    planoXZ = 2
+    planoYZ = 3
+End Enum

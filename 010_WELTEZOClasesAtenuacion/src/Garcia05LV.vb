@@ -314,7 +314,7 @@ Public Class Garcia05LV
 
         'lnpg is in cm/s2
 
-        c2 = CDbl(get_Parameter("Eta").Value)
+        c2 = CDbl(Parameter("Eta").Value)
 
         ' This is the same gate as in Kanno08LV. An Eta of 0 (the default) applies the
         ' correction at every site. A positive Eta skips it when depth / Dist is at or below

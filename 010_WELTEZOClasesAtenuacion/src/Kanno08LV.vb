@@ -605,7 +605,7 @@ Public Class Kanno08LV
 
         ' Vs30 is read on every call, so a change to the parameter takes effect on the next
         ' evaluation.
-        Vs30 = CDbl(Me.get_Parameter("Vs30").Value)
+        Vs30 = CDbl(Me.Parameter("Vs30").Value)
 
         Mag = hypocenter.Magnitud
         Dist = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
@@ -645,7 +645,7 @@ Public Class Kanno08LV
         ' curve and the coefficient tables use different period grids.
         SalidaPeriodo = mvarPeriodo(I)
         SalidaLV = LVCorrection.GetY(SalidaPeriodo)
-        Ve = CDbl(get_Parameter("Eta").Value)
+        Ve = CDbl(Parameter("Eta").Value)
         ' Starting at 0 gives exp(0) = 1, which leaves the median unchanged when the Eta test
         ' skips the correction.
         CoefAMPLIFICACION = 0.0

@@ -218,7 +218,7 @@ Imports System.Math
         ' interpolation between table periods and before the units coefficient.
         VAF.Central = VAF.Central * mvarSiteEffects.GetY(Period)
 
-        VAF.Central = VAF.Central / getParameterValue("Units coefficient")
+        VAF.Central = VAF.Central / Parameter("Units coefficient").Value
 
         Dim Amax As Double
 
@@ -295,7 +295,7 @@ Imports System.Math
         Dim Arg As String
         Dim Result As New ArrayList
         Dim Arch As String
-        Arch = Me.getParameterValue("Attenuation Table")
+        Arch = Me.Parameter("Attenuation Table").Value
         Dim F1 As Integer = FreeFile()
         Try
             Dim linea As String

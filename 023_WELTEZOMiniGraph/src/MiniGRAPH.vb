@@ -114,7 +114,7 @@ Public Class MiniGRAPH
             Dim der As Integer = CInt(g.MeasureString(Etiqueta(x1, logX, mvarFormatoX), fuente).Width / 2) + 4
             mvarArea = New Rectangle(izq, arriba, Math.Max(width - izq - der, 1), Math.Max(height - arriba - abajo, 1))
 
-            ' Grids are painted cell by cell: Nx by Ny equal cells over the grid's extent
+            ' Grids are painted cell by cell: Nx by Ny equal cells over the grid's extent; blank nodes stay unpainted
             Dim sx As Double = mvarArea.Width / (x1 - x0), sy As Double = mvarArea.Height / (y1 - y0)
             For Each m As Malla In mvarMallas
                 Dim gr = m.mvarGrid
@@ -123,9 +123,11 @@ Public Class MiniGRAPH
                     For j As Integer = 1 To gr.Ny
                         Dim px0 As Single = PixelX(gr.Xlo + (i - 1) * dx, x0, sx), px1 As Single = PixelX(gr.Xlo + i * dx, x0, sx)
                         Dim py0 As Single = PixelY(gr.Ylo + j * dy, y0, sy), py1 As Single = PixelY(gr.Ylo + (j - 1) * dy, y0, sy)
-                        Using b As New SolidBrush(m.mvarColores.GetColor(CDbl(gr.GetZ(i, j)), gr.Zhi, gr.Zlo))
-                            g.FillRectangle(b, px0, py0, px1 - px0, py1 - py0)
-                        End Using
+                        If Not Double.IsNaN(gr.GetZ(i, j)) Then
+                            Using b As New SolidBrush(m.mvarColores.GetColor(gr.GetZ(i, j), gr.Zhi, gr.Zlo))
+                                g.FillRectangle(b, px0, py0, px1 - px0, py1 - py0)
+                            End Using
+                        End If
                     Next
                 Next
             Next

@@ -125,12 +125,12 @@ Public Class MallaEfectosSitioSismo
 
     Private Function GetFT(ByVal sitio As PointType, ByVal periodos() As Double, ByVal momento As Integer) As FTSitioSismo
         Dim np As Integer = NumPeriodos, nn As Integer = UBound(mvarNiveles)
-        Dim ft As New FTSitioSismo(mvarFundamental.GetZValue(sitio, TipoInterpolacion.BILINEAL), UBound(periodos), nn)
+        Dim ft As New FTSitioSismo(mvarFundamental.GetZValue(sitio, TipoInterpolacion.Bilineal), UBound(periodos), nn)
         ft.mvarNiveles = CType(mvarNiveles.Clone, Double())
         For n As Integer = 1 To nn
             Dim v(np) As Double
             For p As Integer = 1 To np
-                v(p) = mvarMallas(p, n, momento).GetZValue(sitio, TipoInterpolacion.BILINEAL)
+                v(p) = mvarMallas(p, n, momento).GetZValue(sitio, TipoInterpolacion.Bilineal)
             Next
             For i As Integer = 1 To UBound(periodos)
                 ft.mvarValores(i, n) = FTSitioSismo.Interpola(mvarPeriodos, v, periodos(i))

@@ -1,5 +1,5 @@
 Imports Crisis2008.NewAttenuation.AttenuationInterfaces
-Imports Crisis2008.NewAttenuation.Parameters
+Imports Crisis2008.Parametros.Parameters
 Imports Crisis2008.NewAttenuation.DimensionClasses
 Imports WELTEZO.RandomFunctions
 Imports Crisis2008.Seismicity
@@ -501,7 +501,7 @@ Namespace AttenuationClasses
             MyBase.mvarUserName = "Empty name"
             Dim Params2 As ParEnumerated
             Dim v As New Hashtable
-            Dim FHangin As New ParBoolean(mvarNombresParametros(1), True)
+            Dim FHangin As New ParBoolean(mvarNombresParametros(1), mvarNombresParametros(1), True)
             v.Clear()
             v.Add(0, "Rock or shallow soil")
             v.Add(1, "Deep soil")
@@ -587,7 +587,6 @@ Namespace AttenuationClasses
             Aux = InterExtraPolate(Period, Aux1, Lny1, Aux2, Lny2)
             ' Central leaves SacaAcel in cm/s/s and is rescaled here by UnitsCoefficient.
             Aux.Central = (Aux.Central) / Un
-            Aux.Tipo = TipoDistribucion.LogNormal
             ' Truncation at SigmaTruncation is applied last, after the unit rescaling.
             getAcceleration = Trunca(Aux, Sigma)
         End Function

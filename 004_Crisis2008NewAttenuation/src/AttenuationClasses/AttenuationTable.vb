@@ -3,7 +3,7 @@ Option Explicit On
 Imports Crisis.Geometry
 Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports Crisis2008.Seismicity
-Imports Crisis2008.NewAttenuation.Parameters
+Imports Crisis2008.Parametros.Parameters
 Imports Crisis2008.Text
 Imports WELTEZO.RandomFunctions
 Imports System.IO
@@ -47,7 +47,7 @@ Public Class AttenuationTable
         Dim fil As New ArrayList
         fil.Add("*.atn")
         fil.Add("*.asc")
-        param = New ParFile("Attenuation Table", "Empty", fil)
+        param = New ParFile("Attenuation Table", "Empty", "Attenuation Table", fil)
         mvarParameters.Add(param.Name, param)
         ' The sigma truncation parameter is removed here. Truncation instead uses the per-period
         ' WAmax values from the table.
@@ -76,7 +76,7 @@ Public Class AttenuationTable
             Return TectonicRegime.CRISIS_Models
         End Get
     End Property
-    Public ReadOnly Property ShortName() As String
+    Public ReadOnly Property ShortName() As String Implements AttenuationInterfaces.IAttenuationModel.ShortName
         Get
             Return "Attenuation Table"
         End Get
@@ -106,7 +106,7 @@ Public Class AttenuationTable
         Dim Sa As WELTEZO.RandomFunctions.VariableAleatoria
         Dim WAm As Double
 
-        Sa = New VariableAleatoria
+        Sa = New VariableAleatoria(TipoDistribucion.Normal, 0, 1)
         SacaPeriodosInterpolacion(Period, T1, T2, IT1, IT2)
 
         Saz1 = SacaAceleracion(IT1, Site, hypocenter)
@@ -392,7 +392,7 @@ Public Class AttenuationTable
         Dim imagnitud, ir As Integer
         Dim tmpmag, tmpr, difmag, difr As Double
         Dim Aceleracion As WELTEZO.RandomFunctions.VariableAleatoria
-        Aceleracion = New VariableAleatoria
+        Aceleracion = New VariableAleatoria(Me.ResidualDistribution, 0, 1)
         
         r = Foco.GetDistance(Sitio, mvarTipoDis)
         prof = Foco.GetProf(Sitio)
@@ -449,7 +449,6 @@ Public Class AttenuationTable
             ' the dispersion.
             Aceleracion.Dispersion = (1.0# - AM1) * mvarSla(IT).Value(imagnitud, 0) + AM1 * mvarSla(IT).Value(imagnitud + 1, 0)
         End If
-        Aceleracion.Tipo = Me.ResidualDistribution
         Return Aceleracion
 
     End Function

@@ -1,7 +1,8 @@
 Imports Crisis.Geometry
 Imports WELTEZO.MiniGraph
 Imports Crisis2008.NewAttenuation.AttenuationInterfaces
-Imports Crisis2008.NewAttenuation.Parameters
+Imports Crisis2008.Parametros.Interfases
+Imports Crisis2008.Parametros.Parameters
 Imports Crisis2008.Seismicity
 Imports WELTEZO.RandomFunctions
 Imports Crisis2008.NewSourceGeometry
@@ -15,7 +16,7 @@ Namespace AttenuationClasses
     ''' </summary>
     ''' <remarks>This class is not CSLA-compliant</remarks>
     <Serializable()> Public MustInherit Class BaseAttenuation
-        Implements IOuterAttenuationModel
+        Implements IOuterAttenuationModel, IAttenuationModel
 
 
         Protected mvarPeriodo As Double()
@@ -42,11 +43,8 @@ Namespace AttenuationClasses
 
 #Region " Methods that implement IAttenuation Model interface"
 
-        Public Overridable Function GetProbAttenuationCurve(ByVal Period As Double, ByVal Mag As Double, ByVal depth As Double, ByVal Nr As Integer) As ProbCurve() Implements AttenuationInterfaces.IOuterAttenuationModel.GetProbAttenuationCurve
+        Public Overridable Function GetProbAttenuationCurve(ByVal Period As Double, ByVal Mag As Double, ByVal depth As Double, ByVal Nr As Integer, Optional ByVal NormalVector As PointType = Nothing, Optional ByVal RuptureSize As Double = 0, Optional ByVal XDistance As TipoDistancia? = Nothing) As ProbCurve() Implements AttenuationInterfaces.IOuterAttenuationModel.GetProbAttenuationCurve
 
-            ' BaseAttenuation implements only IOuterAttenuationModel, so this conversion works
-            ' only when the derived class also implements IAttenuationModel; otherwise it fails at
-            ' run time.
             Dim MyModel As IAttenuationModel = Me
 
             ' Set number of points of which the curve will consist
@@ -106,31 +104,36 @@ Namespace AttenuationClasses
 
             'creates the hypocenter
             Dim ptHypo As New Hypocenter
-            ptHypo.FillHypoGeometry(tr, ipcenter, 1, TipoRuptura.Point, 0, 0)
+            If NormalVector Is Nothing Then
+                ptHypo.FillHypoGeometry(tr, ipcenter, 1, TipoRuptura.Point, 0, 0)
+            Else
+                ptHypo.FillHypoGeometry(NormalVector.GetUnitVectorsFromNormal(), ipcenter, 1, TipoRuptura.Area, 0, 1)
+            End If
 
             ptHypo.SetMagnitude(Mag) 'Magnitude
-            ptHypo.SetRuptureSize(0) 'Wells & Coopersmith
+            ptHypo.SetRuptureSize(RuptureSize) 'Wells & Coopersmith
 
             For i As Integer = 1 To NPTOS
 
                 ProbAttenCurva(i) = New ProbCurve
                 ' The site lies on the x-axis at this offset and the hypocenter at depth. X comes
-                ' from GetDistance in the model's own metric, so it can differ from the offset.
+                ' from GetDistance in XDistance (the model's own metric if none is given), so it can
+                ' differ from the offset.
                 Dim ipSite As New PointType(Math.Exp(LogR1 + (i - 1) * Iint), 0, 0)
-                ProbAttenCurva(i).X = ptHypo.GetDistance(ipSite, MyModel.DistanceType)
+                ProbAttenCurva(i).X = ptHypo.GetDistance(ipSite, XDistance.GetValueOrDefault(MyModel.DistanceType))
 
                 ' Periods outside the table likewise get an empty VariableAleatoria.
                 If IsValidPeriod(Period) Then
                     ProbAttenCurva(i).A = MyModel.getAcceleration(Period, ipSite, ipSite, ptHypo)
                 Else
-                    ProbAttenCurva(i).A = New VariableAleatoria
+                    ProbAttenCurva(i).A = New VariableAleatoria(TipoDistribucion.Normal, 0, 1)
                 End If
             Next
 
             Return ProbAttenCurva
         End Function
 
-        Public Overridable Function GetProbSpectrum(ByVal Magnitude As Double, ByVal Distance As Double, ByVal Depth As Double, ByVal Periods() As Double) As ProbCurve() Implements AttenuationInterfaces.IOuterAttenuationModel.GetProbSpectrum
+        Public Overridable Function GetProbSpectrum(ByVal Magnitude As Double, ByVal Distance As Double, ByVal Depth As Double, ByVal Periods() As Double, Optional ByVal NormalVector As PointType = Nothing, Optional ByVal RuptureSize As Double = 0) As ProbCurve() Implements AttenuationInterfaces.IOuterAttenuationModel.GetProbSpectrum
             Dim MyModel As IAttenuationModel = Me
 
 
@@ -138,6 +141,8 @@ Namespace AttenuationClasses
             Dim SiteKn As PointType
 
             GetHypocenterAndSite(Magnitude, Distance, Depth, MyModel.MinimumValidDistance, MyModel.DistanceType, H, SiteKn)
+            If NormalVector IsNot Nothing Then H.FillHypoGeometry(NormalVector.GetUnitVectorsFromNormal(), H.CentroKn, 1, TipoRuptura.Area, 1, 1)
+            H.SetRuptureSize(RuptureSize)
 
             ' Periods is read from index 1 to its upper bound. Periods(0) is skipped and Curve(0)
             ' stays Nothing.
@@ -153,7 +158,7 @@ Namespace AttenuationClasses
                 If Periods(i) >= MinValidPeriod And Periods(i) <= MaxValidPeriod Then
                     Curve(i).A = MyModel.getAcceleration(Periods(i), SiteKn, SiteKn, H)
                 Else
-                    Curve(i).A = New VariableAleatoria
+                    Curve(i).A = New VariableAleatoria(TipoDistribucion.Normal, 0, 1)
                 End If
             Next
             Return Curve
@@ -206,7 +211,7 @@ Namespace AttenuationClasses
         ''' <summary>
         ''' Code to check the coherency of Seismicity, Geometry and AttenuationModel
         ''' </summary>
-        Public Overridable Function CheckCoherencyGeometrySeismicityAttenuation(ByVal source As IGeometry, ByVal seism As ISeismicity) As ArrayList Implements AttenuationInterfaces.IOuterAttenuationModel.CheckCoherencyGeometrySeismicityAttenuation
+        Public Overridable Function CheckCoherencyGeometrySeismicityAttenuation(ByVal source As IGeometry, ByVal seism As ISeismicity, ByVal OnlyClasses As Boolean) As ArrayList Implements AttenuationInterfaces.IOuterAttenuationModel.CheckCoherencyGeometrySeismicityAttenuation
 
 
             Dim errores As New ArrayList
@@ -227,16 +232,19 @@ Namespace AttenuationClasses
                     Select Case source.MyClassName
 
                         Case "GeometryArea"
+                            If OnlyClasses Then Exit Select
                             numSources1 = seism.GetSeismicityParameter("NumSources")
                             If numSources1 <> 1 Then
                                 errores.Add("Area /Generalized Poisson is valid only with NumSources=1 in seismicity file")
                             End If
                         Case "GeometryLine"
+                            If OnlyClasses Then Exit Select
                             numSources2 = seism.GetSeismicityParameter("NumSources")
                             If numSources2 <> 1 Then
                                 errores.Add("Line /Generalized Poisson is valid only with NumSources=1 in seismicity file")
                             End If
                         Case "GeometrySSG"
+                            If OnlyClasses Then Exit Select
                             numSources4 = seism.GetSeismicityParameter("NumSources")
                             ' For GeometrySSG the geometry's vertex count is compared with
                             ' NumSources and the two must be equal.
@@ -291,21 +299,24 @@ Namespace AttenuationClasses
                     End Select
 
                 Case "Crisis2008.Seismicity.GeneralizedNP"
-                    ' NumSources is read for every GeneralizedNP case, including grid geometry,
-                    ' which is rejected regardless.
-                    numSources3 = seism.GetSeismicityParameter("NumSources")
+                    ' Unless OnlyClasses, NumSources is read for every GeneralizedNP case, including
+                    ' grid geometry, which is rejected regardless.
+                    If Not OnlyClasses Then numSources3 = seism.GetSeismicityParameter("NumSources")
                     Select Case source.MyClassName
                         Case "GeometryArea"
+                            If OnlyClasses Then Exit Select
                             If numSources3 <> 1 Then
 
                                 errores.Add("When using areas, lines or simple points, the number of probability groups (sources) in the NPS file must be 1")
                             End If
                         Case "GeometryLine"
+                            If OnlyClasses Then Exit Select
                             If numSources3 <> 1 Then
                                 errores.Add("When using areas, lines or simple points, the number of probability groups (sources) in the NPS file must be 1")
                             End If
 
                         Case "GeometrySSG"
+                            If OnlyClasses Then Exit Select
                             If source.NumVertex <> numSources3 Then
                                 errores.Add("The number of sources in geometry file is not equal to the number of sources in seismicity file")
 
@@ -326,6 +337,7 @@ Namespace AttenuationClasses
                         Case "GeometrySSG"
                             errores.Add("Smoothed geometry is incompatible with gridded seismicity")
                         Case "GeometryGrid"
+                            If OnlyClasses Then Exit Select
                             Dim gh1 As GridHeader
                             Dim gh2 As GridHeader
                             ' The geometry header is read under the key GridHeader and the
@@ -349,7 +361,8 @@ Namespace AttenuationClasses
 
         Public Overridable Function DrawModelCurve(ByVal Magnitude As Double, ByVal Period As Double, ByVal Depth As Double, _
                                                    ByVal width As Integer, ByVal height As Integer, ByRef errors As ArrayList, _
-                                                   ByVal fileBaseName As String) As System.Drawing.Bitmap Implements AttenuationInterfaces.IOuterAttenuationModel.DrawModelCurve
+                                                   ByVal fileBaseName As String, ByVal NormalVector As PointType, ByVal RuptureSize As Double, _
+                                                   ByVal XDistance As TipoDistancia) As System.Drawing.Bitmap Implements AttenuationInterfaces.IOuterAttenuationModel.DrawModelCurve
 
             ' errors must already exist. Clear runs before the Try, so a Nothing list raises
             ' instead of being reported.
@@ -376,7 +389,7 @@ Namespace AttenuationClasses
                 Dim Formato As String
 
                 'adquires the probabilistic curve
-                Dim probCurv() As ProbCurve = MyModel.GetProbAttenuationCurve(Period, Magnitude, Depth, N)
+                Dim probCurv() As ProbCurve = MyModel.GetProbAttenuationCurve(Period, Magnitude, Depth, N, NormalVector, RuptureSize, XDistance)
 
                 For i As Integer = 1 To N
                     R(i) = probCurv(i).X
@@ -392,7 +405,7 @@ Namespace AttenuationClasses
                 ' DibujaEnBM flag. Normal uses one decimal for intensity; every other type uses
                 ' scientific notation.
                 Select Case MyModel.ResidualDistribution
-                    Case TipoDistribucion.LogLaplace, TipoDistribucion.LogNormal, TipoDistribucion.LogWeibull
+                    Case TipoDistribucion.LogNormal
                         pDeceed = True
                         Formato = "0E+00"
                     Case TipoDistribucion.Normal
@@ -406,7 +419,7 @@ Namespace AttenuationClasses
 
                 ' create the graph
 
-                Dim Graf As New MiniGRAPH(2, Color.Chocolate, Color.Beige, "0E+00", Formato, MyModel.DistanceType.ToString & " " & "Distance (Km)", "Intensity")
+                Dim Graf As New MiniGRAPH(2, Color.Chocolate, Color.Beige, "0E+00", Formato, XDistance.ToString & " " & "Distance (Km)", "Intensity")
 
                 Dim Cur1 As New Curva(2, Color.Red)
                 Dim Cur2 As New Curva(1, Color.Green)
@@ -439,7 +452,8 @@ Namespace AttenuationClasses
 
         Public Overridable Function DrawSpectrum(ByVal Magnitude As Double, ByVal Distance As Double, ByVal depth As Double, _
                                                 ByVal Periods() As Double, ByVal width As Integer, ByVal height As Integer, _
-                                                 ByRef errores As ArrayList, ByVal fileBaseName As String) As System.Drawing.Bitmap Implements AttenuationInterfaces.IOuterAttenuationModel.DrawSpectrum
+                                                 ByRef errores As ArrayList, ByVal fileBaseName As String, ByVal NormalVector As PointType, _
+                                                 ByVal RuptureSize As Double) As System.Drawing.Bitmap Implements AttenuationInterfaces.IOuterAttenuationModel.DrawSpectrum
 
             errores.Clear()
 
@@ -457,7 +471,7 @@ Namespace AttenuationClasses
                 Dim MyModel As IAttenuationModel = Me
 
                 'adquires the probabilistic espectrum curve
-                Dim Curve() As ProbCurve = GetProbSpectrum(Magnitude, Distance, depth, Periods)
+                Dim Curve() As ProbCurve = GetProbSpectrum(Magnitude, Distance, depth, Periods, NormalVector, RuptureSize)
 
 
                 ' N equals UBound(Periods), and Periods itself supplies the x values, so both
@@ -508,6 +522,104 @@ Namespace AttenuationClasses
 
         End Function
 
+        ''' <summary>
+        ''' Evaluates getAccelerationIndexedPeriod at the tabulated periods around Period and
+        ''' interpolates between them; then the median is divided by the units coefficient and the
+        ''' result truncated with the sigma truncation parameter.
+        ''' </summary>
+        Public Overridable Function getAcceleration(ByVal Period As Double, ByVal SiteKn As PointType, ByVal SiteInDegrees As PointType, ByVal hypocenter As Hypocenter) As VariableAleatoria Implements IAttenuationModel.getAcceleration
+            Dim T1, T2 As Double
+            Dim I1, I2 As Integer
+            SacaPeriodosInterpolacion(Period, T1, T2, I1, I2)
+            Dim VA As VariableAleatoria = getAccelerationIndexedPeriod(I1, SiteKn, hypocenter)
+            If I1 <> I2 Then VA = InterExtraPolate(Period, VA, T1, getAccelerationIndexedPeriod(I2, SiteKn, hypocenter), T2)
+            VA.Central = VA.Central / UnitsCoefficient
+            Return Trunca(VA, SigmaTruncation)
+        End Function
+
+        ''' <summary>
+        ''' Models tabulated by period override this; the others override getAcceleration.
+        ''' </summary>
+        Public Overridable Function getAccelerationIndexedPeriod(ByVal I As Integer, ByVal Site As PointType, ByVal hypocenter As Hypocenter) As VariableAleatoria Implements IAttenuationModel.getAccelerationIndexedPeriod
+            Throw New NotImplementedException(Me.GetType.Name & " has no getAccelerationIndexedPeriod")
+        End Function
+
+        Public ReadOnly Property BriefDescription() As String Implements IAttenuationModel.BriefDescription
+            Get
+                Return "Not available"
+            End Get
+        End Property
+
+        Public ReadOnly Property MinimumValidDistance() As Double Implements IAttenuationModel.MinimumValidDistance
+            Get
+                Return 0
+            End Get
+        End Property
+
+        Public ReadOnly Property TruncationCoefficients() As String Implements IAttenuationModel.TruncationCoefficients
+            Get
+                Return CStr(SigmaTruncation)
+            End Get
+        End Property
+
+#End Region
+
+#Region " Members each model class implements itself "
+
+        Private ReadOnly Property DistanceType() As TipoDistancia Implements IAttenuationModel.DistanceType
+            Get
+                Throw New NotImplementedException(Me.GetType.Name & ".DistanceType")
+            End Get
+        End Property
+
+        Private ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements IAttenuationModel.TectonicRegion
+            Get
+                Throw New NotImplementedException(Me.GetType.Name & ".TectonicRegion")
+            End Get
+        End Property
+
+        Private ReadOnly Property OriginalUnits() As String Implements IAttenuationModel.OriginalUnits
+            Get
+                Throw New NotImplementedException(Me.GetType.Name & ".OriginalUnits")
+            End Get
+        End Property
+
+        Private ReadOnly Property MaximumValidDistance() As Double Implements IAttenuationModel.MaximumValidDistance
+            Get
+                Throw New NotImplementedException(Me.GetType.Name & ".MaximumValidDistance")
+            End Get
+        End Property
+
+        Private ReadOnly Property MinimumValidMagnitude() As Double Implements IAttenuationModel.MinimumValidMagnitude
+            Get
+                Throw New NotImplementedException(Me.GetType.Name & ".MinimumValidMagnitude")
+            End Get
+        End Property
+
+        Private ReadOnly Property MaximumValidMagnitude() As Double Implements IAttenuationModel.MaximumValidMagnitude
+            Get
+                Throw New NotImplementedException(Me.GetType.Name & ".MaximumValidMagnitude")
+            End Get
+        End Property
+
+        Private ReadOnly Property ShortName() As String Implements IAttenuationModel.ShortName
+            Get
+                Throw New NotImplementedException(Me.GetType.Name & ".ShortName")
+            End Get
+        End Property
+
+        Private ReadOnly Property PhysicalDimension() As DimensionClasses.Dimensione Implements IAttenuationModel.PhysicalDimension
+            Get
+                Throw New NotImplementedException(Me.GetType.Name & ".PhysicalDimension")
+            End Get
+        End Property
+
+        Private ReadOnly Property ResidualDistribution() As TipoDistribucion Implements IAttenuationModel.ResidualDistribution
+            Get
+                Throw New NotImplementedException(Me.GetType.Name & ".ResidualDistribution")
+            End Get
+        End Property
+
 #End Region
 
         ''' <summary>
@@ -527,7 +639,7 @@ Namespace AttenuationClasses
             Return res
         End Function
 
-        Public ReadOnly Property Parameter(ByVal key As String) As IParameter
+        Public ReadOnly Property Parameter(ByVal key As String) As IParameter Implements IAttenuationModel.Parameter
             Get
                 If mvarParameters.ContainsKey(key) Then
                     Return CType(mvarParameters(key), IParameter)
@@ -715,53 +827,39 @@ Namespace AttenuationClasses
 
             Dim newAccel As VariableAleatoria = acelOriginal
             Dim sigmaTruncation As Double = truncParameter
+            Dim Xmin As Double = newAccel.Xmin, Xmax As Double = newAccel.Xmax
 
 
-            ' Zero clears Truncada and leaves Xmin and Xmax as they were.
-            If sigmaTruncation = 0 Then
-                newAccel.Truncada = False
-
-                'truncamiento unilateral hacia la derecha
-            ElseIf sigmaTruncation > 0 Then
-                newAccel.Truncada = True
-                With newAccel
-                    Select Case .Tipo
-                        Case TipoDistribucion.LogLaplace _
-                        , TipoDistribucion.LogNormal, TipoDistribucion.LogWeibull
-                            .Xmin = 0
-                        Case TipoDistribucion.Normal
-                            .Xmin = acelOriginal.Central - 10 * acelOriginal.Dispersion
-                    End Select
-                    ' A positive value is an absolute cap in the model's units: the value divided
-                    ' by the units coefficient. For example, 1.5 with coefficient 10 caps at 0.15.
-                    ' For types other than the four listed, Xmin keeps its previous value.
-                    .Xmax = truncParameter / UnitsCoefficient
-                End With
+            'truncamiento unilateral hacia la derecha
+            If sigmaTruncation > 0 Then
+                Select Case newAccel.Tipo
+                    Case TipoDistribucion.LogNormal
+                        Xmin = 0
+                    Case TipoDistribucion.Normal
+                        Xmin = acelOriginal.Central - 10 * acelOriginal.Dispersion
+                End Select
+                ' A positive value is an absolute cap in the model's units: the value divided
+                ' by the units coefficient. For example, 1.5 with coefficient 10 caps at 0.15.
+                ' For types other than the two listed, Xmin keeps its previous value.
+                Xmax = truncParameter / UnitsCoefficient
 
             ElseIf sigmaTruncation < 0 Then
-                newAccel.Truncada = True
-                With newAccel
-                    ' A negative value caps at |value| dispersions above the central value; the
-                    ' lower bound is 0 for the logarithmic types.
-                    Select Case .Tipo
-                        Case TipoDistribucion.LogNormal
-                            .Xmin = 0
-                            ' For LogNormal the cap is also limited to 1.
-                            .Xmax = Math.Min(1, acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion)
-                        Case TipoDistribucion.LogWeibull
-                            .Xmin = 0
-                            .Xmax = acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion
-                        Case TipoDistribucion.LogLaplace
-                            .Xmin = 0
-                            ' For LogLaplace the cap is multiplicative: value -2, dispersion 0.5
-                            ' and central 0.2 give 0.2·e ≈ 0.54.
-                            .Xmax = Math.Exp(Math.Abs(truncParameter) * acelOriginal.Dispersion) * acelOriginal.Central
-                        Case TipoDistribucion.Normal
-                            .Xmin = acelOriginal.Central - 10 * acelOriginal.Dispersion
-                            .Xmax = acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion
-                    End Select
-                End With
+                ' A negative value caps at |value| dispersions above the central value; the
+                ' lower bound is 0 for the logarithmic type.
+                Select Case newAccel.Tipo
+                    Case TipoDistribucion.LogNormal
+                        Xmin = 0
+                        ' For LogNormal the cap is also limited to 1.
+                        Xmax = Math.Min(1, acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion)
+                    Case TipoDistribucion.Normal
+                        Xmin = acelOriginal.Central - 10 * acelOriginal.Dispersion
+                        Xmax = acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion
+                End Select
             End If
+            ' Zero clears Truncada and leaves Xmin and Xmax as they were.
+            With newAccel
+                .Llena(.Central, .Dispersion, Xmin, Xmax, .Peso, .Tipo, sigmaTruncation <> 0)
+            End With
             Return newAccel
         End Function
 

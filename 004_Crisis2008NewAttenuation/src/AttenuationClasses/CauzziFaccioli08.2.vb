@@ -1,5 +1,6 @@
 Imports Crisis2008.NewAttenuation.DimensionClasses
-Imports Crisis2008.NewAttenuation.Parameters
+Imports Crisis2008.Parametros.Interfases
+Imports Crisis2008.Parametros.Parameters
 Imports WELTEZO.RandomFunctions
 Imports CrisisSpectral = Crisis2008.NewAttenuation
 
@@ -481,12 +482,12 @@ Namespace AttenuationClasses
             '****************************************************
             ' SACAMOS EL DAMPING
             '****************************************************
-            paramDamping = get_Parameter(nomParDamping).Value
+            paramDamping = Parameter(nomParDamping).Value
             ' SacaAcel reads these fields, so they must be set before it runs. They are reloaded
             ' on every call, so a parameter change applies from the next call on.
-            paramSoilType = get_Parameter(nomParSoil).Value
-            paramFaultType = get_Parameter(nomParFault).Value
-            paramVs30 = get_Parameter(nomParVS30).Value
+            paramSoilType = Parameter(nomParSoil).Value
+            paramFaultType = Parameter(nomParFault).Value
+            paramVs30 = Parameter(nomParVS30).Value
             '****************************************************
 
             Dim PeriodoMenor, PeriodoMayor As Integer
@@ -508,9 +509,6 @@ Namespace AttenuationClasses
             ' SacaAcel returns cm/s/s, as OriginalUnits reports. Dividing by UnitsCoefficient
             ' converts to the output units before truncation.
             SaSalida.Central = SaSalida.Central / Conversion
-            ' Tipo is set again so the value passed to Trunca is lognormal, whatever
-            ' InterExtraPolate returned.
-            SaSalida.Tipo = TipoDistribucion.LogNormal
             'sin coeficientes malos
             Return Trunca(SaSalida, ValorTrunca)
 

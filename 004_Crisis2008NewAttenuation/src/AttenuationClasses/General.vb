@@ -8,6 +8,7 @@ Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports WELTEZO.RandomFunctions
 Imports WELTEZO.MiniGraph
 Imports Crisis.Graph2
+Imports Crisis2008.Parametros
 
 Namespace AttenuationClasses
     ''' <summary>
@@ -64,7 +65,7 @@ Namespace AttenuationClasses
             a.Add("*.gaf")
             ' This parameter name is the key that FileName, ReadHeader and OpenRead look up.
             ' "Empty" is its initial value.
-            p = New Parameters.ParFile("Generalized attenuation file", "Empty", a)
+            p = New Parameters.ParFile("Generalized attenuation file", "Empty", "Generalized attenuation file", a)
             mvarParameters.Add(p.Name, p)
 
         End Sub
@@ -81,14 +82,19 @@ Namespace AttenuationClasses
         Public Overrides Function GetProbAttenuationCurve(ByVal Period As Double, _
                                                        ByVal Mag As Double, _
                                                        ByVal depth As Double, _
-                                                       ByVal Nr As Integer) As ProbCurve()
+                                                       ByVal Nr As Integer, _
+                                                       Optional ByVal NormalVector As PointType = Nothing, _
+                                                       Optional ByVal RuptureSize As Double = 0, _
+                                                       Optional ByVal XDistance As TipoDistancia? = Nothing) As ProbCurve()
             Return Nothing
         End Function
 
         Public Overrides Function GetProbSpectrum(ByVal Magnitude As Double, _
                                                   ByVal Distance As Double, _
                                                   ByVal Depth As Double, _
-                                                  ByVal Periods As Double()) As ProbCurve()
+                                                  ByVal Periods As Double(), _
+                                                  Optional ByVal NormalVector As PointType = Nothing, _
+                                                  Optional ByVal RuptureSize As Double = 0) As ProbCurve()
             Return Nothing
         End Function
 
@@ -99,7 +105,9 @@ Namespace AttenuationClasses
                                                ByVal width As Integer, _
                                                ByVal height As Integer, _
                                                ByRef errors As ArrayList, _
-                                               ByVal fileBaseName As String) As System.Drawing.Bitmap
+                                               ByVal fileBaseName As String, _
+                                               ByVal NormalVector As PointType, _
+                                               ByVal RuptureSize As Double) As System.Drawing.Bitmap
 
             ' Generalized models have no spectrum plot. A placeholder graph with a remark is
             ' returned, saved as fileBaseName-SPC.bmp when a name is given, and errors is emptied.
@@ -123,7 +131,10 @@ Namespace AttenuationClasses
                                                  ByVal width As Integer, _
                                                  ByVal height As Integer, _
                                                  ByRef errors As ArrayList, _
-                                                 ByVal fileBaseName As String) As System.Drawing.Bitmap
+                                                 ByVal fileBaseName As String, _
+                                                 ByVal NormalVector As PointType, _
+                                                 ByVal RuptureSize As Double, _
+                                                 ByVal XDistance As TipoDistancia) As System.Drawing.Bitmap
 
 
             errors.Clear()
@@ -187,7 +198,7 @@ Namespace AttenuationClasses
 
         End Function
 
-        Public Overrides Function CheckCoherencyGeometrySeismicityAttenuation(ByVal source As NewSourceGeometry.IGeometry, ByVal seism As Seismicity.ISeismicity) As ArrayList
+        Public Overrides Function CheckCoherencyGeometrySeismicityAttenuation(ByVal source As NewSourceGeometry.IGeometry, ByVal seism As Seismicity.ISeismicity, ByVal OnlyClasses As Boolean) As ArrayList
 
             Dim res As New ArrayList
 
@@ -241,6 +252,7 @@ Namespace AttenuationClasses
                     Select Case source.MyClassName
 
                         Case "GeometryArea"
+                            If OnlyClasses Then Exit Select
                             Dim NumSources As Integer = seism.GetSeismicityParameter("NumSources")
                             Dim NumMagBins As Integer = seism.GetSeismicityParameter("NumMagBins")
                             Dim Magnitudes() As Double = seism.GetSeismicityParameter("Magnitudes")
@@ -261,6 +273,7 @@ Namespace AttenuationClasses
                             End If
 
                         Case "GeometryLine"
+                            If OnlyClasses Then Exit Select
                             Dim NumSources As Integer = seism.GetSeismicityParameter("NumSources")
                             Dim NumMagBins As Integer = seism.GetSeismicityParameter("NumMagBins")
                             Dim Magnitudes() As Double = seism.GetSeismicityParameter("Magnitudes")
@@ -289,6 +302,7 @@ Namespace AttenuationClasses
                     Select Case source.MyClassName
 
                         Case "GeometryArea"
+                            If OnlyClasses Then Exit Select
                             Dim NumSources As Integer = seism.GetSeismicityParameter("NumSources")
                             Dim NumMagBins As Integer = seism.GetSeismicityParameter("NumMagBins")
                             Dim Magnitudes() As Double = seism.GetSeismicityParameter("Magnitudes")
@@ -303,6 +317,7 @@ Namespace AttenuationClasses
                             End If
 
                         Case "GeometryLine"
+                            If OnlyClasses Then Exit Select
                             Dim NumSources As Integer = seism.GetSeismicityParameter("NumSources")
                             Dim NumMagBins As Integer = seism.GetSeismicityParameter("NumMagBins")
                             Dim Magnitudes() As Double = seism.GetSeismicityParameter("Magnitudes")
@@ -455,7 +470,7 @@ Namespace AttenuationClasses
 
                 mvarRandomType = br.ReadUInt32
                 Select Case mvarRandomType
-                    Case TipoDistribucion.LogGumbel, TipoDistribucion.LogNormal, TipoDistribucion.Poisson, TipoDistribucion.TruncatedExponential
+                    Case TipoDistribucion.LogNormal
                     Case Else
                         Return "Invalid random type in GAF file " & FileName & " : " & mvarRandomType
                 End Select
@@ -572,8 +587,8 @@ Namespace AttenuationClasses
 
             Dim px As PointType
             Dim result As VariableAleatoria
-            Dim para1 As VariableAleatoria
-            Dim para2 As VariableAleatoria
+            Dim para1 As New VariableAleatoria(mvarRandomType, 0, 1)
+            Dim para2 As New VariableAleatoria(mvarRandomType, 0, 1)
 
             ' Output nodes follow the grid of the first period and moment. Every grid is sampled
             ' at those node coordinates with cubic interpolation, not by node index.
@@ -731,7 +746,7 @@ Namespace AttenuationClasses
             End Get
         End Property
 
-        Public ReadOnly Property DistanceType() As Enumeraciones.TipoDistancia
+        Public ReadOnly Property DistanceType() As Enumeraciones.TipoDistancia Implements AttenuationInterfaces.IAttenuationModel.DistanceType
             Get
                 Return TipoDistancia.Generalized
             End Get
@@ -750,11 +765,11 @@ Namespace AttenuationClasses
 
             ' *** We interpolate the parameters
 
-            Dim result As New VariableAleatoria
+            Dim result As New VariableAleatoria(mvarRandomType, 0, 1)
 
             ' Sites outside the grid of the first period and moment skip interpolation. They
-            ' return the zero-initialised result, which still gets the file's distribution type
-            ' and the unit scaling below.
+            ' return the zero-initialised result, of the file's distribution type, with the unit
+            ' scaling below.
             If mvarCurrentScenario.Grid(1, 1).InsideGrid(SiteInDegrees) Then
 
                 Dim p1 As Integer, p2 As Integer
@@ -764,8 +779,8 @@ Namespace AttenuationClasses
                 ' to the one in GetGrid.
                 SacaPeriodosInterpolacion(Period, w2, w1, p2, p1)
 
-                Dim para1 As VariableAleatoria
-                Dim para2 As VariableAleatoria
+                Dim para1 As New VariableAleatoria(mvarRandomType, 0, 1)
+                Dim para2 As New VariableAleatoria(mvarRandomType, 0, 1)
 
                 para2.Central = mvarCurrentScenario.Grid(p2, 1).GetZValue(SiteInDegrees, TipoInterpolacion.Cubica)
                 para2.Dispersion = mvarCurrentScenario.Grid(p2, 2).GetZValue(SiteInDegrees, TipoInterpolacion.Cubica)
@@ -777,20 +792,14 @@ Namespace AttenuationClasses
 
             End If
 
-            result.Tipo = mvarRandomType
-
             Dim fact As Double = UnitsCoefficient
 
-            ' The central value is always divided by UnitsCoefficient. The dispersion is divided
-            ' too, except under LogGumbel, where it stays as read.
+            ' The central value and the dispersion are both divided by UnitsCoefficient.
             Select Case mvarRandomType
 
-                Case TipoDistribucion.Poisson, TipoDistribucion.LogNormal, TipoDistribucion.TruncatedExponential
+                Case TipoDistribucion.LogNormal
                     result.Central /= fact
                     result.Dispersion /= fact
-
-                Case TipoDistribucion.LogGumbel
-                    result.Central /= fact
 
             End Select
 

@@ -1,5 +1,6 @@
 Imports System.Math
 Imports WELTEZO.RandomFunctions
+Imports Crisis2008.Parametros
 
 
 Namespace AttenuationClasses
@@ -478,7 +479,7 @@ Namespace AttenuationClasses
 
             ' Read on every call, so a change to the parameter after construction affects the next
             ' evaluation. It has to come before SacaAcel, which uses it.
-            ParameterSoilType = CType(get_Parameter(mvarNombreParametro).Value, Double)
+            ParameterSoilType = CType(Parameter(mvarNombreParametro).Value, Double)
 
             'Constantes del modelo
             Dim LimAlto As Integer = 0
@@ -508,8 +509,6 @@ Namespace AttenuationClasses
             AccInterpolada = InterExtraPolate(Period, AccLimAlto, PeriodLimAlto, AccLimBajo, PeriodLimBajo)
             ' Convertimos a unidades de CRISIS (g)
             AccInterpolada.Central /= factor
-            ' Aseguramos que el tipo de distribución es LN
-            AccInterpolada.Tipo = TipoDistribucion.Lognormal
             ' Comprobamos que el valor es menor que el limite de truncado y Actualizamos el valor a devolver
             Return Trunca(AccInterpolada, SigmaAJUSTE)
 
@@ -595,7 +594,6 @@ Namespace AttenuationClasses
             ' Dispersion comes straight from the same row as the central value and is not scaled
             ' by anything here.
             Accel.Dispersion = Coef_Sigma(I)
-            Accel.Tipo = TipoDistribucion.Lognormal
 
             Return Accel
 
@@ -811,8 +809,6 @@ Namespace AttenuationClasses
             AccInterpolada = InterExtraPolate(Period, AccLimAlto, PeriodLimAlto, AccLimBajo, PeriodLimBajo)
             ' Convertimos a unidades de CRISIS (g)
             AccInterpolada.Central /= factor
-            ' Aseguramos que el tipo de distribución es LN
-            AccInterpolada.Tipo = TipoDistribucion.Lognormal
             ' Comprobamos que el valor es menor que el limite de truncado y Actualizamos el valor a devolver
             Return Trunca(AccInterpolada, SigmaAJUSTE)
 
@@ -911,7 +907,6 @@ Namespace AttenuationClasses
             ' Dispersion comes from the same row as the central value; depth, magnitude and
             ' distance do not affect it.
             Accel.Dispersion = Coef_Sigma(I)
-            Accel.Tipo = TipoDistribucion.Lognormal
             Return Accel
 
         End Function

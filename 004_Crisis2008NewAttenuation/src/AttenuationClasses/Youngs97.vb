@@ -1,13 +1,13 @@
 Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports WELTEZO.RandomFunctions
 Imports WELTEZO.RandomFunctions.ProbabilityFunctions
-Imports Crisis2008.NewAttenuation.ClassBehavior
+Imports Crisis2008.NewAttenuation.AttenuationClasses
 Imports Crisis2008.Seismicity.SeismicityClasses
 Imports System.Math
 Imports System.Runtime.InteropServices
 Imports Crisis2008.NewAttenuation.AttenuationInterfaces
 Imports Crisis.Geometry
-Imports Crisis2008.NewAttenuation.Parameters
+Imports Crisis2008.Parametros.Parameters
 Imports Crisis2008.NewAttenuation.DimensionClasses
 
 
@@ -18,7 +18,7 @@ Namespace AttenuationClasses
 ''' selects interface or intraslab events.
 ''' </summary>
 <Serializable()> Public Class Youngs97
-	Inherits ClassBehavior.BaseAttenuation
+	Inherits BaseAttenuation
 	Implements AttenuationInterfaces.IAttenuationModel
 
 	''' <summary>
@@ -285,10 +285,10 @@ Namespace AttenuationClasses
 		Dim UnitsFactor As Double = UnitsCoefficient
 
 		' Becomes the F factor, 0 or 1, multiplied into the median.
-		paramZt = CType(get_Parameter(mvarNombresParametros(1)).Value, Double)
+		paramZt = CType(Parameter(mvarNombresParametros(1)).Value, Double)
 		' For values other than 0 or 1, no branch in SacaAcel runs: LnACEL stays zero and the
 		' dispersion is not set.
-		paramSoilType = CType(get_Parameter(mvarNombresParametros(2)).Value, Integer)
+		paramSoilType = CType(Parameter(mvarNombresParametros(2)).Value, Integer)
 
 		agad = New VariableAleatoria(TipoDistribucion.LogNormal)
 		agai = New VariableAleatoria(TipoDistribucion.LogNormal)
@@ -299,7 +299,6 @@ Namespace AttenuationClasses
 		ag = InterExtraPolate(Period, agad, PIs, agai, PSD)
 
 		ag.Central = ag.Central / UnitsFactor
-		ag.Tipo = TipoDistribucion.LogNormal
 
 		Return Trunca(ag, SigmaTruncate)
 
@@ -341,7 +340,7 @@ Namespace AttenuationClasses
 	''' <summary>
 	''' Attenuation for Subduction barackground events
 	''' </summary>
-	Public ReadOnly Property BriefDescription() As String
+	Public ReadOnly Property BriefDescription() As String Implements AttenuationInterfaces.IAttenuationModel.BriefDescription
 		Get
 			Return "Ground-motion prediction model for subduction zone earthquakes (interface and intraslab) determined with world-wide data"
 		End Get
@@ -400,7 +399,6 @@ Namespace AttenuationClasses
 
 		' Exp undoes the natural log, and 981 converts g to cm/s/s to match OriginalUnits.
 		acel.Central = Math.Exp(LnACEL) * 981
-		acel.Tipo = TipoDistribucion.LogNormal
 
 		SacaAcel = acel
 

@@ -2,6 +2,7 @@ Imports Crisis2008.NewAttenuation.AttenuationClasses
 Imports System.IO
 Imports Crisis2008.Enumeraciones
 
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("CRISIS2012.Tests")>
 
 Namespace AttenuationInterfaces
 
@@ -75,6 +76,16 @@ Namespace AttenuationInterfaces
                 Throw New System.InvalidCastException("File " & inpath & " does not exist. CRISIS cannot continue")
             End If
 
+            LeeLista(inpath)
+
+        End Sub
+
+        ''' <summary>
+        ''' Adds the classes of a list file; each row whose class cannot be created is left out
+        ''' with a beep and named in the list returned.
+        ''' </summary>
+        Friend Shared Function LeeLista(ByVal inpath As String) As ArrayList
+            Dim rechazadas As New ArrayList
             Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(inpath)
                 MyReader.TextFieldType = FileIO.FieldType.Delimited
                 MyReader.Delimiters = New String() {","}
@@ -106,12 +117,14 @@ Namespace AttenuationInterfaces
                         clasesIncluidas.Add(currentRow(0), innerModel.ShortName)
                     Catch ex As Exception
                         Beep()
+                        rechazadas.Add(currentRow(0) & ": " & ex.Message)
                     End Try
 
                 End While
             End Using
+            Return rechazadas
 
-        End Sub
+        End Function
 
         ''' <summary>
         ''' Maps each accepted class name to its ShortName; the live table is returned, not a copy.

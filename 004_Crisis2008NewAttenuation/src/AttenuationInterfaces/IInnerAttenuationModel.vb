@@ -1,6 +1,5 @@
 Imports Crisis2008.NewAttenuation.AttenuationClasses
 Imports Crisis2008.NewAttenuation.DimensionClasses
-Imports Crisis2008.NewAttenuation.Parameters
 Imports WELTEZO.RandomFunctions
 Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports Crisis2008.Seismicity
@@ -21,11 +20,13 @@ Public Interface IInnerAttenuationModel
     ReadOnly Property OriginalUnits() As String
 
     ReadOnly Property MaximumValidDistance() As Double
+    ReadOnly Property MinimumValidDistance() As Double
 
     ReadOnly Property MinimumValidMagnitude() As Double
     ReadOnly Property MaximumValidMagnitude() As Double
 
     ReadOnly Property ShortName() As String
+    ReadOnly Property BriefDescription() As String
     ReadOnly Property PhysicalDimension() As Dimensione
 
     ReadOnly Property ResidualDistribution() As TipoDistribucion

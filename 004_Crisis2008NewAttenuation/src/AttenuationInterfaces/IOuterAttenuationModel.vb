@@ -1,5 +1,7 @@
 Imports System.Drawing
 Imports WELTEZO.MiniGraph
+Imports Crisis.Geometry
+Imports Crisis2008.Enumeraciones.Enumeraciones
 
 Namespace AttenuationInterfaces
 ''' <summary>
@@ -11,24 +13,31 @@ Public Interface IOuterAttenuationModel
 
     ' Used to consider the probabilistic curve(log-log) of attenuation
     ' without GAF's effects
-    Function GetProbAttenuationCurve(ByVal Period As Double, ByVal Mag As Double, ByVal depth As Double, ByVal Nr As Integer) As AttenuationClasses.ProbCurve()
+    ''' <summary>
+    ''' With a NormalVector the rupture is a plane of that normal and RuptureSize, otherwise a point;
+    ''' X is given in XDistance, by default the model's own distance type.
+    ''' </summary>
+    Function GetProbAttenuationCurve(ByVal Period As Double, ByVal Mag As Double, ByVal depth As Double, ByVal Nr As Integer, Optional ByVal NormalVector As PointType = Nothing, Optional ByVal RuptureSize As Double = 0, Optional ByVal XDistance As TipoDistancia? = Nothing) As AttenuationClasses.ProbCurve()
 
     ' Used to consider the probabilistic spectrum (lin-lin)
-    Function GetProbSpectrum(ByVal Magnitude As Double, ByVal Distance As Double, ByVal Depth As Double, ByVal Periods() As Double) As AttenuationClasses.ProbCurve()
+    Function GetProbSpectrum(ByVal Magnitude As Double, ByVal Distance As Double, ByVal Depth As Double, ByVal Periods() As Double, Optional ByVal NormalVector As PointType = Nothing, Optional ByVal RuptureSize As Double = 0) As AttenuationClasses.ProbCurve()
 
     ''' <summary>
     ''' errors is passed ByRef, so an implementation may replace the caller's list as well as add to
     ''' it.
     ''' </summary>
-    Function DrawModelCurve(ByVal Magnitude As Double, ByVal Period As Double, ByVal Depth As Double, ByVal width As Integer, ByVal height As Integer, ByRef errors As ArrayList, ByVal fileBaseName As String) As Bitmap
+    Function DrawModelCurve(ByVal Magnitude As Double, ByVal Period As Double, ByVal Depth As Double, ByVal width As Integer, ByVal height As Integer, ByRef errors As ArrayList, ByVal fileBaseName As String, ByVal NormalVector As PointType, ByVal RuptureSize As Double, ByVal XDistance As TipoDistancia) As Bitmap
 
     ''' <summary>
     ''' Takes the same ByRef errors list as DrawModelCurve, with one spectrum drawn over the given
     ''' Periods.
     ''' </summary>
-    Function DrawSpectrum(ByVal Magnitude As Double, ByVal Distance As Double, ByVal depth As Double, ByVal Periods() As Double, ByVal width As Integer, ByVal height As Integer, ByRef errors As ArrayList, ByVal fileBaseName As String) As Bitmap
+    Function DrawSpectrum(ByVal Magnitude As Double, ByVal Distance As Double, ByVal depth As Double, ByVal Periods() As Double, ByVal width As Integer, ByVal height As Integer, ByRef errors As ArrayList, ByVal fileBaseName As String, ByVal NormalVector As PointType, ByVal RuptureSize As Double) As Bitmap
 
-    Function CheckCoherencyGeometrySeismicityAttenuation(ByVal source As Crisis2008.NewSourceGeometry.IGeometry, ByVal seism As Crisis2008.Seismicity.ISeismicity) As ArrayList
+    ''' <summary>
+    ''' With OnlyClasses only the kinds of geometry and seismicity are checked, not their data.
+    ''' </summary>
+    Function CheckCoherencyGeometrySeismicityAttenuation(ByVal source As Crisis2008.NewSourceGeometry.IGeometry, ByVal seism As Crisis2008.Seismicity.ISeismicity, ByVal OnlyClasses As Boolean) As ArrayList
 
     Property UserName() As String
 
