@@ -1,0 +1,78 @@
+Imports Crisis.Geometry
+Imports Crisis2008.NewSourceGeometry
+Imports Crisis2008.Seismicity
+Imports Crisis2008.Enumeraciones.Enumeraciones
+Imports Crisis2008.Exceptions
+Imports Xunit
+
+Public Class SourceGeometryTests
+    Private Shared Function Fuente(ByVal g As BaseGeometry, ByVal ParamArray v() As PointType) As IGeometry
+        Dim p As New Poligono(0)
+        For Each q As PointType In v
+            p.AddVertex(q)
+        Next
+        g.LoadData(New Hashtable From {{"Vertex", p}}, "")
+        Dim geo As IGeometry = CType(g, IGeometry)
+        Assert.Empty(geo.Validate())
+        Return geo
+    End Function
+
+    ''' <summary>The weights add up to 1 and their weighted centre is the source's centroid.</summary>
+    Private Shared Sub CubrenLaFuente(ByVal focos As List(Of Hypocenter), ByVal centroide As PointType)
+        Dim peso As Double = 0, c As New PointType(0, 0, 0)
+        For Each h As Hypocenter In focos
+            peso += h.Peso
+            c += h.CentroKn * h.Peso
+        Next
+        Assert.Equal(1.0, peso, 9)
+        Assert.Equal(0.0, (c - centroide).Magnitud, 6)
+    End Sub
+
+    <Fact>
+    Public Sub AreaIsDividedFinerNearTheSiteAndKeptWholeFarAway()
+        Dim a As IGeometry = Fuente(New GeometryArea, New PointType(-99, 19, 10), New PointType(-98.8, 19, 10), New PointType(-98.8, 19.2, 10), New PointType(-99, 19.2, 10))
+        Dim sitio As New PointType(a.KNCentroid.x + 5, a.KNCentroid.y, 0)
+        Dim focos As List(Of Hypocenter) = a.getUniformFocii(Nothing, sitio, 500, 2, 3, False)
+        CubrenLaFuente(focos, a.KNCentroid)
+        Dim porDistancia = focos.OrderBy(Function(h) (h.CentroKn - sitio).Magnitud).ToList
+        Assert.True(porDistancia.First.Peso < porDistancia.Last.Peso)
+        ' A far site gets the two triangles whole; beyond Rmax it gets nothing.
+        Dim lejos As New PointType(2000, 0, 0)
+        focos = a.getUniformFocii(Nothing, lejos, 5000, 2, 3, False)
+        Assert.Equal(2, focos.Count)
+        CubrenLaFuente(focos, a.KNCentroid)
+        Assert.Empty(a.getUniformFocii(Nothing, lejos, 1000, 2, 3, False))
+    End Sub
+
+    <Fact>
+    Public Sub LineGivesItsClosestPointAndFociAlongIt()
+        Dim l As IGeometry = Fuente(New GeometryLine, New PointType(-99, 19, 10), New PointType(-98, 19, 10))
+        Dim sitio As New PointType(50, 30, 0)
+        Dim p As PointType = l.getClosestSite(sitio, TipoDistancia.Focal)
+        Assert.Equal(Math.Sqrt(30 ^ 2 + 10 ^ 2), (p - sitio).Magnitud, 9)
+        Assert.Equal(0.0, (l.getClosestHypocenter(sitio).CentroKn - p).Magnitud, 9)
+        CubrenLaFuente(l.getUniformFocii(Nothing, sitio, 500, 1, 3, False), l.KNCentroid)
+    End Sub
+
+    <Fact>
+    Public Sub AreaWithTooFewVerticesIsRefused()
+        Dim g As New GeometryArea
+        Dim p As New Poligono(0)
+        p.AddVertex(New PointType(0, 0, 5))
+        p.AddVertex(New PointType(1, 0, 5))
+        Assert.Throws(Of CrisisException)(Sub() g.LoadData(New Hashtable From {{"Vertex", p}}, ""))
+        Assert.Equal(3, CType(g, IGeometry).NumVertex)
+    End Sub
+
+    <Fact>
+    Public Sub ShippedListLoadsTheFiveGeometries()
+        ' Rows as GeometryFactory reads them: TypeName,AssemblyName.
+        Dim nombres As New List(Of String)
+        For Each fila As String In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CrisisGeometries.ini"))
+            Dim campos() As String = fila.Split(","c)
+            nombres.Add(CType(Activator.CreateInstance(campos(1), campos(0)).Unwrap, IGeometry).ShortName)
+        Next
+        nombres.Sort(StringComparer.Ordinal)
+        Assert.Equal({"Area", "AreaPlanes", "Grid", "Line", "SSG"}, nombres.ToArray)
+    End Sub
+End Class
