@@ -66,11 +66,9 @@ Public Class SourceGeometryTests
 
     <Fact>
     Public Sub ShippedListLoadsTheFiveGeometries()
-        ' Rows as GeometryFactory reads them: TypeName,AssemblyName.
         Dim nombres As New List(Of String)
-        For Each fila As String In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CrisisGeometries.ini"))
-            Dim campos() As String = fila.Split(","c)
-            nombres.Add(CType(Activator.CreateInstance(campos(1), campos(0)).Unwrap, IGeometry).ShortName)
+        For Each e As DictionaryEntry In GeometryFactory.ClasesIncluidas
+            nombres.Add(GeometryFactory.getGeometry(CStr(e.Key)).ShortName)
         Next
         nombres.Sort(StringComparer.Ordinal)
         Assert.Equal({"Area", "AreaPlanes", "Grid", "Line", "SSG"}, nombres.ToArray)
