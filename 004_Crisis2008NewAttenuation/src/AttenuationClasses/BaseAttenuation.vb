@@ -222,8 +222,8 @@ Namespace AttenuationClasses
             Dim numSources5 As Integer
 
             ' Returns the incompatibility messages for this pair; an empty list means the pair is
-            ' accepted. Matching uses exact class-name strings, full names for seismicity and
-            ' short names for geometry. A renamed class lands in a Case Else, which throws
+            ' accepted. Matching uses exact full class-name strings, as MyClassName gives them.
+            ' A renamed class lands in a Case Else, which throws
             ' InvalidCastException instead of adding a message.
             Select Case seism.MyClassName
 
@@ -231,19 +231,19 @@ Namespace AttenuationClasses
 
                     Select Case source.MyClassName
 
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
                             If OnlyClasses Then Exit Select
                             numSources1 = seism.GetSeismicityParameter("NumSources")
                             If numSources1 <> 1 Then
                                 errores.Add("Area /Generalized Poisson is valid only with NumSources=1 in seismicity file")
                             End If
-                        Case "GeometryLine"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine"
                             If OnlyClasses Then Exit Select
                             numSources2 = seism.GetSeismicityParameter("NumSources")
                             If numSources2 <> 1 Then
                                 errores.Add("Line /Generalized Poisson is valid only with NumSources=1 in seismicity file")
                             End If
-                        Case "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometrySSG"
                             If OnlyClasses Then Exit Select
                             numSources4 = seism.GetSeismicityParameter("NumSources")
                             ' For GeometrySSG the geometry's vertex count is compared with
@@ -253,7 +253,7 @@ Namespace AttenuationClasses
                                 errores.Add("The number of sources in geometry file is not equal to the number of sources in seismicity file")
                             End If
 
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             errores.Add("Grid geometry /Generalized Poisson combination is not permitted")
 
                         Case Else
@@ -266,11 +266,11 @@ Namespace AttenuationClasses
 
                     Select Case source.MyClassName
 
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
 
-                        Case "GeometryLine", "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine", "Crisis2008.NewSourceGeometry.GeometrySSG"
 
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             errores.Add("Grid geometry / Modified GR combination is not permitted")
 
                         Case Else
@@ -282,15 +282,15 @@ Namespace AttenuationClasses
                 Case "Crisis2008.Seismicity.CharacteristicEarthquake"
                     Select Case source.MyClassName
 
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
 
                             ' No problem
 
-                        Case "GeometryLine", "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine", "Crisis2008.NewSourceGeometry.GeometrySSG"
 
                             ' No problem
 
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             errores.Add("Grid geometry / Characterisitic Earthquake combination is not permitted")
 
                         Case Else
@@ -303,25 +303,25 @@ Namespace AttenuationClasses
                     ' grid geometry, which is rejected regardless.
                     If Not OnlyClasses Then numSources3 = seism.GetSeismicityParameter("NumSources")
                     Select Case source.MyClassName
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
                             If OnlyClasses Then Exit Select
                             If numSources3 <> 1 Then
 
                                 errores.Add("When using areas, lines or simple points, the number of probability groups (sources) in the NPS file must be 1")
                             End If
-                        Case "GeometryLine"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine"
                             If OnlyClasses Then Exit Select
                             If numSources3 <> 1 Then
                                 errores.Add("When using areas, lines or simple points, the number of probability groups (sources) in the NPS file must be 1")
                             End If
 
-                        Case "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometrySSG"
                             If OnlyClasses Then Exit Select
                             If source.NumVertex <> numSources3 Then
                                 errores.Add("The number of sources in geometry file is not equal to the number of sources in seismicity file")
 
                             End If
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             errores.Add("Grid / Generalized NP combination is not permitted")
                         Case Else
                             Throw New InvalidCastException("The following Seis/Geom combination has not been programed: " & _
@@ -330,13 +330,13 @@ Namespace AttenuationClasses
 
                 Case "Crisis2008.Seismicity.GriddedSeismicity"
                     Select Case source.MyClassName
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
                             errores.Add("Combination of area with gridded seismicity is not permitted")
-                        Case "GeometryLine"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine"
                             errores.Add("Combination of line with gridded seismicity is not implemented yet")
-                        Case "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometrySSG"
                             errores.Add("Smoothed geometry is incompatible with gridded seismicity")
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             If OnlyClasses Then Exit Select
                             Dim gh1 As GridHeader
                             Dim gh2 As GridHeader

@@ -204,23 +204,23 @@ Namespace AttenuationClasses
 
             ' Only GeneralizedNP or GeneralizedPoisson seismicity with Area or Line geometry can
             ' pass. Other known combinations return a message, and unknown class names throw
-            ' InvalidCastException instead. Seismicity names are matched with their namespace,
-            ' geometry names without.
+            ' InvalidCastException instead. Seismicity and geometry names are matched with their
+            ' namespace.
             Select Case seism.MyClassName
 
                 Case "Crisis2008.Seismicity.ModifiedGR"
                     Select Case source.MyClassName
 
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a Modified GR model that specifies uniform probabilities for the whole area or line")
 
-                        Case "GeometryLine"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a Modified GR model that specifies uniform probabilities for the whole area or line")
 
-                        Case "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometrySSG"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a Modified GR model that specifies uniform probabilities for the whole area or line")
 
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a Modified GR model that specifies uniform probabilities for the whole area or line")
 
                         Case Else
@@ -231,16 +231,16 @@ Namespace AttenuationClasses
                 Case "Crisis2008.Seismicity.CharacteristicEarthquake"
                     Select Case source.MyClassName
 
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a CE model that specifies uniform probabilities for the whole area or line")
 
-                        Case "GeometryLine"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a CE model that specifies uniform probabilities for the whole area or line")
 
-                        Case "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometrySSG"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a CE model that specifies uniform probabilities for the whole area or line")
 
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a CE model that specifies uniform probabilities for the whole area or line")
 
                         Case Else
@@ -251,7 +251,7 @@ Namespace AttenuationClasses
                 Case "Crisis2008.Seismicity.GeneralizedNP"
                     Select Case source.MyClassName
 
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
                             If OnlyClasses Then Exit Select
                             Dim NumSources As Integer = seism.GetSeismicityParameter("NumSources")
                             Dim NumMagBins As Integer = seism.GetSeismicityParameter("NumMagBins")
@@ -272,7 +272,7 @@ Namespace AttenuationClasses
                                 Next
                             End If
 
-                        Case "GeometryLine"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine"
                             If OnlyClasses Then Exit Select
                             Dim NumSources As Integer = seism.GetSeismicityParameter("NumSources")
                             Dim NumMagBins As Integer = seism.GetSeismicityParameter("NumMagBins")
@@ -287,10 +287,10 @@ Namespace AttenuationClasses
                                 Next
                             End If
 
-                        Case "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometrySSG"
                             res.Add("When using a GAF, only Area or Line geometries are admisible")
 
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             res.Add("When using a GAF, only Area or Line geometries are admisible")
 
                         Case Else
@@ -301,7 +301,7 @@ Namespace AttenuationClasses
                 Case "Crisis2008.Seismicity.GeneralizedPoisson"
                     Select Case source.MyClassName
 
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
                             If OnlyClasses Then Exit Select
                             Dim NumSources As Integer = seism.GetSeismicityParameter("NumSources")
                             Dim NumMagBins As Integer = seism.GetSeismicityParameter("NumMagBins")
@@ -316,7 +316,7 @@ Namespace AttenuationClasses
                                 Next
                             End If
 
-                        Case "GeometryLine"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine"
                             If OnlyClasses Then Exit Select
                             Dim NumSources As Integer = seism.GetSeismicityParameter("NumSources")
                             Dim NumMagBins As Integer = seism.GetSeismicityParameter("NumMagBins")
@@ -331,10 +331,10 @@ Namespace AttenuationClasses
                                 Next
                             End If
 
-                        Case "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometrySSG"
                             res.Add("When using a GAF, only Area or Line geometries are admisible")
 
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             res.Add("When using a GAF, only Area or Line geometries are admisible")
 
                         Case Else
@@ -346,16 +346,16 @@ Namespace AttenuationClasses
 
                     Select Case source.MyClassName
 
-                        Case "GeometryArea"
+                        Case "Crisis2008.NewSourceGeometry.GeometryArea"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a Gridded Seismicity model")
 
-                        Case "GeometryLine"
+                        Case "Crisis2008.NewSourceGeometry.GeometryLine"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a Gridded Seismicity model")
 
-                        Case "GeometrySSG"
+                        Case "Crisis2008.NewSourceGeometry.GeometrySSG"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a Gridded Seismicity model")
 
-                        Case "GeometryGrid"
+                        Case "Crisis2008.NewSourceGeometry.GeometryGrid"
                             res.Add("When using a GAF, occurrence probabilities cannot be computed from a Gridded Seismicity model")
 
                         Case Else

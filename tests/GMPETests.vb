@@ -1,0 +1,54 @@
+Imports System.IO
+Imports Crisis.Geometry
+Imports Crisis2008.Enumeraciones.Enumeraciones
+Imports Crisis2008.NewAttenuation.AttenuationInterfaces
+Imports Crisis2008.Seismicity
+Imports Xunit
+
+Public Class GMPETests
+
+    ''' <summary>Point source at depth Prof under the origin, site at X km on the surface.</summary>
+    Private Shared Function Mediana(ByVal modelo As IAttenuationModel, ByVal M As Double, ByVal Prof As Double, ByVal X As Double, ByVal T As Double) As WELTEZO.RandomFunctions.VariableAleatoria
+        Dim foco As New Hypocenter
+        foco.FillHypoGeometry(New Triangulo, New PointType(0, 0, Prof), 1, TipoRuptura.Point, 0)
+        foco.SetMagnitude(M)
+        Dim sitio As New PointType(X, 0, 0)
+        Return modelo.getAcceleration(T, sitio, sitio, foco)
+    End Function
+
+    <Fact>
+    Public Sub SabettaPuglieseFaultDistanceOnShallowAlluvium()
+        ' T = 0.1 s is row 4: log10 SA = a + b*M - log10(sqrt(Rjb^2 + h^2)) + e1, Rjb = 20 km.
+        Dim modelo As New Crisis2008.ExtraGMPE.SabettaPugliese96FaultDist
+        Assert.Empty(modelo.SetParameters(New Hashtable From {{"Soil type", 1}}))
+        Dim sa = Mediana(modelo, 6, 10, 20, 0.1)
+        Assert.Equal(10 ^ (2.08817986835811 + 0.245 * 6 - Math.Log10(Math.Sqrt(20 ^ 2 + 7.3 ^ 2)) + 0.13), sa.Central, 9)
+        Assert.Equal(0.437491167668869, sa.Dispersion, 12)
+    End Sub
+
+    <Fact>
+    Public Sub Garcia05LVWithLagunaVerdeCorrection()
+        ' T = 1 s is row 11; Rrup = 100 km (depth 60, offset 80), Hs = 0.0075*10^(0.507*M).
+        Dim Rhypo As Double = Math.Sqrt(100 ^ 2 + (0.0075 * 10 ^ (0.507 * 7)) ^ 2)
+        Dim sa = Mediana(New WELTEZO.ClasesAtenuacion.Garcia05LV, 7, 60, 80, 1.0)
+        Assert.Equal(10 ^ (-1.7 + 0.75 * 7 - 0.0017 * Rhypo - Math.Log10(Rhypo) + 0.003 * 60 - 0.006218414 * 100), sa.Central, 9)
+    End Sub
+
+    <Fact>
+    Public Sub Reyes1999AtCityDistance()
+        ' T = 1 s is row 11: ln SA = A1 + A2*(M-6) + A3*(M-6)^2 + A4*ln R + A5*R, R = 200 km.
+        Dim sa = Mediana(New WELTEZO.AtenuacionDF.Reyes1999, 7, 20, 200, 1.0)
+        Assert.Equal(Math.Exp(6.5638 + 1.3387 - 0.054287 - 0.5 * Math.Log(200) - 0.0066525 * 200), sa.Central, 9)
+    End Sub
+
+    <Fact>
+    Public Sub EveryShippedModelIsCreatedUnderItsOwnShortName()
+        Dim ini As String = Path.Combine(Path.GetDirectoryName(GetType(AttenuationModelFactory).Assembly.Location), "Crisis2012.ini")
+        Dim clases = File.ReadAllLines(ini).Where(Function(l) l.Trim <> "" AndAlso Not l.StartsWith("#")).Select(Function(l) l.Split(","c)(0)).ToList
+        For Each clase As String In clases
+            Assert.True(AttenuationModelFactory.clasesIncluidas.ContainsKey(clase), clase)
+        Next
+        Dim nombres = AttenuationModelFactory.clasesIncluidas.Values.Cast(Of String).ToList
+        Assert.Equal(nombres.Count, nombres.Distinct.Count)
+    End Sub
+End Class
