@@ -228,7 +228,7 @@ Public Class DGarcia05Modificada
         End Get
     End Property
 
-    Public ReadOnly Property MinimumValidDistance() As Double
+    Public ReadOnly Property MinimumValidDistance() As Double Implements IAttenuationModel.MinimumValidDistance
         Get
             Return 0.1
         End Get

@@ -224,7 +224,7 @@ Public Class Garcia05LV
         End Get
     End Property
 
-    Public ReadOnly Property MinimumValidDistance() As Double
+    Public ReadOnly Property MinimumValidDistance() As Double Implements IAttenuationModel.MinimumValidDistance
         Get
             Return 0.1
         End Get

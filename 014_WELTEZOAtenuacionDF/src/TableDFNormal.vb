@@ -282,7 +282,7 @@ Imports System.Math
         End Get
     End Property
 
-    Public ReadOnly Property PhysicalDimension() As DimensionClasses.Dimensione
+    Public ReadOnly Property PhysicalDimension() As DimensionClasses.Dimensione Implements IAttenuationModel.PhysicalDimension
         Get
             Return mvarDimension
         End Get

@@ -338,7 +338,7 @@ Imports System.Drawing
         End Get
     End Property
 
-    Public ReadOnly Property MinimumValidDistance As Double
+    Public ReadOnly Property MinimumValidDistance As Double Implements IAttenuationModel.MinimumValidDistance
         Get
             Return 10
         End Get
