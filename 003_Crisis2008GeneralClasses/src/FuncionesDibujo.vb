@@ -242,7 +242,7 @@ Public Class FuncionesDibujo
         ' An empty list draws nothing and returns "".
         If L.IsEmpty() Then Return ""
         For i = 1 To L.NumberOfSites
-            G_P.DibujaCirculo(L.Item(i).Posicion.x, L.Item(i).Posicion.y, Ciudad, 5)
+            G_P.DibujaCirculo(L.Sitio(i).Posicion.x, L.Sitio(i).Posicion.y, Ciudad, 5)
         Next i
 
         ' Pick radius is 2% of the logical height. Example: a 20-degree-tall view gives 0.4
@@ -255,11 +255,11 @@ Public Class FuncionesDibujo
         ' is redrawn in the active colour and its index is returned through indexCloser.
         ' indexCloser is left unchanged when no city is near.
         For i = 1 To L.NumberOfSites
-            distancia = Math.Sqrt((X - L.Item(i).Posicion.x) ^ 2 + (Y - L.Item(i).Posicion.y) ^ 2)
+            distancia = Math.Sqrt((X - L.Sitio(i).Posicion.x) ^ 2 + (Y - L.Sitio(i).Posicion.y) ^ 2)
             If distancia < limit Then
-                G_P.DibujaCirculo(L.Item(i).Posicion.x, L.Item(i).Posicion.y, CiudadActiva, 5)
+                G_P.DibujaCirculo(L.Sitio(i).Posicion.x, L.Sitio(i).Posicion.y, CiudadActiva, 5)
                 indexCloser = i
-                Return (L.Item(i).Ciudad & ", " & L.Item(i).Estado)
+                Return (L.Sitio(i).Ciudad & ", " & L.Sitio(i).Estado)
             End If
         Next i
 
@@ -490,7 +490,7 @@ Public Class FuncionesDibujo
             Dim zoom2 = G_Picture1.EscalaLogica
             tamCirc = Math.Abs(zoom2.Height / 200)
             For I = 1 To hm.CityList.NumberOfSites
-                G_Picture1.DibujaCirculo(hm.CityList.Item(I).Posicion.x, hm.CityList.Item(I).Posicion.y, Colores.Ciudad, 5)
+                G_Picture1.DibujaCirculo(hm.CityList.Sitio(I).Posicion.x, hm.CityList.Sitio(I).Posicion.y, Colores.Ciudad, 5)
             Next I
         End If
         If options.drawGrid Then

@@ -119,9 +119,9 @@ Partial Public Class HazardModel
                 mvarMapGrids(iPer, iInt) = New ModGRN(WELTEZO.FileTypes.Enumeraciones.TipoVariable.Peligrosidad, ComputationalGrid.Nx, ComputationalGrid.Ny, _
                 ComputationalGrid.Loi, ComputationalGrid.Lof, ComputationalGrid.Lai, ComputationalGrid.Laf, 0, 0)
             Next iInt
-            ' The file name is the model data file without its extension plus ".B" and the
-            ' period number, for example "model.B3".
-            pFile = Text.QuitaExtension(mvarSFILE) & ".B" & Trim(iPer)
+            ' The file name is the model data file without its extension plus ".b" and the
+            ' period number, for example "model.b3".
+            pFile = Text.QuitaExtension(mvarSFILE) & ".b" & Trim(iPer)
 
             ' FileMode.Open throws when the file is missing. ValidateCanCreateHazardMaps is
             ' what checks for the file and its size beforehand.
@@ -171,7 +171,7 @@ Partial Public Class HazardModel
         ' 2 time frames and a 50x40 grid give 20*2*2000*4 = 320000 bytes.
         fileSize = Me.NumIntensityPoints * Me.NumTimeFrames * ComputationalGrid.Nx * ComputationalGrid.Ny * 4
         For iPer = 1 To Me.NumPeriods
-            pfile = str & ".B" & Trim(iPer)
+            pfile = str & ".b" & Trim(iPer)
             If Not My.Computer.FileSystem.FileExists(pfile) Then
                 errores.Add("File " & pfile & " does not exist")
             Else
@@ -341,7 +341,7 @@ Partial Public Class HazardModel
         Dim file As String
 
         For iPer = 1 To Me.NumPeriods
-            file = Me.DataFileWithoutExtension & ".B" & CStr(iPer)
+            file = Me.DataFileWithoutExtension & ".b" & CStr(iPer)
             ' Missing period files are skipped, so this can run before any results exist.
             If IO.File.Exists(file) Then IO.File.Delete(file)
         Next iPer

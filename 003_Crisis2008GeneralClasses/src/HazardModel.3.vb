@@ -199,4 +199,109 @@ Partial Public Class HazardModel
         Return errores
     End Function
 
+    ''' <summary>
+    ''' Opens [data file].[extension] (lower case) for output, replacing it; returns the file number.
+    ''' </summary>
+    Public Function OpenCRISISFile(ByVal extension As String) As Integer
+        Dim NF As Integer = FreeFile()
+        FileOpen(NF, DataFileWithoutExtension & "." & LCase(extension), OpenMode.Output)
+        Return NF
+    End Function
+
+    ''' <summary>
+    ''' Writes the model as an HMXml graph, the inverse of ImportFromXML. Returns "" on success,
+    ''' otherwise the message, as SaveDataFile does.
+    ''' </summary>
+    Public Function ExportToXml(ByVal fileName As String, ByVal checkIfB1Exists As Boolean) As String
+        If checkIfB1Exists AndAlso IO.File.Exists(DataFileWithoutExtension + ".b1") Then
+            Return "File cannot be saved because an elaboration has already been made with file " + DataFile
+        End If
+        Dim imagen As New HMXml
+        imagen.GeneralTitle = TitGen
+        imagen.FileRES = mvarFILERES <> 0
+        imagen.FileGRA = mvarFILEGRA <> 0
+        imagen.FileFUE = mvarFILEFUE <> 0
+        imagen.FileSMX = mvarFILESMX <> 0
+        imagen.ComputationGrid = ComputationalGrid
+        imagen.NumIntenisityPoints = NumIntensityPoints
+        imagen.SpectralOrdinates = mvarOspec
+        imagen.Rmax = mvarRMAX
+        imagen.FactMin = mvarFACT_MIN
+        imagen.MinimumSize = mvarDIST_MIN
+        imagen.TimeFrames = TimeFrames
+        imagen.AttenuationModels = New List(Of XAttModel)
+        For i As Integer = 1 To NumAttModels
+            imagen.AttenuationModels.Add(New XAttModel(AttMod(i).UserName, AttMod(i).ToString, AttMod(i).getParameters))
+        Next
+        imagen.Regions = New List(Of RegionXML)
+        For k As Integer = 1 To NumRegions()
+            Dim r As New RegionXML
+            r.Name = Reg(k).NombreReg
+            r.SeismicityClass = Reg(k).SeismicityClass
+            r.SeismicityParameters = ParametrosXml(Reg(k).getSeismicityParameters)
+            r.GeometryClass = Reg(k).GeometryFullClassName
+            r.GeometryParameters = ParametrosXml(Reg(k).getGeometryParameters)
+            r.GeneralAttenuationModel = Reg(k).Imo(0)
+            r.Active = Reg(k).Activa
+            ' ToHazardModel takes each polygon's model from its Atributo.
+            Dim poligonos(Reg(k).Npolate) As Poligono
+            For p As Integer = 1 To Reg(k).Npolate
+                poligonos(p) = New Poligono(Reg(k).AttenuationPolygon(p))
+                poligonos(p).Atributo = Reg(k).Imo(p)
+            Next
+            r.SpecialAttenuationPolygons = poligonos
+            imagen.Regions.Add(r)
+        Next
+        imagen.MapFile = If(Mapa.IsEmpty, "Empty", Mapa.FileName)
+        imagen.CityFile = If(CityList.IsEmpty, "Empty", CityList.FileName)
+        imagen.SiteEffectsGrids = mvarSiteEffects
+        Try
+            Using sw As New IO.StreamWriter(fileName)
+                Dim serializer As New XmlSerializer(GetType(HMXml))
+                serializer.Serialize(sw, imagen)
+            End Using
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+        SetNotSave()
+        IsElaborationCompleted = False
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' RegionXML and ToHazardModel know primitive and polygon parameters: any parameter that is
+    ''' not a polygon goes as its text.
+    ''' </summary>
+    Private Shared Function ParametrosXml(ByVal parametros As IList(Of Parametros.Interfases.IParameter)) As ArrayList
+        Dim lista As New ArrayList
+        For Each par As Parametros.Interfases.IParameter In parametros
+            If par.getParameterClass.isPolygon Then
+                lista.Add(New XParamPolygon(par.Name, CType(par.Value, Poligono)))
+            Else
+                lista.Add(New XParamPrimitive(par.Name, par.Value))
+            End If
+        Next
+        Return lista
+    End Function
+
+    ''' <summary>
+    ''' Reads a model written by ExportToXml. What could not be read or is not valid goes to errors.
+    ''' </summary>
+    Public Shared Function ImportFromXML(ByVal fileName As String, ByRef errors As ArrayList) As HazardModel
+        Dim imagen As HMXml
+        Try
+            Using sr As New IO.StreamReader(fileName)
+                Dim serializer As New XmlSerializer(GetType(HMXml))
+                imagen = CType(serializer.Deserialize(sr), HMXml)
+            End Using
+        Catch ex As Exception
+            errors = New ArrayList
+            errors.Add("Error reading " & fileName & ": " & ex.Message)
+            Return New HazardModel
+        End Try
+        Dim HM As HazardModel = imagen.ToHazardModel(fileName, errors)
+        HM.SetNotSave()
+        Return HM
+    End Function
+
 End Class

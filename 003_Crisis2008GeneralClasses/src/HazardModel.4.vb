@@ -563,7 +563,270 @@ Partial Public Class HazardModel
 
 #End Region
 
+#Region "Lectura de ficheros Cr2008 y Cr2012"
+
+    ''' <summary>
+    ''' Reads a data file written by SaveDataFile, line by line in the order it writes them.
+    ''' </summary>
+    Private Function Read2012DataFile(ByVal DataFile As String) As String()
+        Return LeeFicheroDat(DataFile, False)
+    End Function
+
+    ''' <summary>
+    ''' The 2008 layout is known only through the geometries' LoadFrom2008DatFile: the geometry
+    ''' block carries neither the fault flags nor K1 and K2, so the source line does, after the
+    ''' active flag and in the order LoadFrom2008DatFile takes them. The rest is read as in 2012.
+    ''' </summary>
+    Private Function Read2008DataFile(ByVal DataFile As String) As String()
+        Return LeeFicheroDat(DataFile, True)
+    End Function
+
+    Private Function LeeFicheroDat(ByVal DataFile As String, ByVal formato2008 As Boolean) As String()
+        Dim mensajes(0) As String
+        Dim datPath As String = IO.Path.GetDirectoryName(DataFile)
+        Dim seccion As String = "the header"
+        Dim c() As String
+        Dim fileMapa As String = "", fileCiudades As String = ""
+        Me.Clear()
+        Try
+            ' SaveDataFile writes through FileOpen, in the system's ANSI code page.
+            Using sr As New IO.StreamReader(DataFile, System.Text.Encoding.Default)
+                LeeLinea(sr)
+                c = LeeCampos(sr)
+                mvarFILERES = c(0)
+                mvarFILEGRA = c(1)
+                mvarFILEFUE = c(2)
+                Dim tipoMalla As TipoSitios = CInt(c(3))
+                mvarFILESMX = c(4)
+                mvarFILEMAP = c(5)
+                HazardMeasure = c(6)
+                mvarMapReturnPeriods = New Double() {0, Val(c(7)), Val(c(8)), Val(c(9)), Val(c(10)), Val(c(11))}
+                DisaggregationDistance = CInt(c(12))
+                TitGen = LeeLinea(sr)
+                c = LeeCampos(sr)
+                Dim numRegiones As Integer = c(0), numModelos As Integer = c(1), numPeriodos As Integer = c(2)
+                NumIntensityPoints = c(3)
+                Dim numTF As Integer = c(4)
+
+                seccion = "the spectral ordinates"
+                For k As Integer = 1 To numPeriodos
+                    c = LeeCampos(sr)
+                    Dim ordenada As New Ordenadas
+                    ordenada.Fill(Val(c(1)), Val(c(2)), Val(c(0)))
+                    AddOspec(ordenada)
+                    Units = c(3)
+                Next
+                seccion = "the global parameters"
+                c = LeeCampos(sr)
+                mvarRMAX = Val(c(0))
+                mvarFACT_MIN = Val(c(1))
+                mvarDIST_MIN = Val(c(2))
+                ' Without time frames the writer still ends the line with TF(0).
+                c = LeeCampos(sr)
+                Dim tf(numTF) As Double
+                For i As Integer = 1 To numTF
+                    tf(i) = Val(c(i - 1))
+                Next
+                TimeFrames = tf
+
+                seccion = "the grid of sites"
+                If tipoMalla = TipoSitios.Malla Then
+                    c = LeeCampos(sr)
+                    ComputationalGrid.LlenaMalla(tipoMalla, Val(c(0)), Val(c(1)), CShort(c(4)), CShort(c(5)), Val(c(2)), Val(c(3)), "")
+                Else
+                    ComputationalGrid.LlenaMalla(tipoMalla, 0, 0, 1, 1, 0, 0, LeeLinea(sr))
+                End If
+                Dim numPol As Integer = LeeLinea(sr)
+                For ip As Integer = 1 To numPol
+                    ComputationalGrid.AddPolygon(LeePoligono(sr))
+                Next
+
+                For im As Integer = 1 To numModelos
+                    seccion = "attenuation model " & im
+                    Dim nombre As String = LeeLinea(sr)
+                    Dim attModel As IAttenuationModel = AttenuationModelFactory.getAttenuationModel(LeeLinea(sr).Trim)
+                    attModel.UserName = nombre
+                    Dim params As New Hashtable
+                    For ip As Integer = 1 To attModel.NumParameters
+                        c = LeeCampos(sr)
+                        params.Add(c(0), c(1))
+                    Next
+                    ' As in the 2007 reader, a model that is not valid is reported and left out.
+                    Dim errores As ArrayList = attModel.SetParameters(params)
+                    If errores.Count = 0 Then errores = attModel.Validate()
+                    If errores.Count = 0 Then AddAttMod(attModel)
+                    For Each mensaje As Object In errores
+                        AgregaError(nombre & ": " & mensaje.ToString, mensajes)
+                    Next
+                Next
+
+                For k As Integer = 1 To numRegiones
+                    seccion = "source " & k
+                    Dim Rs As New RegionSismo
+                    Rs.NombreReg = LeeLinea(sr)
+                    ' Seismicity class, geometry class, model index, active (2008: then the
+                    ' fault flags, K1 and K2).
+                    c = LeeCampos(sr)
+                    Rs.SetImo(0, CShort(c(2)))
+                    Rs.Activa = CBool(c(3))
+                    ' Values the classes refuse are reported, and the source is added anyway.
+                    Try
+                        Dim geometria As NewSourceGeometry.IGeometry = GeometryFactory.getGeometryFromName(c(1))
+                        If formato2008 Then
+                            geometria.LoadFrom2008DatFile(sr, datPath, CBool(c(4)), CBool(c(5)), Val(c(6)), Val(c(7)))
+                        Else
+                            geometria.LoadFrom2012DatFile(sr, datPath)
+                        End If
+                        Rs.SetGeometry(geometria)
+                    Catch ex As Exception
+                        AgregaError(Rs.NombreReg & ": " & ex.Message, mensajes)
+                    End Try
+                    Try
+                        Dim sism As Seismicity.ISeismicity = SeismicityFactory.getSeismicityFromName(c(0))
+                        sism.LoadFromDatFile(sr, datPath)
+                        Rs.SetSeismicity(sism)
+                    Catch ex As Exception
+                        AgregaError(Rs.NombreReg & ": " & ex.Message, mensajes)
+                    End Try
+                    Dim numPolAte As Integer = LeeLinea(sr)
+                    For k1 As Integer = 1 To numPolAte
+                        Dim nombrePol As String = LeeCampos(sr)(0)
+                        Dim poli As Poligono = LeePoligono(sr)
+                        poli.NombrePol = nombrePol
+                        Rs.SetAttenuationPolygon(k1, poli, CShort(LeeLinea(sr)))
+                    Next
+                    Me.AddRegion(Rs)
+                Next
+
+                seccion = "the map, city and site-effects files"
+                fileMapa = LeeLinea(sr).Trim
+                fileCiudades = LeeLinea(sr).Trim
+                Dim numMallas As Integer = LeeLinea(sr)
+                For i As Integer = 1 To numMallas
+                    AddSiteEffectsGrid(LeeLinea(sr).Trim)
+                Next
+            End Using
+            If fileMapa <> "Empty" Then Me.Mapa.ReadMapFile(fileMapa)
+            If fileCiudades <> "Empty" Then Me.CityList.ReadListFile(fileCiudades)
+            Me.SetDataFile(DataFile)
+            Me.SetNotSave()
+        Catch ex As Exception
+            AgregaError("Error reading " & seccion & " of " & IO.Path.GetFileName(DataFile) & ": " & ex.Message, mensajes)
+        End Try
+        Return mensajes
+    End Function
+
+    Private Shared Function LeeLinea(ByVal sr As IO.StreamReader) As String
+        Dim linea As String = sr.ReadLine
+        If linea Is Nothing Then Throw New IO.EndOfStreamException("the file ends before it")
+        Return linea
+    End Function
+
+    ''' <summary>
+    ''' The fields of a line written with Write/WriteLine: comma-separated, strings in quotes.
+    ''' </summary>
+    Private Shared Function LeeCampos(ByVal sr As IO.StreamReader) As String()
+        Using parser As New FileIO.TextFieldParser(New IO.StringReader(LeeLinea(sr)))
+            parser.SetDelimiters(",")
+            Return parser.ReadFields
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' A vertex count, then one "x,y" line per vertex (z = 0).
+    ''' </summary>
+    Private Shared Function LeePoligono(ByVal sr As IO.StreamReader) As Poligono
+        Dim nver As Integer = LeeLinea(sr)
+        Dim poli As New Poligono(nver)
+        For i As Integer = 1 To nver
+            Dim c() As String = LeeCampos(sr)
+            poli.SetVertex(i, New PointType(Val(c(0)), Val(c(1)), 0))
+        Next
+        Return poli
+    End Function
+
+#End Region
+
 #Region "Public members"
+
+    ''' <summary>
+    ''' Adds a source for each record of a shapefile that has the fields of CrisisShape. A source
+    ''' joins the model only when its geometry and its seismicity are valid; the messages of the
+    ''' others are returned.
+    ''' </summary>
+    Public Function AddSourcesFromShape(ByVal shapeFile As String) As ArrayList
+        Dim mensajes As New ArrayList
+        Dim sh As WELTEZO.FileTypes.Shape = WELTEZO.FileTypes.Shape.getShapeOpenedToRead(shapeFile, mensajes)
+        If mensajes.Count > 0 Then Return mensajes
+        mensajes.AddRange(CrisisShape.ShapeIsValid(sh))
+        If mensajes.Count > 0 Then
+            sh.Close()
+            Return mensajes
+        End If
+        Dim shapePath As String = IO.Path.GetDirectoryName(shapeFile)
+        For i As Integer = 1 To sh.NumRecords
+            sh.LeeRecord(i, Nothing)
+            Dim db As WELTEZO.FileTypes.DBFRecord = sh.RecordDBF
+            Dim Rs As New RegionSismo
+            Rs.NombreReg = db.Valor(sh.GetFieldIndex("REGNAME")).ToString.Trim
+            Try
+                Rs.SetImo(0, CShort(db.Valor(sh.GetFieldIndex("IMO"))))
+                Rs.Activa = CBool(db.Valor(sh.GetFieldIndex("ACTIVE")))
+                Dim geometria As NewSourceGeometry.IGeometry = GeometryFactory.getGeometryFromName(db.Valor(sh.GetFieldIndex("GEOMCLASS")).ToString.Trim)
+                geometria.LoadDataFromShape(CrisisShape.InitialGeometryField, sh.RecordSHP, db, shapePath)
+                Dim sism As Seismicity.ISeismicity = SeismicityFactory.getSeismicityFromName(db.Valor(sh.GetFieldIndex("SEISCLASS")).ToString.Trim)
+                sism.LoadParametersFromShape(CrisisShape.InitialSeismicityField, db, shapePath)
+                Dim errores As ArrayList = geometria.Validate()
+                errores.AddRange(sism.Validate(TimeFrames))
+                If errores.Count = 0 Then
+                    Rs.SetGeometry(geometria)
+                    Rs.SetSeismicity(sism)
+                    Me.AddRegion(Rs)
+                End If
+                For Each mensaje As Object In errores
+                    mensajes.Add(Rs.NombreReg & ": " & mensaje.ToString)
+                Next
+            Catch ex As Exception
+                mensajes.Add(Rs.NombreReg & ": " & ex.Message)
+            End Try
+        Next
+        sh.Close()
+        Return mensajes
+    End Function
+
+    ''' <summary>
+    ''' Writes the sources beside the data file with the fields of CrisisShape. A shapefile holds
+    ''' one shape type, so there is one per geometry class: [data file]_[ShortName].shp.
+    ''' </summary>
+    Public Sub ExportModelToShape()
+        Dim shapes As New Hashtable
+        Try
+            For k As Integer = 1 To NumRegions()
+                Dim clase As String = Reg(k).GeometryShortName
+                If Not shapes.ContainsKey(clase) Then
+                    Dim nuevo As New WELTEZO.FileTypes.Shape
+                    nuevo.OpenCreate(DataFileWithoutExtension & "_" & clase & ".shp", GeometryFactory.getGeometry(clase).ShapeType, CrisisShape.CrisisFields)
+                    shapes.Add(clase, nuevo)
+                End If
+                Dim db As New WELTEZO.FileTypes.DBFRecord(True, CrisisShape.NumberOfFields)
+                Dim shRec As WELTEZO.FileTypes.ShapeRecord = Nothing
+                db.Valor(1) = Reg(k).NombreReg
+                db.Valor(2) = Reg(k).SeismicityClass
+                db.Valor(3) = Reg(k).GeometryFullClassName
+                db.Valor(4) = Reg(k).Imo(0).ToString
+                db.Valor(5) = Reg(k).Activa.ToString
+                Reg(k).WriteToShape(CrisisShape.InitialGeometryField, CrisisShape.InitialSeismicityField, shRec, db)
+                ' Slip rate (mm/yr) of the first time frame, as the .res file gives it.
+                Dim tamaño As Double = Reg(k).SourceSizeForMomentRate
+                If tamaño > 0 Then db.Valor(CrisisShape.InitialMomRateField) = Reg(k).getMomentRate(TimeFrames)(1) / (tamaño * 10 ^ 10) / 10 ^ 11 * 10
+                shapes(clase).AddRecord(db, shRec)
+            Next
+        Finally
+            For Each s As WELTEZO.FileTypes.Shape In shapes.Values
+                s.Close()
+            Next
+        End Try
+    End Sub
 
 #End Region
 

@@ -202,6 +202,151 @@ Partial Public Class HazardModel
 
     End Function
 
+    ''' <summary>Cabecera del .res: programa, título, fichero de datos y parámetros generales.</summary>
+    Private Sub EscribeParametrosGenerales(ByVal res As ResResults)
+        res.Add(My.Application.Info.ProductName & "  Version " & My.Application.Info.Version.ToString)
+        res.Add(My.Computer.Clock.LocalTime.ToString)
+        res.Brinca(1)
+        res.Add(Me.TitGen)
+        res.Add("Data file: " & Me.DataFile)
+        res.Brinca(2)
+        res.Add("GENERAL PARAMETERS")
+        res.Add("  Number of sources              : " & NumRegions())
+        res.Add("  Number of attenuation models   : " & NumAttModels)
+        res.Add("  Number of spectral ordinates   : " & NumPeriods)
+        res.Add("  Number of intensity levels     : " & NumIntensityPoints)
+        res.Add("  Number of time frames          : " & NumTimeFrames)
+        res.Add("  Maximum integration distance   : " & mvarRMAX & " km")
+        res.Add("  Minimum distance/size ratio    : " & mvarFACT_MIN)
+        res.Add("  Minimum triangle size          : " & mvarDIST_MIN & " km")
+        res.Add("  Output files (res, gra, fue, smx, map): " & mvarFILERES & ", " & mvarFILEGRA & ", " & mvarFILEFUE & ", " & mvarFILESMX & ", " & mvarFILEMAP)
+    End Sub
+
+    Private Sub PrintMallaCalculoToFile(ByVal res As ResResults)
+        res.Brinca(2)
+        res.Add("COMPUTATION GRID")
+        With Me.ComputationalGrid
+            If .TipoSites = TipoSitios.Lista Then
+                res.Add("  List of sites: " & .ListFilename)
+            Else
+                res.Add("  Origin (lon, lat)    : " & .Loi & ", " & .Lai)
+                res.Add("  Increments (lon, lat): " & .Dlo & ", " & .Dla)
+                res.Add("  Number of points     : " & .Nlo & ", " & .Nla)
+            End If
+            res.Add("  Number of sites: " & .TotalNumberOfSites)
+            res.Add("  Grid-reduction polygons: " & .NPolGrid)
+            For ip As Integer = 1 To .NPolGrid
+                res.Add("    Polygon " & ip & ", " & .PolGrid(ip).Nver & " vertices (lon, lat):")
+                For iv As Integer = 1 To .PolGrid(ip).Nver
+                    res.Add("      " & .PolGrid(ip).Vertice(iv).x & ", " & .PolGrid(ip).Vertice(iv).y)
+                Next
+            Next
+        End With
+    End Sub
+
+    ''' <summary>Modelo de atenuación numModel: nombre, clase, descripción, parámetros y validez de cada ordenada.</summary>
+    Private Sub PrintAttenuationModelToFile(ByVal res As ResResults, ByVal ordenadas() As Ordenadas, ByVal numModel As Integer, ByVal model As IAttenuationModel)
+        res.Brinca(1)
+        res.Add("  Model " & numModel & ": " & model.UserName)
+        res.Add("    Class: " & model.ToString)
+        For Each linea As Object In model.Description
+            res.Add("    " & linea.ToString)
+        Next
+        For Each par As Parametros.Interfases.IParameter In model.getParameters
+            res.Add("    " & par.Name & " = " & par.Value.ToString)
+        Next
+        For i As Integer = 1 To UBound(ordenadas)
+            If Not model.IsValidPeriod(ordenadas(i).T) Then res.Add("    WARNING: period " & ordenadas(i).T & " is outside the valid range of this model")
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Valor de salida según HazardMeasure (0 probabilidad de excedencia, 1 de no excedencia, 2
+    ''' tasa de excedencia equivalente) a partir de la probabilidad de no excedencia en el marco de
+    ''' tiempo numTimeFrame.
+    ''' </summary>
+    Private Function MedidaPeligro(ByVal Pne As Double, ByVal numTimeFrame As Integer) As Double
+        Select Case mvarHazardMeasure
+            Case 1
+                Return Pne
+            Case 2
+                Return -Math.Log(Pne) / Me.TF(numTimeFrame)
+            Case Else
+                Return 1 - Pne
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' Bloque de un sitio del .gra: tres líneas de cabecera y, por ordenada espectral, dos líneas
+    ''' y una fila por nivel con la intensidad y el valor de cada marco de tiempo (fuente 0, el total).
+    ''' </summary>
+    Public Sub PrintGraResults(ByVal siteString As String, ByVal results As HazardResults, ByVal numFile As Integer)
+        PrintLine(numFile, " ")
+        PrintLine(numFile, "Site: " & siteString)
+        PrintLine(numFile, " ")
+        For it As Integer = 1 To NumPeriods
+            PrintLine(numFile, "  Spectral ordinate " & it & ",  T = " & Format(Me.Ospec(it).T, "0.000") & " s")
+            Dim header As String = "    Intensity"
+            For itf As Integer = 1 To NumTimeFrames
+                header &= TextRightJustified("TF=" & Me.TF(itf), 12)
+            Next
+            PrintLine(numFile, header)
+            For ia As Integer = 1 To NumIntensityPoints
+                Dim linea As String = NumberRightJustified(Me.Ospec(it).IntensityLevel(ia, NumIntensityPoints), "0.000E+00", 13)
+                For itf As Integer = 1 To NumTimeFrames
+                    linea &= NumberRightJustified(MedidaPeligro(results.NONExceedanceProb(0, ia, it, itf), itf), "0.000E+00", 12)
+                Next
+                PrintLine(numFile, linea)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Bloque de un sitio del .fue: por ordenada y marco de tiempo, el valor de cada fuente.</summary>
+    Private Sub PrintFueResults(ByVal siteString As String, ByVal results As HazardResults, ByVal numFile As Integer)
+        PrintLine(numFile, " ")
+        PrintLine(numFile, "Site: " & siteString)
+        For it As Integer = 1 To NumPeriods
+            For itf As Integer = 1 To NumTimeFrames
+                PrintLine(numFile, "  Spectral ordinate " & it & ",  T = " & Format(Me.Ospec(it).T, "0.000") & " s,  time frame " & itf & " = " & Me.TF(itf))
+                Dim header As String = "    Intensity"
+                For ireg As Integer = 1 To NumRegions()
+                    header &= TextRightJustified("Source " & ireg, 12)
+                Next
+                PrintLine(numFile, header)
+                For ia As Integer = 1 To NumIntensityPoints
+                    Dim linea As String = NumberRightJustified(Me.Ospec(it).IntensityLevel(ia, NumIntensityPoints), "0.000E+00", 13)
+                    For ireg As Integer = 1 To NumRegions()
+                        linea &= NumberRightJustified(MedidaPeligro(results.NONExceedanceProb(ireg, ia, it, itf), itf), "0.000E+00", 12)
+                    Next
+                    PrintLine(numFile, linea)
+                Next
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Línea de un sitio del .map por ordenada: las intensidades de los periodos de retorno del
+    ''' mapa (MapReturnPeriods 1..5) en cada marco de tiempo, con probabilidad 1 - exp(-TF/Tr).
+    ''' </summary>
+    Private Sub PrintMapResults(ByVal siteString As String, ByVal results As HazardResults, ByVal numFile As Integer)
+        Dim Im(NumIntensityPoints), z(NumIntensityPoints) As Double
+        Dim nbin As Integer
+        For it As Integer = 1 To NumPeriods
+            Dim linea As String = siteString & NumberRightJustified(Me.Ospec(it).T, "0.000", 8)
+            For itf As Integer = 1 To NumTimeFrames
+                For ia As Integer = 1 To NumIntensityPoints
+                    Im(ia) = Math.Log(Me.Ospec(it).IntensityLevel(ia, NumIntensityPoints))
+                    z(ia) = 1 - results.NONExceedanceProb(0, ia, it, itf)
+                Next
+                For irp As Integer = 1 To 5
+                    Dim pe As Double = 1 - Math.Exp(-Me.TF(itf) / mvarMapReturnPeriods(irp))
+                    linea &= NumberRightJustified(Interpolation.AInterpola(Im, z, NumIntensityPoints, pe, nbin), "0.000E+00", 12)
+                Next
+            Next
+            PrintLine(numFile, linea)
+        Next
+    End Sub
+
 
 #End Region
 

@@ -82,7 +82,7 @@ Partial Public Class HazardModel
 
         ' Validation fills in the level that was not fixed (intLevel when fixedProbability is
         ' True, otherwise probLevel). Both values are ByRef, so the caller gets the computed
-        ' one back. On a grid-type model it also moves Sitio to the nearest grid site.
+        ' one back. On a list-type model it also moves Sitio to the nearest listed site.
         Dim errors As ArrayList = ValidateDataForDIS(numPeriod, numTimeFrame, epsilon, fixedProbability, probLevel, intLevel, Sitio, Mmin, Mmax, NmDes, Rmin, Rmax, NRdes)
 
         If errors.Count > 0 Then Return errors
@@ -144,7 +144,7 @@ Partial Public Class HazardModel
                 PrintLine(numFile, "  ")
                 PrintLine(numFile, "  ")
 
-                If Me.ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Malla Then
+                If Me.ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Lista Then
                     Dim ii As Drawing.Point
                     ii = Me.ComputationalGrid.SacaIndices(Sitio, TipoInterpolacion.BILINEAL)
 
@@ -280,7 +280,7 @@ Partial Public Class HazardModel
 
                         ' Each event is assigned to the nearest class centre, not spread
                         ' between classes.
-                        Dim idx As Drawing.Point = g.SacaIndices(p, TipoInterpolacion.MAS_CERCANO)
+                        Dim idx As Drawing.Point = g.SacaIndices(p, TipoInterpolacion.VecinoMasCercano)
 
                         Dim rock_earthquake_accel = Me.AttMod(nmod).getAcceleration(Me.mvarOspec(numPeriod).T, r, sitio, eve)
                         Dim accel = getAccelerationWithSiteEffects(rock_earthquake_accel, numPeriod, rockSiteEffectsSet, siteEffects, siteSigmas)
@@ -408,8 +408,8 @@ Partial Public Class HazardModel
         If salida.Count > 0 Then Return salida
 
         'Errores sobre el punto
-        If Me.ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Malla Then
-            ' On grid-type models the site is moved to the closest grid site before the check
+        If Me.ComputationalGrid.TipoSites = Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Lista Then
+            ' On list-type models the site is moved to the closest listed site before the check
             ' and the level computation.
             Dim mid As Integer = Me.ComputationalGrid.Site_List.ClosestSiteIndex(Sitio)
             Sitio.IgualaCon(Me.ComputationalGrid.Site_List(mid).Posicion)
@@ -436,6 +436,97 @@ Partial Public Class HazardModel
         Return salida
 
     End Function
+    ''' <summary>
+    ''' Peligrosidad en un sitio: para cada fuente activa, sus focos alrededor del sitio con las
+    ''' tasas de cada magnitud (GetCRISISEventSet, con el modelo de atenuación que toca al sitio,
+    ''' polígonos especiales incluidos) y, para cada ordenada espectral y nivel de intensidad, la
+    ''' probabilidad de no excedencia en cada marco de tiempo. La fuente 0 es el total. También
+    ''' guarda, por ordenada y percentil de SmxPercentiles, la mayor intensidad de los eventos.
+    ''' </summary>
+    Private Function ComputeHazardForSite(ByVal sitio As PointType) As HazardResults
+
+        Dim results As New HazardResults(NumRegions, NumIntensityPoints, NumPeriods, NumTimeFrames, SmxNeps, False)
+
+        Dim siteEffects As FTSitioSismo = Nothing
+        Dim siteSigmas As FTSitioSismo = Nothing
+        Dim effectsGrid As MallaEfectosSitioSismo = Me.SiteEffectsGridForSite(sitio)
+        If Not effectsGrid Is Nothing Then
+            siteEffects = effectsGrid.GetSiteEffects(sitio, Periods)
+            siteSigmas = effectsGrid.GetSigmas(sitio, Periods)
+            effectsGrid.Close()
+        End If
+
+        For ireg As Integer = 1 To Me.NumRegions
+            If Not Reg(ireg).Activa Then Continue For
+
+            Dim r As PointType = sitio.KiloNormaliza(Reg(ireg).KNPoint)
+            Dim nmod As Integer = Reg(ireg).GetAttenuationModel(sitio, Me.AttMod)
+            Dim distanceType As Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia = CType(Me.AttMod(nmod), IInnerAttenuationModel).DistanceType
+
+            ' Nine magnitudes per source, as GetDisGrid and frmEventSet take them, so the
+            ' deaggregation adds up to this result.
+            For Each eve As Seismicity.Hypocenter In Reg(ireg).GetCRISISEventSet(r, sitio, 9, mvarRMAX, mvarFACT_MIN, mvarDIST_MIN, Me.AttMod(nmod))
+
+                Dim rockSiteEffectsSet As Double = 0
+                If Not siteEffects Is Nothing Then
+                    rockSiteEffectsSet = Me.AttMod(nmod).getAcceleration(Me.AttMod(nmod).MinValidPeriod, r, sitio, eve).Central
+                End If
+
+                For it As Integer = 1 To NumPeriods
+                    Dim rock_earthquake_accel = Me.AttMod(nmod).getAcceleration(Me.mvarOspec(it).T, r, sitio, eve)
+                    Dim accel As VariableAleatoria = getAccelerationWithSiteEffects(rock_earthquake_accel, it, rockSiteEffectsSet, siteEffects, siteSigmas)
+
+                    For ia As Integer = 1 To NumIntensityPoints
+                        Dim tau() As Double = eve.NonExccedanceProbabilityInTExpo(Me.TimeFrames, accel.ProbEx(Me.mvarOspec(it).IntensityLevel(ia, NumIntensityPoints)))
+                        For itf As Integer = 1 To NumTimeFrames
+                            results.NONExceedanceProb(ireg, ia, it, itf) *= tau(itf)
+                            results.NONExceedanceProb(0, ia, it, itf) *= tau(itf)
+                        Next
+                    Next
+
+                    For s As Integer = 1 To SmxNeps
+                        Dim a As Double = accel.InverseCDF(SmxPercentiles(s))
+                        If a > results.SisMaxAce(it, s) Then
+                            results.SisMaxAce(it, s) = a
+                            results.SisMaxSrc(it, s) = ireg
+                            results.SisMaxMag(it, s) = eve.Magnitud
+                            results.SisMaxDis(it, s) = eve.GetDistance(r, distanceType)
+                        End If
+                    Next
+                Next
+            Next
+        Next
+
+        Return results
+
+    End Function
+
+    ''' <summary>
+    ''' Intensidad en el sitio: la de roca con la mediana amplificada por la función de
+    ''' transferencia del sitio en el nivel de referencia rockLevel (la intensidad en roca). En la
+    ''' lognormal la sigma de la amplificación se suma en cuadratura. Sin efectos de sitio
+    ''' devuelve la de roca.
+    ''' </summary>
+    Private Function getAccelerationWithSiteEffects(ByVal rockAccel As VariableAleatoria, ByVal numPeriod As Integer, ByVal rockLevel As Double, ByVal siteEffects As FTSitioSismo, ByVal siteSigmas As FTSitioSismo) As VariableAleatoria
+        If siteEffects Is Nothing Then Return rockAccel
+        Dim amp As Double = siteEffects.getFTInterLevel(rockLevel, numPeriod)
+        Dim dispersion As Double = rockAccel.Dispersion * amp
+        If rockAccel.Tipo = TipoDistribucion.LogNormal Then
+            Dim sigma As Double = 0
+            If Not siteSigmas Is Nothing Then sigma = siteSigmas.getFTInterLevel(rockLevel, numPeriod)
+            dispersion = Math.Sqrt(rockAccel.Dispersion ^ 2 + sigma ^ 2)
+        End If
+        Return New VariableAleatoria(rockAccel.Tipo, rockAccel.Central * amp, dispersion, rockAccel.Peso, rockAccel.Truncada, rockAccel.Xmin * amp, rockAccel.Xmax * amp)
+    End Function
+
+    ''' <summary>Número de percentiles del fichero .smx (SmxPercentiles 1..n); 0 mientras no haya.</summary>
+    Public Shared ReadOnly Property SmxNeps() As Integer
+        Get
+            If SmxPercentiles Is Nothing Then Return 0
+            Return UBound(SmxPercentiles)
+        End Get
+    End Property
+
 #End Region
 
 #Region "Cálculo de los mapas de peligrosidad"

@@ -264,7 +264,7 @@ Public Class Lista
             Next Descrip
             Return Arr
         Else
-            If ListaSHP.ShapeType <> ShapeTipo.tipoPoint Then
+            If ListaSHP.ShapeType <> TiposShape.Point Then
                 AgregaError("File " & ArchSitios & " does not contain points", Arr)
                 ListaSHP.Close()
                 Return Arr

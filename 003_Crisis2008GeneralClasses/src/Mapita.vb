@@ -142,7 +142,7 @@ Public Class Mapita
             Return Arr
         Else
             ' Only polygon shapefiles are accepted as region outlines.
-            If ShapeMapa.ShapeType <> ShapeTipo.tipoPolygon Then
+            If ShapeMapa.ShapeType <> TiposShape.Polygon Then
                 AgregaError("File " & ArchMapa & " does not contain polygons", Arr)
                 ShapeMapa.Close()
                 Return Arr

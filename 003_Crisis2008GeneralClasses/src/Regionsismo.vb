@@ -82,7 +82,7 @@ Partial Public Class HazardModel
         End If
 
         'para los poligonos de atenuacion
-        If options.drawAttenuationPolYgons And options.plane = GraphicPlaneEnum.XY Then
+        If options.drawAttenuationPolYgons And options.plane = Crisis.Graph2.GraphicPlaneEnum.XY Then
             For iR As Int16 = ideb To ifin
 
                 If Selected Then
@@ -107,18 +107,18 @@ Partial Public Class HazardModel
         Dim limitesPlano As BoundingBox = BoundingBox.Null
         With limitesPlano
             Select Case options.plane
-                Case Is = GraphicPlaneEnum.XY
+                Case Is = Crisis.Graph2.GraphicPlaneEnum.XY
                     .Xmax = Pmax.x
                     .Xmin = Pmin.x
                     .Ymax = Pmax.y
                     .Ymin = Pmin.y
-                Case Is = GraphicPlaneEnum.XZ
+                Case Is = Crisis.Graph2.GraphicPlaneEnum.XZ
                     .Xmax = Pmax.x
                     .Xmin = Pmin.x
                     'El eje vertical para una vista es -Z
                     .Ymin = -Pmax.z
                     .Ymax = -Pmin.z
-                Case Is = GraphicPlaneEnum.YZ
+                Case Is = Crisis.Graph2.GraphicPlaneEnum.YZ
 
                     ' In the YZ view the horizontal axis carries Y, not X.
                     .Xmin = Pmin.y

@@ -2,7 +2,6 @@
 ''' Column of a DBF table: name (up to 10 characters), type (C text, N numeric, ...), width and
 ''' decimals.
 ''' </summary>
-<Serializable()> _
 Public Class DBFFieldDescriptor
     Private mvarNombre As String
     Private mvarTipo As Char
@@ -45,7 +44,6 @@ End Class
 ''' One row of a DBF table. Valor(i) is the value of field i, from 1: read back, a numeric field
 ''' gives a Double (its text when it holds no number) and any other field its text.
 ''' </summary>
-<Serializable()> _
 Public Class DBFRecord
     Private mvarVigente As Boolean
     Private mvarValores() As Object

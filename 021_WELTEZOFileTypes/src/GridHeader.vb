@@ -176,24 +176,24 @@ Public Class GridHeader
 
     ''' <summary>
     ''' Node indices (inclusive) of the nodes that lie in bb: Left..Right in x, Bottom..Top in y.
-    ''' IBoundingBox.Null when no node does.
+    ''' When no node does, Left > Right or Bottom > Top, so NumColumns or NumRows is not positive.
     ''' </summary>
     Public Function SubIntHeader(ByVal bb As BoundingBox) As IBoundingBox
         Dim L, R, B, T As Integer
-        If Not RangoDeNodos(bb.Xmin, bb.Xmax, mvarXlo, Dx, mvarNx, L, R) Then Return IBoundingBox.Null
-        If Not RangoDeNodos(bb.Ymin, bb.Ymax, mvarYlo, Dy, mvarNy, B, T) Then Return IBoundingBox.Null
+        RangoDeNodos(bb.Xmin, bb.Xmax, mvarXlo, Dx, mvarNx, L, R)
+        RangoDeNodos(bb.Ymin, bb.Ymax, mvarYlo, Dy, mvarNy, B, T)
         Return New IBoundingBox(L, R, B, T)
     End Function
 
-    Private Shared Function RangoDeNodos(ByVal a As Double, ByVal b As Double, ByVal lo As Double, ByVal d As Double, ByVal n As Integer, ByRef k1 As Integer, ByRef k2 As Integer) As Boolean
+    Private Shared Sub RangoDeNodos(ByVal a As Double, ByVal b As Double, ByVal lo As Double, ByVal d As Double, ByVal n As Integer, ByRef k1 As Integer, ByRef k2 As Integer)
         If d = 0 Then
-            k1 = 1 : k2 = 1
-            Return n >= 1 And a <= lo And lo <= b
+            k1 = 1
+            k2 = If(a <= lo And lo <= b, n, 0)
+        Else
+            k1 = CInt(Math.Max(1, Math.Min(n + 1, Math.Ceiling((a - lo) / d) + 1)))
+            k2 = CInt(Math.Min(n, Math.Max(0, Math.Floor((b - lo) / d) + 1)))
         End If
-        k1 = CInt(Math.Max(1, Math.Ceiling((a - lo) / d) + 1))
-        k2 = CInt(Math.Min(n, Math.Floor((b - lo) / d) + 1))
-        Return k1 <= k2
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Same Nx and Ny, and the same limits once rounded to decimales digits; Zlo and Zhi count
@@ -264,7 +264,6 @@ Public Class GridHeader
             Dim tag As String = System.Text.Encoding.ASCII.GetString(br.ReadBytes(4))
             Dim tam As Integer = br.ReadInt32
             If tag = seccion Then Exit Do
-            If tag.Length < 4 Then Throw New EndOfStreamException("No " & seccion & " section in the Surfer 7 grid")
             br.ReadBytes(tam)
         Loop
     End Sub

@@ -85,7 +85,7 @@ Public Class Shape
         Do While mvarDbf.Position + 32 <= mvarLargoCabezaDBF
             Dim d() As Byte = bd.ReadBytes(32)
             If d(0) = &HD Then Exit Do
-            mvarCampos.Add(New DBFFieldDescriptor(Latin1.GetString(d, 0, 11).TrimEnd(ChrW(0), " "c), ChrW(d(11)), d(16), d(17)))
+            mvarCampos.Add(New DBFFieldDescriptor(Latin1.GetString(d, 0, 11).Split(ChrW(0))(0).Trim, ChrW(d(11)), d(16), d(17)))
         Loop
     End Sub
 

@@ -2,7 +2,6 @@
 ''' Geometry of one shapefile record: its points, from 1, split in parts (rings of a polygon, pieces
 ''' of a line). AddPoint before any StartPart opens the first part.
 ''' </summary>
-<Serializable()> _
 Public Class ShapeRecord
     Private mvarPuntos As New List(Of PointType)
     Private mvarM As New List(Of Double)

@@ -1,0 +1,166 @@
+Imports System.IO
+Imports Crisis.Geometry
+Imports Crisis2008.GeneralClasses
+Imports WELTEZO.FileTypes
+Imports Xunit
+
+Public Class DataFileTests
+    Implements IDisposable
+
+    ''' <summary>The minimal CRISIS2007 file: one area source, one built-in model, a 3x3 grid.</summary>
+    Private Const Minimo2007 As String =
+        "Minimal CRISIS test model (first line ignored)" & vbCrLf & "1,1,0,0,0,0,0,0" & vbCrLf & "Minimal test run" & vbCrLf &
+        "1,1,1,20" & vbCrLf & "0.0,1.0,1000.0,gal" & vbCrLf & "500,3,11,100,475,975,2475,5000" & vbCrLf &
+        "-100.5,17.5,0.5,0.5,3,3" & vbCrLf & "0" & vbCrLf & "BUILT-IN Garcia05" & vbCrLf & "3,0,1" & vbCrLf &
+        "Source1" & vbCrLf & "1,0,1,True" & vbCrLf & "4" & vbCrLf & "-101.0,17.0,50" & vbCrLf & "-100.0,17.0,50" & vbCrLf &
+        "-100.0,18.0,50" & vbCrLf & "-101.0,18.0,50" & vbCrLf & "1.0,2.0,0.0,7.5,0.0,0,5.0,7.5" & vbCrLf & "0" & vbCrLf &
+        "Empty" & vbCrLf & "Empty" & vbCrLf
+
+    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "crisis-dat-" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(carpeta)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(carpeta, True)
+    End Sub
+
+    Private Function Lee2007() As HazardModel
+        Dim archivo As String = Path.Combine(carpeta, "m2007.dat")
+        File.WriteAllText(archivo, Minimo2007)
+        Dim hm As New HazardModel
+        Assert.Equal(0, UBound(hm.ReadDataFile(archivo)))
+        Return hm
+    End Function
+
+    ''' <summary>The minimal model, with a grid polygon and a special attenuation polygon added.</summary>
+    Private Function Modelo() As HazardModel
+        Dim hm As HazardModel = Lee2007()
+        Dim pol As New Poligono(0)
+        For Each p As PointType In {New PointType(-101, 17, 0), New PointType(-100, 17, 0), New PointType(-100.5, 18, 0)}
+            pol.AddVertex(p)
+        Next
+        hm.ComputationalGrid.AddPolygon(pol)
+        pol.NombrePol = "Special"
+        hm.Reg(1).SetAttenuationPolygon(1, pol, 1)
+        Return hm
+    End Function
+
+    Private Function Guarda(ByVal hm As HazardModel, ByVal nombre As String) As String
+        hm.SetDataFile(Path.Combine(carpeta, nombre))
+        Assert.Equal("", hm.SaveDataFile(False, True))
+        Return File.ReadAllText(hm.DataFile)
+    End Function
+
+    <Fact>
+    Public Sub Minimal2007FileReadsIntoOneSourceOneModelOneOrdinateAndA3x3Grid()
+        Dim hm As HazardModel = Lee2007()
+        Assert.Equal(1, hm.NumRegions)
+        Assert.Equal(1, hm.NumAttModels)
+        Assert.Equal(1, hm.NumPeriods)
+        Assert.Equal(9, hm.ComputationalGrid.TotalNumberOfSites)
+        Assert.Equal(4, hm.Reg(1).NumVertex)
+    End Sub
+
+    <Fact>
+    Public Sub SavedModelReadsBackTheSameIn2012And2008Layouts()
+        Dim texto As String = Guarda(Modelo(), "a.dat")
+        Assert.StartsWith("[CRISIS2012", texto)
+        Dim hm As New HazardModel
+        Assert.Equal(0, UBound(hm.ReadDataFile(Path.Combine(carpeta, "a.dat"))))
+        Assert.Equal(1, hm.NumRegions)
+        Assert.Equal("Garcia05", hm.AttMod(1).UserName.Trim)
+        Assert.Equal(1, hm.Reg(1).Npolate)
+        Assert.Equal(1, hm.ComputationalGrid.NPolGrid)
+        Assert.Equal(3, hm.ComputationalGrid.Nlo)
+        Assert.Equal(7.5, CDbl(hm.Reg(1).getSeismicityParameter("EMU").Value))
+        ' Sources, vertices, seismicity, models, grid and polygons all show in the file written again.
+        Assert.Equal(texto, Guarda(hm, "b.dat"))
+
+        ' 2008: the area block loses its fault flags and K1,K2, which go to the source line.
+        Dim k As String = "0.003809253798,1.151292547"
+        Dim t2008 As String = texto.Replace("[CRISIS2012", "[CRISIS2008").Replace(",True" & vbCrLf, ",True,False,False," & k & vbCrLf).Replace("False" & vbCrLf & "False" & vbCrLf & k & vbCrLf, "")
+        Assert.NotEqual(texto.Length, t2008.Length)
+        File.WriteAllText(Path.Combine(carpeta, "c.dat"), t2008)
+        Dim hm2008 As New HazardModel
+        Assert.Equal(0, UBound(hm2008.ReadDataFile(Path.Combine(carpeta, "c.dat"))))
+        Assert.Equal(texto, Guarda(hm2008, "d.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub FileWithAMissingSectionGivesTheReadersMessage()
+        Dim texto As String = Guarda(Modelo(), "a.dat")
+        ' Cut the file right before the source section.
+        File.WriteAllText(Path.Combine(carpeta, "corto.dat"), texto.Substring(0, texto.IndexOf("Source1")))
+        Dim errores() As String = New HazardModel().ReadDataFile(Path.Combine(carpeta, "corto.dat"))
+        Assert.Equal(1, UBound(errores))
+        Assert.StartsWith("Error reading source 1 of corto.dat:", errores(1))
+    End Sub
+
+    <Fact>
+    Public Sub ModelExportedToXmlImportsAsTheSameModel()
+        Dim hm As HazardModel = Modelo()
+        Dim xml1 As String = Path.Combine(carpeta, "a.xml"), xml2 As String = Path.Combine(carpeta, "b.xml")
+        Assert.Equal("", hm.ExportToXml(xml1, False))
+        Dim errores As New ArrayList
+        Dim leido As HazardModel = HazardModel.ImportFromXML(xml1, errores)
+        Assert.Empty(errores)
+        Assert.Equal(1, leido.NumRegions)
+        Assert.Equal(1S, leido.Reg(1).Imo(1))
+        Assert.Equal(4, leido.Reg(1).NumVertex)
+        Assert.Equal("", leido.ExportToXml(xml2, False))
+        Assert.Equal(File.ReadAllText(xml1), File.ReadAllText(xml2))
+    End Sub
+
+    <Fact>
+    Public Sub ShapefileOfTwoAreaSourcesAddsTwoSourcesAndExportsThemBack()
+        Dim shp As String = Path.Combine(carpeta, "fuentes.shp")
+        Dim s As New Shape
+        s.OpenCreate(shp, TiposShape.Polígono_Z, CrisisShape.CrisisFields)
+        For f As Integer = 1 To 2
+            Dim rec As New ShapeRecord(TiposShape.Polígono_Z)
+            For Each p As PointType In {New PointType(-101, 17, 20 * f), New PointType(-100, 17, 20 * f), New PointType(-100, 18, 20 * f), New PointType(-101, 17, 20 * f)}
+                rec.AddPoint(p)
+            Next
+            Dim db As New DBFRecord(True, CrisisShape.NumberOfFields)
+            Dim valores() As String = {"Zone" & f, "Crisis2008.Seismicity.ModifiedGR", "Crisis2008.NewSourceGeometry.GeometryArea", "1", "True"}
+            For i As Integer = 1 To 5
+                db.Valor(i) = valores(i - 1)
+            Next
+            ' Area: Behavior, K1, K2; ModifiedGR: M0, L0, EB, CB, EMU, DMU.
+            Dim geometria() As String = {"0", "0.0038", "1.15"}, sismicidad() As String = {"5", CStr(f), "2", "0", "7.5", "0"}
+            For i As Integer = 0 To 2
+                db.Valor(CrisisShape.InitialGeometryField + i) = geometria(i)
+            Next
+            For i As Integer = 0 To 5
+                db.Valor(CrisisShape.InitialSeismicityField + i) = sismicidad(i)
+            Next
+            s.AddRecord(db, rec)
+        Next
+        s.Close()
+
+        Dim hm As New HazardModel
+        Assert.Empty(hm.AddSourcesFromShape(shp))
+        Assert.Equal(2, hm.NumRegions)
+        Assert.Equal("Zone2", hm.Reg(2).NombreReg)
+        Assert.Equal(3, hm.Reg(2).NumVertex)
+        Assert.Equal(2.0, CDbl(hm.Reg(2).getSeismicityParameter("L0").Value))
+
+        hm.SetDataFile(Path.Combine(carpeta, "exportado.dat"))
+        hm.ExportModelToShape()
+        Dim otro As New HazardModel
+        Assert.Empty(otro.AddSourcesFromShape(Path.Combine(carpeta, "exportado_Area.shp")))
+        Assert.Equal(Guarda(hm, "x.dat"), Guarda(otro, "x.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub ShippedRuptureParametersHoldTheDefaultsOfThe2007Reader()
+        ' Areal pair (K1, K2) and line pair (K3, K4) of the area and fault sources.
+        Assert.Equal(0.003809253798, RuptureParameters.K1(1))
+        Assert.Equal(1.151292547, RuptureParameters.K2(1))
+        Assert.Equal(0.0002818, RuptureParameters.K3(1))
+        Assert.Equal(1.7039, RuptureParameters.K4(1))
+    End Sub
+
+End Class
