@@ -274,9 +274,18 @@ Public Class frmCAPRA
             If Mag < Mmin Or Mag > Mmax Then
                 MsgBox("Invalid magnitude value", vbCritical)
                 GeneraEscenarioSimple = Nothing
+            Else
+                ' The focus is the point of the source closest to the chosen site, in the
+                ' kilonormalised coordinates of the region (as GeneraAMESismo de-normalises them),
+                ' with the rupture size of the magnitude and a frequency of one.
+                Dim Sitio As New PointType(CDbl(txtLong.Text), CDbl(txtLat.Text), 0)
+                Dim Foco As Hypocenter = HM.Reg(Numreg).getClosestHypocenter(Sitio.KiloNormaliza(HM.Reg(Numreg).KNPoint))
+                Foco.SetMagnitude(Mag)
+                Foco.SetRuptureSize(HM.Reg(Numreg).RuptureSize(Mag))
+                Foco.SetPoissonProbabilities(1.0)
+                Foco.RegionOrigen = Numreg
+                GeneraEscenarioSimple = Foco
             End If
-
-            GeneraEscenarioSimple = Nothing
 
         End If
     End Function
@@ -431,10 +440,10 @@ Public Class frmCAPRA
         ReDim DBFDescriptor(2)
         DBFDescriptor(1) = New DBFFieldDescriptor("NOMBRE", "C"c, CByte(50), CByte(0))
         DBFDescriptor(2) = New DBFFieldDescriptor("MAG", "N"c, CByte(10), CByte(3))
-        ShapeReg.OpenCreate(HM.DataFileWithoutExtension, ShapeType2D.Point, DBFDescriptor)
+        ShapeReg.OpenCreate(HM.DataFileWithoutExtension, TiposShape.Point, DBFDescriptor)
         List1.Items.Add("Generating scenario shape file...")
         For k = 0 To Focos.Count - 1
-            ShapeRec = New ShapeRecord(ShapeType2D.Point)
+            ShapeRec = New ShapeRecord(TiposShape.Point)
             DBFRec = New DBFRecord(True, 2)
             Pto = Focos(k).CentroKn
             RegionOrigen = Focos(k).RegionOrigen
@@ -839,15 +848,15 @@ Public Class frmCAPRA
 
             If TypeOf (DicEntry.Value) Is TextBox Then
                 txtB = CType(DicEntry.Value, TextBox)
-                WriteLine(1, txtB.Name, txtB.Text)
+                WriteLine(Numfic, txtB.Name, txtB.Text)
             End If
             If TypeOf (DicEntry.Value) Is RadioButton Then
                 Ra = CType(DicEntry.Value, RadioButton)
-                WriteLine(1, Ra.Name, Ra.Checked)
+                WriteLine(Numfic, Ra.Name, Ra.Checked)
             End If
             If TypeOf (DicEntry.Value) Is CheckBox Then
                 ch = CType(DicEntry.Value, CheckBox)
-                WriteLine(1, ch.Name, ch.Checked)
+                WriteLine(Numfic, ch.Name, ch.Checked)
             End If
         Next
         FileClose(Numfic)

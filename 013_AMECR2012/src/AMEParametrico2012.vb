@@ -261,6 +261,23 @@ Public Class AMEParametrico2012
         mvarCurrentScenarioNumber = NumScenario
 
     End Sub
+    Public Overrides Function GetOnlyScenarioGridHeader(ByVal numScenario As Integer) As GridHeader
+        If mvarCurrentScenarioNumber = numScenario Then Return Me.CurrentScenarioGridHeader(1, 1)
+
+        ' Reads only the name, frequency and grid header at the start of the scenario record;
+        ' ReadScenario seeks before reading, so the loaded scenario is not affected.
+        mvarFs.Position = mvarPointers(numScenario) - 1
+        Dim br As New BinaryReader(mvarFs)
+        br.ReadString()
+        br.ReadDouble()
+        Return GridHeader.Read(mvarFs)
+    End Function
+
+    Public Overrides Function GetIntensidad(ByVal NumScenario As Integer, ByVal NumInt As Integer, ByVal NumMoment As Integer, ByVal Posicion As PointType, ByVal Argumentos() As Double) As Double
+        If NumScenario <> mvarCurrentScenarioNumber Then ReadScenario(NumScenario)
+        Return mvarEscPar.GetIntensity(Posicion, NumInt, NumMoment)
+    End Function
+
     ''' <summary>
     ''' Return the bitmap with only the values.
     ''' </summary>

@@ -254,7 +254,7 @@ Public Class EscenarioParametrico2012
         ' length and the closing assertion no longer match.
         offset += (4 * 36) + (6 * 4) ' cabecera adicional de sismo en el escenario
         offset += 2 ' mvarImo
-        offset += (2 * 8 * 3) ' 2(derecha e izda).8(bytes en double).3(oam, y, z de origen)
+        offset += (8 * 3) ' 8(bytes en double).3(x, y, z de origen)
         offset += 4 ' int para guardar el numero de recuadros (este incluido)
         ' Each polygon adds 4 bytes for its vertex count, 16 per vertex and 2 for its index. A
         ' 5-vertex polygon adds 4 + 80 + 2 = 86 bytes.

@@ -4,10 +4,8 @@ Imports WELTEZO.FileTypes
 Imports WELTEZO.MetadatosCAPRA
 Imports WELTEZO.SiteEffects
 Imports Crisis.Geometry
-Imports Crisis.Attenuation
 Imports Crisis.Graph2
-Imports Crisis.GeneralClasses
-Imports Crisis.GeneralFunctions
+Imports Crisis2008.GeneralClasses
 
 ''' <summary>
 ''' Base for hazard sources made of event scenarios. Scenario names and frequencies are indexed from
@@ -130,7 +128,7 @@ Public MustInherit Class AMEGeneral
         End Get
     End Property
 
-    Public ReadOnly Property ScenarioName(ByVal index As Integer) As String
+    Public ReadOnly Property ScenarioName(ByVal index As Integer) As String Implements IAMEGeneral.ScenarioName
         Get
             If index > 0 And index <= Me.NumScenarios Then
                 Return Me.mvarNombreEscenarios(index)
@@ -230,15 +228,12 @@ Public MustInherit Class AMEGeneral
             in1 = 10 ^ (CInt(Math.Log10(Zini)) - 1)
         End If
 
-        zz.Llena(in1, fn1, 1.0#, "Nothing")
-        ' Called on the type, so this point count is not tied to zz alone.
-        Ordenadas.SetNA(NumIntensityPoints)
+        zz.Fill(in1, fn1, 1.0#)
         Dim boundingCurve As New BoundingBox(ComputationGrid.Loi, ComputationGrid.Lof, ComputationGrid.Lai, ComputationGrid.Laf)
 
         Dim PointCalcGrid As New PointType
 
-        Dim varAleat_Escenario As New VariableAleatoria
-        varAleat_Escenario.Tipo = Me.RandomVariableType
+        Dim varAleat_Escenario As New VariableAleatoria(Me.RandomVariableType)
 
         'Computing Hazard in Zones For each exceedence curve
         For NumScenario As Integer = 1 To Me.NumScenarios
@@ -267,7 +262,7 @@ Public MustInherit Class AMEGeneral
                                 Dim Fact As Double = 1.0
                                 For s As Integer = 1 To UBound(SiteEffects)
                                     If SiteEffects(s).ContainsSite(PointCalcGrid) Then
-                                        Dim varSiteEffect As VariableAleatoria = New VariableAleatoria
+                                        Dim varSiteEffect As VariableAleatoria = New VariableAleatoria(Me.RandomVariableType)
                                         ' The site-effect level is always taken from intensity 1,
                                         ' moment 1, whatever NumIntensity is.
                                         varSiteEffect.Central = GetIntensidad(NumScenario, 1, 1, PointCalcGrid, Nothing)
@@ -281,7 +276,7 @@ Public MustInherit Class AMEGeneral
                             End If
 
                             For kp As Integer = 1 To NumIntensityPoints
-                                in1 = zz.IntensityLevel(kp)
+                                in1 = zz.IntensityLevel(kp, NumIntensityPoints)
                                 ' Builds the exceedance rate per level as the sum over scenarios
                                 ' of frequency times P(intensity > level).
                                 ProbAcum_Curve_Intensity2(i, j, kp) += varAleat_Escenario.ProbEx(in1) * Me.currentScenarioFrequency
@@ -309,11 +304,11 @@ Public MustInherit Class AMEGeneral
                         For kp As Integer = 1 To NumIntensityPoints
                             pcl(kp) = ProbAcum_Curve_Intensity2(i, j, kp)
                             ' The curve is interpolated against log intensity.
-                            pk(kp) = Math.Log(zz.IntensityLevel(kp))
+                            pk(kp) = Math.Log(zz.IntensityLevel(kp, NumIntensityPoints))
                         Next
                         ' Looks up the intensity whose exceedance rate equals 1/T. For T = 475,
                         ' that rate is about 0.0021.
-                        in1 = AInterpola(pk, pcl, NumIntensityPoints, 1.0 / ReturnPeriod(iPer), k)
+                        in1 = Interpolation.AInterpola(pk, pcl, NumIntensityPoints, 1.0 / ReturnPeriod(iPer), k)
                         GrillaTemp(iPer).SetZValue(i, j, in1)
                     Next
                 Next

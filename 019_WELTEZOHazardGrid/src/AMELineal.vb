@@ -3,11 +3,9 @@ Imports WELTEZO.RandomFunctions
 Imports WELTEZO.MetadatosCAPRA
 Imports Crisis.Geometry
 Imports Crisis.Graph2
-Imports Crisis.GeneralFunctions
 Imports System.IO
 Imports System.Drawing
-Imports Crisis.Attenuation
-Imports Crisis.GeneralClasses
+Imports Crisis2008.GeneralClasses
 Imports WELTEZO.SiteEffects
 
 ''' <summary>
@@ -17,6 +15,10 @@ Imports WELTEZO.SiteEffects
 Public Class AMELineal
     Inherits AMEGeneral
     Implements IAME
+
+    Private mvarEscLin As EscenarioLineal
+    Private mvarFs As FileStream
+    Private mvarPointers() As Long
 
     Sub New(ByVal numInt As Integer, numMom As Integer, newHazard As TipoAmenaza, newRandomType As TipoDistribucion, newMetadata As MetadatosCAPRA.MetaDatosCAPRA)
         mvarNumIntensities = numInt
@@ -212,7 +214,7 @@ Public Class AMELineal
     End Function
 
 
-    Public ReadOnly Property CurrentScenario As Object
+    Public ReadOnly Property CurrentScenario As Object Implements IAME.CurrentScenario
         Get
             Return mvarEscLin
         End Get
@@ -273,7 +275,7 @@ Public Class AMELineal
         Dim NumHazardMaps As Integer = UBound(ReturnPeriod)
         If NumHazardMaps <= 0 Then Return Nothing
 
-        Dim ords As New Attenuation.Ordenadas
+        Dim ords As New Ordenadas
         ' Intensity axis bounds. Zini = 0.1 and Zfin = 1 give 0.0333 to 3. With Zini <= 0 and Zfin
         ' = 1 the range is 0.003 to 3.
         Dim zmaxi As Double = 3 * Zfin
@@ -284,8 +286,7 @@ Public Class AMELineal
             zmini = Zini / 3
         End If
 
-        ords.Llena(zmini, zmaxi, 1, "Nothing")
-        ords.SetNA(NumIntensityPoints)
+        ords.Fill(zmini, zmaxi, 1)
 
         ' Point coordinates and counts come from scenario 1. Every scenario must have the same
         ' points in the same order.
@@ -313,7 +314,7 @@ Public Class AMELineal
                 randVar.Central = Me.mvarEscLin(j, NumIntensity, 1)
                 randVar.Dispersion = Me.mvarEscLin(j, NumIntensity, 2)
                 For k = 1 To NumIntensityPoints
-                    currIntensity = ords.IntensityLevel(k)
+                    currIntensity = ords.IntensityLevel(k, NumIntensityPoints)
                     ' Adds each scenario's exceedance probability times its frequency.
                     ' Probabilities 0.5 and 0.9 with frequencies 0.01 and 0.002 sum to 0.0068.
                     medItln(j, k) = medItln(j, k) + randVar.ProbEx(currIntensity) * currentScenarioFrequency
@@ -335,7 +336,7 @@ Public Class AMELineal
                 For k = 1 To numPoints
                     For l = 1 To NumIntensityPoints
                         arrayProbEx(l) = medItln(k, l) ' Lista de Probabilidades de excedencia
-                        arrayInts(l) = Math.Log(ords.IntensityLevel(l)) ' logaritmo de la serie de intensidades
+                        arrayInts(l) = Math.Log(ords.IntensityLevel(l, NumIntensityPoints)) ' logaritmo de la serie de intensidades
                     Next
                     ' Interpolates over log intensity at the target rate 1/T. A 475-year return
                     ' period looks for about 0.0021.
@@ -363,7 +364,7 @@ Public Class AMELineal
         For j = 1 To NumHazardMaps
             If ReturnPeriod(j) > 0 Then
                 ' The extreme initial z-limits let SetZValue narrow them to the real range.
-                valores(j) = New ModGRN(Enumeraciones.TipoVariable.Acceleration, ComputationGrid.Nlo, ComputationGrid.Nla, ComputationGrid.Loi, ComputationGrid.Lof, ComputationGrid.Lai, ComputationGrid.Laf, 1.0E+20, -1.0E+20)
+                valores(j) = New ModGRN(Enumeraciones.TipoVariable.Aceleracion, ComputationGrid.Nlo, ComputationGrid.Nla, ComputationGrid.Loi, ComputationGrid.Lof, ComputationGrid.Lai, ComputationGrid.Laf, 1.0E+20, -1.0E+20)
                 For k = 1 To ComputationGrid.Nlo
                     For m = 1 To ComputationGrid.Nla
                         Dim pos As PointType = ComputationGrid.LongLat(k, m)

@@ -3,8 +3,7 @@ Imports WELTEZO.MetadatosCAPRA
 Imports System.Runtime.InteropServices
 Imports Crisis.Geometry
 Imports Crisis.Graph2
-Imports Crisis.Attenuation
-Imports Crisis.GeneralClasses
+Imports WELTEZO.RandomFunctions
 Imports WELTEZO.SiteEffects
 
 ''' <summary>
@@ -103,6 +102,11 @@ Public Interface IAMEGeneral
     ''' <param name="index">The scenario number to read the frequency </param>
     ''' <returns>The scenario frequency</returns>
     ReadOnly Property Frequency(ByVal index As Integer) As Double
+
+    ''' <summary>
+    ''' Returns the name of the scenario NumScenario of the IAME
+    ''' </summary>
+    ReadOnly Property ScenarioName(ByVal index As Integer) As String
 
     ''' <summary>
     ''' Returns the value of the intensity/moment stored at a point position for a specific scenario (needs to be readen)

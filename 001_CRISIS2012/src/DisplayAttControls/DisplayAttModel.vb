@@ -771,7 +771,7 @@ Namespace DisplayAttControls
                 ' The dialog refuses names of files that do not exist.
                 .CheckFileExists = True
                 .ShowReadOnly = False
-                Dim extensiones = parameter.getDefaultExtensions
+                Dim extensiones = parameter.DefaultExtensions
                 If extensiones.Count > 0 Then
                     ' Presets the file name box with the first extension.
                     .FileName = extensiones(0).ToString
