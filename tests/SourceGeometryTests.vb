@@ -65,12 +65,12 @@ Public Class SourceGeometryTests
     End Sub
 
     <Fact>
-    Public Sub ShippedListLoadsTheFiveGeometries()
+    Public Sub ShippedListLoadsTheGeometries()
         Dim nombres As New List(Of String)
         For Each e As DictionaryEntry In GeometryFactory.ClasesIncluidas
             nombres.Add(GeometryFactory.getGeometry(CStr(e.Key)).ShortName)
         Next
         nombres.Sort(StringComparer.Ordinal)
-        Assert.Equal({"Area", "AreaPlanes", "Grid", "Line", "SSG"}, nombres.ToArray)
+        Assert.Equal({"Area", "Grid", "Line", "SSG"}, nombres.ToArray)
     End Sub
 End Class

@@ -120,8 +120,7 @@ Partial Class Validar
         '
         'Validar
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(584, 386)
         Me.ControlBox = False
         Me.Controls.Add(Me.cmdExit)

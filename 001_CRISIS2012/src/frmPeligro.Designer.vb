@@ -56,16 +56,16 @@ Partial Class frmPeligro
         Me.picMap.Cursor = System.Windows.Forms.Cursors.Cross
         Me.picMap.Location = New System.Drawing.Point(12, 12)
         Me.picMap.Name = "picMap"
-        Me.picMap.Size = New System.Drawing.Size(560, 560)
+        Me.picMap.Size = New System.Drawing.Size(550, 560)
         Me.picMap.TabIndex = 0
         Me.picMap.TabStop = False
         '
         'picScale
         '
         Me.picScale.BackColor = System.Drawing.Color.White
-        Me.picScale.Location = New System.Drawing.Point(580, 12)
+        Me.picScale.Location = New System.Drawing.Point(568, 12)
         Me.picScale.Name = "picScale"
-        Me.picScale.Size = New System.Drawing.Size(60, 560)
+        Me.picScale.Size = New System.Drawing.Size(72, 560)
         Me.picScale.TabIndex = 1
         Me.picScale.TabStop = False
         '
@@ -242,8 +242,7 @@ Partial Class frmPeligro
         '
         'frmPeligro
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(994, 619)
         Me.Controls.Add(Me.cmdExit)
         Me.Controls.Add(Me.cmdSave)
