@@ -36,6 +36,7 @@ Partial Class frmPeligro
         Me.chkMap = New System.Windows.Forms.CheckBox()
         Me.chkCities = New System.Windows.Forms.CheckBox()
         Me.chkSources = New System.Windows.Forms.CheckBox()
+        Me.chkGrid = New System.Windows.Forms.CheckBox()
         Me.picUHS = New System.Windows.Forms.PictureBox()
         Me.picCurve = New System.Windows.Forms.PictureBox()
         Me.lblSite = New System.Windows.Forms.Label()
@@ -152,6 +153,7 @@ Partial Class frmPeligro
         Me.grpMap.Controls.Add(Me.chkMap)
         Me.grpMap.Controls.Add(Me.chkCities)
         Me.grpMap.Controls.Add(Me.chkSources)
+        Me.grpMap.Controls.Add(Me.chkGrid)
         Me.grpMap.Location = New System.Drawing.Point(650, 140)
         Me.grpMap.Name = "grpMap"
         Me.grpMap.Size = New System.Drawing.Size(330, 45)
@@ -176,7 +178,7 @@ Partial Class frmPeligro
         Me.chkCities.AutoSize = True
         Me.chkCities.Checked = True
         Me.chkCities.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.chkCities.Location = New System.Drawing.Point(110, 19)
+        Me.chkCities.Location = New System.Drawing.Point(85, 19)
         Me.chkCities.Name = "chkCities"
         Me.chkCities.Size = New System.Drawing.Size(51, 17)
         Me.chkCities.TabIndex = 1
@@ -188,12 +190,24 @@ Partial Class frmPeligro
         Me.chkSources.AutoSize = True
         Me.chkSources.Checked = True
         Me.chkSources.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.chkSources.Location = New System.Drawing.Point(210, 19)
+        Me.chkSources.Location = New System.Drawing.Point(165, 19)
         Me.chkSources.Name = "chkSources"
         Me.chkSources.Size = New System.Drawing.Size(65, 17)
         Me.chkSources.TabIndex = 2
         Me.chkSources.Text = "Sources"
         Me.chkSources.UseVisualStyleBackColor = True
+        '
+        'chkGrid
+        '
+        Me.chkGrid.AutoSize = True
+        Me.chkGrid.Checked = True
+        Me.chkGrid.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.chkGrid.Location = New System.Drawing.Point(255, 19)
+        Me.chkGrid.Name = "chkGrid"
+        Me.chkGrid.Size = New System.Drawing.Size(45, 17)
+        Me.chkGrid.TabIndex = 3
+        Me.chkGrid.Text = "Grid"
+        Me.chkGrid.UseVisualStyleBackColor = True
         '
         'picUHS
         '
@@ -290,6 +304,7 @@ Partial Class frmPeligro
     Friend WithEvents chkMap As System.Windows.Forms.CheckBox
     Friend WithEvents chkCities As System.Windows.Forms.CheckBox
     Friend WithEvents chkSources As System.Windows.Forms.CheckBox
+    Friend WithEvents chkGrid As System.Windows.Forms.CheckBox
     Friend WithEvents picUHS As System.Windows.Forms.PictureBox
     Friend WithEvents picCurve As System.Windows.Forms.PictureBox
     Friend WithEvents lblSite As System.Windows.Forms.Label

@@ -97,7 +97,7 @@ Public Class frmPeligro
         If IsInitializing Then Exit Sub
 
         Dim drawingSettings As New MapDrawingSettings
-        drawingSettings.SetSimpleSettings(chkSources.Checked, False, chkMap.Checked, chkCities.Checked)
+        drawingSettings.SetSimpleSettings(chkSources.Checked, chkGrid.Checked, chkMap.Checked, chkCities.Checked)
 
         ' Nothing lets DibujaMapaPeligro fit the limits to the model and hand them back.
         Dim zoom As BoundingBox = Nothing
@@ -158,7 +158,7 @@ Public Class frmPeligro
         DrawMap()
     End Sub
 
-    Private Sub CambiaCombo(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboPeriodos.SelectedIndexChanged, ComboTF.SelectedIndexChanged, chkMap.CheckedChanged, chkCities.CheckedChanged, chkSources.CheckedChanged
+    Private Sub CambiaCombo(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboPeriodos.SelectedIndexChanged, ComboTF.SelectedIndexChanged, chkMap.CheckedChanged, chkCities.CheckedChanged, chkSources.CheckedChanged, chkGrid.CheckedChanged
         If IsInitializing Then Exit Sub
         My.Application.DoEvents()
         DrawMap()
@@ -199,7 +199,7 @@ Public Class frmPeligro
                         Select Case tipo
                             Case "1"
                                 mLog.AddRange(HM.WriteHazardJPG(Limites, picMap.Width, picMap.Height, picScale.Width, picScale.Height, GS, iPer, SelectedTimeFrame, pe, True,
-                                                                chkMap.Checked, chkCities.Checked, chkSources.Checked, False, nombre, True, 0, 0, Nothing))
+                                                                chkMap.Checked, chkCities.Checked, chkSources.Checked, chkGrid.Checked, nombre, True, 0, 0, Nothing))
                             Case "2"
                                 HM.ComputeHazardGrd(iPer, SelectedTimeFrame, pe, True, nombre & F_Salvar.mvarSM_FileExt)
                             Case "3"
