@@ -79,7 +79,7 @@ Friend Class F_Salvar
         ' Tag "0" tells the caller the dialog was cancelled; OK sets it to 1 to 4 for the chosen
         ' format.
         Me.Tag = "0"
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
@@ -122,9 +122,10 @@ Friend Class F_Salvar
         'Devuelve el tipo de archivo seleccionado como STRING para poder construir el array de archivos. 
 
         Me.Tag = CStr(Selec)
-        ' Hide ends ShowDialog in Inicia while keeping Tag and the file name properties readable
-        ' by the caller.
-        Me.Hide()
+        ' Close ends ShowDialog in Inicia; a dialog is not disposed on closing, so Tag and the
+        ' file name properties stay readable by the caller. (Under Mono, Hide would end it but
+        ' leave frmPeligro disabled.)
+        Me.Close()
 
     End Sub
 

@@ -41,7 +41,8 @@ Partial Friend Class Frminte
 
     Public Sub PantallaAArreglo()
         HM.NumIntensityPoints = TxtNA.Text
-        HM.SetOspec(OrdActiva, TxtAO.Text, TxtAU.Text, txtT.Text)
+        ' With no ordinates the fields are blank and there is none to store them in.
+        If HM.NumPeriods > 0 Then HM.SetOspec(OrdActiva, TxtAO.Text, TxtAU.Text, txtT.Text)
         HM.Units = Trim(txtUnidades.Text)
         ' OrdActiva must change only after SetOspec, so the fields are stored under the ordinate
         ' they were showing before the selector moved.

@@ -15,7 +15,13 @@ Public Class Validar
 
     End Sub
 
-    Private Sub Ejecutar(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub Mostrar(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        ' The run starts after Shown returns: under Mono a form closed inside its Shown handler
+        ' does not raise Shown again, and the next Validate and run would not run.
+        Me.BeginInvoke(New MethodInvoker(AddressOf Ejecutar))
+    End Sub
+
+    Private Sub Ejecutar()
 
         Dim errores As ArrayList
         Dim minutos As Double

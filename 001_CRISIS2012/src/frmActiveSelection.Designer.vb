@@ -78,7 +78,7 @@ Partial Class frmActiveSelection
         '
         'Number
         '
-        Me.Number.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.ColumnHeader
+        Me.Number.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
         DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.Number.DefaultCellStyle = DataGridViewCellStyle1
         Me.Number.HeaderText = "Number"
@@ -99,7 +99,7 @@ Partial Class frmActiveSelection
         '
         'Alive
         '
-        Me.Alive.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.ColumnHeader
+        Me.Alive.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.Alive.DefaultCellStyle = DataGridViewCellStyle3
         Me.Alive.HeaderText = "Alive?"

@@ -103,13 +103,13 @@ Public Class frmAttSelection
             Else
                 HM.AddAttMod(Modelos(ModelSelected).GetAttenuationModel)
             End If
-            Me.Dispose(True)
+            Me.Close()
         End If
 
     End Sub
 
     Private Sub btnCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancelar.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Function ModelSorted(ByVal HT As Hashtable) As SortedList

@@ -210,7 +210,7 @@ Partial Class frmCAPRA
         Me.listSources.Location = New System.Drawing.Point(23, 33)
         Me.listSources.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
         Me.listSources.Name = "listSources"
-        Me.listSources.Size = New System.Drawing.Size(280, 20)
+        Me.listSources.Size = New System.Drawing.Size(280, 36)
         Me.listSources.TabIndex = 11
         '
         'txtMag

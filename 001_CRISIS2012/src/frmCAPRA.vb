@@ -41,7 +41,10 @@ Public Class frmCAPRA
         CAPRAMDEdition.Display(MD, True)
 
         Dim Focos As New List(Of Hypocenter) 'Lista de focos que vamos a generar
-        Focos.Add(GeneraEscenarioSimple())
+        Dim Foco As Hypocenter = GeneraEscenarioSimple()
+        ' Nothing after a bad magnitude or without a source; the user has been told already.
+        If Foco Is Nothing Then Exit Sub
+        Focos.Add(Foco)
         ImprimeEscenariosValidos(Focos)
 
         ' 0.1 and 0.1 are the grid spacings in x and y, in the units returned by DesKiloNormaliza.
@@ -778,7 +781,7 @@ Public Class frmCAPRA
         listSources.Items.Clear()
 
         For k = 1 To HM.NumRegions("", False)
-            If HM.Reg(k).Bounds.Inside(pto) Then
+            If HM.Reg(k).Bounds.InsideX(pto.x) And HM.Reg(k).Bounds.InsideY(pto.y) Then
                 ' This entry text must keep the format that GetRegionNumber parses.
                 listSources.Items.Add(HM.Reg(k).NombreReg & " Source " & CStr(k))
             End If

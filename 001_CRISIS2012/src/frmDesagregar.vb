@@ -480,9 +480,9 @@ Partial Public Class frmDesagregar
             Exit Sub
         End If
 
-        ' Snaps the click to a computation node. With a site list, pt1.X is the site index used
-        ' below.
-        pt1 = HM.ComputationalGrid.SacaIndices(tmpSite, TipoInterpolacion.Lineal)
+        ' Snaps the click to the nearest computation node. With a site list, pt1.X is the index
+        ' of the closest site, used below.
+        pt1 = HM.ComputationalGrid.SacaIndices(tmpSite, TipoInterpolacion.Weighted)
         tmpSite = HM.ComputationalGrid.LongLat(pt1.X, pt1.Y)
         txtX.Text = tmpSite.x
         txtY.Text = tmpSite.y

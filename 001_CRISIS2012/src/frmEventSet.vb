@@ -25,6 +25,7 @@ Public Class frmEventSet
             ' Seven evenly spaced levels from 0 to 1, one for each color above.
             .Niveles = {0, 1 / 6, 1 / 3, 0.5, 2 / 3, 5 / 6, 1}
         End With
+        Call DibujaModelo()
     End Sub
 
     Public Sub cambios() Handles Checkgrid.CheckStateChanged, Checkmap.CheckStateChanged, Checkcity.CheckStateChanged

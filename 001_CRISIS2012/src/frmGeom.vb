@@ -190,6 +190,8 @@ Partial Friend Class frmGeom
                 MsgBox(Crisis2008.Text.Text.ConvierteArrayListEnCadena(errores), MsgBoxStyle.Critical, "Source " & regActiva.ToString)
             Else
                 HM.Reg(regActiva).SetGeometry(geometria)
+                ' SetGeometry leaves HasChanged alone; without it File > Open would not offer to save.
+                HM.Reg(regActiva).HasChanged = True
             End If
             Return True
         Catch ex As Exception
@@ -323,11 +325,7 @@ Partial Friend Class frmGeom
 
     Private Sub cmdDel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDel.Click
         If MsgBox("Do you really want to delete the active source?", MsgBoxStyle.YesNo, "Confirmation") <> MsgBoxResult.Yes Then Exit Sub
-        ' HazardModel has no member that removes a source: its Reg array is closed up here.
-        For i As Integer = regActiva To HM.NumRegions - 1
-            HM.Reg(i) = HM.Reg(i + 1)
-        Next
-        ReDim Preserve HM.Reg(HM.NumRegions - 1)
+        HM.RemoveRegion(regActiva)
         If regActiva > HM.NumRegions Then regActiva = CShort(HM.NumRegions)
         ArregloApantalla()
         Dibuja()
@@ -394,14 +392,21 @@ Partial Friend Class frmGeom
         Me.mnuEditar.Show(CType(sender, Control), e.Location)
     End Sub
 
+    ''' <summary>
+    ''' The vertex grid of the shown tab (the menu's SourceControl is not set by Show under Mono).
+    ''' </summary>
+    Private Function GridVertices() As DataGridView
+        Return CType(TabGeometry.SelectedTab.Controls(Prefijos(TipoFuente).ToString & "Vertex"), DataGridView)
+    End Function
+
     Private Sub InsertRow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InsertRow.Click
-        Dim grid As DataGridView = CType(mnuEditar.SourceControl, DataGridView)
+        Dim grid As DataGridView = GridVertices()
         grid.Rows.Insert(grid.CurrentRow.Index + 1)
         Me.txtNV.Text = CStr(grid.RowCount)
     End Sub
 
     Private Sub DeleteRow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteRow.Click
-        Dim grid As DataGridView = CType(mnuEditar.SourceControl, DataGridView)
+        Dim grid As DataGridView = GridVertices()
         If grid.RowCount = 1 Then Exit Sub
         grid.Rows.Remove(grid.CurrentRow)
         Me.txtNV.Text = CStr(grid.RowCount)

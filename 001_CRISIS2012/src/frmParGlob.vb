@@ -25,7 +25,7 @@ Friend Class frmParGlob
         ' The array is 1-based, so index 0 is left unused and TimeFrames keeps that layout.
         ReDim sngTF(gridTF.RowCount)
         For i = 1 To gridTF.RowCount
-            sngTF(i) = gridTF.Item("TF", i - 1).Value
+            sngTF(i) = gridTF.Item("Tf", i - 1).Value
             If sngTF(i) < 0.0# Then
                 SavevarArray.Add("Time frame number " & i & " must be positive")
             End If
@@ -79,10 +79,10 @@ Friend Class frmParGlob
         ' goes after the current row.
         If gridTF.CurrentRow Is Nothing OrElse gridTF.CurrentRow.Index = 0 Then
             gridTF.Rows.Add()
-            gridTF.Item("TF", gridTF.RowCount - 1).Value = 100
+            gridTF.Item("Tf", gridTF.RowCount - 1).Value = 100
         Else
             gridTF.Rows.Insert(gridTF.CurrentRow.Index + 1, New Object() {})
-            gridTF.Item("TF", gridTF.CurrentRow.Index + 1).Value = 100
+            gridTF.Item("Tf", gridTF.CurrentRow.Index + 1).Value = 100
         End If
         CalculaPE()
     End Sub
@@ -101,7 +101,7 @@ Friend Class frmParGlob
         Dim j, i As Integer
         gridTF.RowCount = Declaraciones.HM.NumTimeFrames
         For j = 1 To Declaraciones.HM.NumTimeFrames
-            gridTF.Item("TF", j - 1).Value = Declaraciones.HM.TimeFrame(j)
+            gridTF.Item("Tf", j - 1).Value = Declaraciones.HM.TimeFrame(j)
         Next
         ' MapReturnPeriods is 1-based, so its upper bound is the count.
         gridRP.RowCount = UBound(Declaraciones.HM.MapReturnPeriods)
@@ -127,14 +127,14 @@ Friend Class frmParGlob
         ' so columns are time frames plus one.
         gridRP.ColumnCount = gridTF.RowCount + 1
         For k = 1 To gridRP.ColumnCount - 1
-            gridRP.Columns(k).HeaderText = "PE in " & gridTF.Item("TF", k - 1).Value.ToString & " years"
+            gridRP.Columns(k).HeaderText = "PE in " & gridTF.Item("Tf", k - 1).Value.ToString & " years"
             gridRP.Columns(k).ReadOnly = True
         Next k
 
         For j = 1 To gridRP.RowCount
             lamda = gridRP.Item("MapReturnPeriod", j - 1).Value
             For k = 1 To gridTF.RowCount
-                Tf = gridTF.Item("TF", k - 1).Value
+                Tf = gridTF.Item("Tf", k - 1).Value
                 ' Poisson exceedance probability over Tf years for a mean return period lamda;
                 ' e.g. Tf=50, lamda=475 gives 1-exp(-0.105) ≈ 0.10.
                 sngPE = 1 - Math.Exp(-Tf / lamda)

@@ -184,7 +184,10 @@ Public Class frmPeligro
             Exit Sub
         End If
 
-        Dim baseName As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(F_Salvar.txtArchivo.Text), F_Salvar.mvarSM_FileName)
+        ' From the box itself: the name may have been typed there rather than picked with a
+        ' double click, which alone sets mvarSM_FileName.
+        Dim archivo As String = F_Salvar.txtArchivo.Text
+        Dim baseName As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(archivo), System.IO.Path.GetFileNameWithoutExtension(archivo))
         Dim mLog As New ArrayList
         Dim nombre As String
         Dim pe As Double

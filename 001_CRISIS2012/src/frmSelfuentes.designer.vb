@@ -49,6 +49,7 @@ Partial Class frmSelfuentes
         DataGridViewCellStyle1.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.Grid.AllowUserToAddRows = False
         Me.Grid.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle1
         Me.Grid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.Grid.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.SourceNumber, Me.SourceName, Me.Selected})
@@ -61,7 +62,7 @@ Partial Class frmSelfuentes
         '
         'SourceNumber
         '
-        Me.SourceNumber.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.ColumnHeader
+        Me.SourceNumber.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.SourceNumber.DefaultCellStyle = DataGridViewCellStyle2
         Me.SourceNumber.HeaderText = "Number"
@@ -80,7 +81,7 @@ Partial Class frmSelfuentes
         '
         'Selected
         '
-        Me.Selected.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.ColumnHeader
+        Me.Selected.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
         DataGridViewCellStyle4.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         Me.Selected.DefaultCellStyle = DataGridViewCellStyle4
         Me.Selected.HeaderText = "Selected"

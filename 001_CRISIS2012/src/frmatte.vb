@@ -39,8 +39,9 @@ Friend Class frmatte
         End If
         HM.Reg(RegActiva).RenameAttenuationPolygon(PolActivo, newname)
         'Actualizar el nombre de la región
-        Combonom.Items.RemoveAt(PolActivo - 1)
-        Combonom.Items.Insert(PolActivo - 1, HM.Reg(RegActiva).AttenuationPolygon(PolActivo).NombrePol)
+        ' Replaced in place: removing the selected item makes Mono raise SelectedIndexChanged
+        ' with no polygon selected.
+        Combonom.Items(PolActivo - 1) = HM.Reg(RegActiva).AttenuationPolygon(PolActivo).NombrePol
         Combonom.SelectedIndex = PolActivo - 1
 
     End Sub

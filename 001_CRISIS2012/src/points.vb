@@ -316,9 +316,9 @@ Friend Class points
         frmatte.Close()
 
         '-----------Ver si es posible la salida.-------------
-        Rvalue = InStr(1, HM.TitGen, ",")
+        Rvalue = InStr(1, TxtTITLE.Text, ",")
 
-        ' A title containing a comma blocks exit.
+        ' A title containing a comma blocks exit (the box is read: HM takes it only below).
         If Rvalue <> 0 Then
             MsgBox("Please enter the name of the run without the comma sign(,)", MsgBoxStyle.Critical, "Important")
         Else

@@ -12,6 +12,11 @@ Partial Public Class HazardModel
     Private mvarDisaggregationDistance As TipoDistancia
     Private mvarTimeFrames() As Double
 
+    ''' <summary>No data file sets SmxPercentiles: the .smx table is that of the median.</summary>
+    Shared Sub New()
+        SmxPercentiles = New Double() {0, 0.5}
+    End Sub
+
     Public Sub New()
         mvarSFILE = ""
         CTimeEstimated = New WELTEZO.MiniGraph.Curva(2, Drawing.Color.Red)
@@ -265,6 +270,16 @@ Partial Public Class HazardModel
     Public Sub AddRegion(ByVal region As RegionSismo)
         ReDim Preserve Reg(UBound(Reg) + 1)
         Reg(UBound(Reg)) = region
+        mvarHasChanged = True
+    End Sub
+
+    ''' <summary>Quita la región index; las siguientes bajan un lugar (frmGeom, Delete).</summary>
+    Public Sub RemoveRegion(ByVal index As Integer)
+        Dim n As Integer = UBound(Reg)
+        For i As Integer = index To n - 1
+            Reg(i) = Reg(i + 1)
+        Next
+        ReDim Preserve Reg(n - 1)
         mvarHasChanged = True
     End Sub
 

@@ -921,7 +921,7 @@ Public Class LogicTree
 
         PrintLine(resFileDescriptor, "  ")
         For Each warning As Object In warnings
-            Print(resFileDescriptor, warning.ToString)
+            PrintLine(resFileDescriptor, warning.ToString)
         Next
         FileClose({resFileDescriptor})
     End Sub

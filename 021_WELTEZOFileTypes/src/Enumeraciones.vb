@@ -20,14 +20,13 @@ End Module
 ''' <summary>
 ''' How a value is taken at a point of a grid. Bilineal and Sea interpolate in the cell that holds
 ''' the point, Cubica over the 4 x 4 nodes around it (Catmull-Rom), VecinoMasCercano and Deltas take
-''' the nearest node. Lineal and Weighted are modes of the computation grid's own SacaIndices.
+''' the nearest node. Weighted is a mode of the computation grid's own SacaIndices.
 ''' </summary>
 Public Enum TipoInterpolacion
     Bilineal = 0
     VecinoMasCercano
     Cubica
     Deltas
-    Lineal
     Sea
     Weighted
 End Enum

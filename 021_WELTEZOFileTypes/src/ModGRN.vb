@@ -123,8 +123,15 @@ Public Class ModGRN
         Return mvarZ(i, j)
     End Function
 
+    ''' <summary>
+    ''' A value outside Zlo..Zhi widens them (blanks aside): callers that start from inverted
+    ''' limits (Zlo 1E20, Zhi -1E20) get the range of the values they set.
+    ''' </summary>
     Public Sub SetZValue(ByVal i As Integer, ByVal j As Integer, ByVal valor As Double)
         mvarZ(i, j) = valor
+        If Double.IsNaN(valor) OrElse valor = Blanco Then Exit Sub
+        If valor < Zlo Then SetZlo(valor)
+        If valor > Zhi Then SetZhi(valor)
     End Sub
 
     ''' <summary>

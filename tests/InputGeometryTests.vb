@@ -1,0 +1,216 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CRISIS2012
+Imports CRISIS2012.Declaraciones
+Imports Crisis.Geometry
+Imports Crisis.Graph2
+Imports Crisis2008.GeneralClasses
+Imports WELTEZO.FileTypes
+Imports Xunit
+
+''' <summary>Input screens Maps, Grid of sites and Source Geometry, run on a model read from a file as a user opens it.</summary>
+<Collection("frmBas")>
+Public Class InputGeometryTests
+    Implements IDisposable
+
+    ''' <summary>CRISIS2007 model: an area and a fault source, a 3x3 grid.</summary>
+    Private Const Modelo2007 As String =
+        "Geometry" & vbCrLf & "1,1,0,0,0,0,0,0" & vbCrLf & "Geometry run" & vbCrLf & "2,1,1,20" & vbCrLf & "0.0,1.0,1000.0,gal" & vbCrLf &
+        "500,3,11,100,475,975,2475,5000" & vbCrLf & "-100.5,17.5,0.5,0.5,3,3" & vbCrLf & "0" & vbCrLf & "BUILT-IN Garcia05" & vbCrLf & "3,0,1" & vbCrLf &
+        "Area1" & vbCrLf & "1,0,1,True" & vbCrLf & "4" & vbCrLf & "-101.0,17.0,50" & vbCrLf & "-100.0,17.0,50" & vbCrLf & "-100.0,18.0,50" & vbCrLf &
+        "-101.0,18.0,50" & vbCrLf & "1.0,2.0,0.0,7.5,0.0,0,5.0,7.5" & vbCrLf & "0" & vbCrLf & "Fault1" & vbCrLf & "1,1,1,True" & vbCrLf & "3" & vbCrLf &
+        "-99.5,17.0,20" & vbCrLf & "-99.0,17.5,20" & vbCrLf & "-98.5,18.0,20" & vbCrLf & "1.0,2.0,0.0,7.5,0.0,0,5.0,7.5" & vbCrLf & "0" & vbCrLf &
+        "Empty" & vbCrLf & "Empty" & vbCrLf
+
+    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "crisis-input-" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(carpeta)
+        File.WriteAllText(Archivo("m.dat"), Modelo2007)
+        HM = New HazardModel
+        Assert.Equal(0, UBound(HM.ReadDataFile(Archivo("m.dat"))))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(carpeta, True)
+    End Sub
+
+    Private Function Archivo(ByVal nombre As String) As String
+        Return Path.Combine(carpeta, nombre)
+    End Function
+
+    ''' <summary>File > Save As (DAT) and File > Open of the same file.</summary>
+    Private Sub GuardaYAbre()
+        HM.SetDataFile(Archivo("g.dat"))
+        Assert.Equal("", HM.SaveDataFile(False, True))
+        HM = New HazardModel
+        Assert.Equal(0, UBound(HM.ReadDataFile(Archivo("g.dat"))))
+    End Sub
+
+    ''' <summary>Runs a private handler of a form as its control's event does.</summary>
+    Private Shared Function Llama(ByVal f As Object, ByVal metodo As String, ByVal ParamArray args() As Object) As Object
+        Return f.GetType.GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
+    End Function
+
+    Private Shared Function Grafica(ByVal f As Object, ByVal campo As String) As GraficaWELTEZO
+        Return CType(f.GetType.GetField(campo, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), GraficaWELTEZO)
+    End Function
+
+    ''' <summary>A click of the mouse on pic at the map point x, y.</summary>
+    Private Shared Function Clic(ByVal g As GraficaWELTEZO, ByVal x As Double, ByVal y As Double) As MouseEventArgs
+        Dim p As Drawing.Point = g.LogToPix(x, y)
+        Return New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)
+    End Function
+
+    Private Sub Shape(ByVal nombre As String, ByVal tipo As TiposShape, ByVal campos As String(), ByVal filas As Object()())
+        Dim s As New Shape
+        s.OpenCreate(Archivo(nombre), tipo, campos.Select(Function(c) New DBFFieldDescriptor(c, "C"c, 20, 0)))
+        For Each fila As Object() In filas
+            Dim r As New ShapeRecord(tipo)
+            r.StartPart()
+            Dim xy() As Double = CType(fila(0), Double())
+            For k As Integer = 0 To xy.Length - 1 Step 2
+                r.AddPoint(New PointType(xy(k), xy(k + 1), 0))
+            Next
+            Dim d As New DBFRecord(True, campos.Length)
+            For k As Integer = 1 To campos.Length
+                d.Valor(k) = fila(k)
+            Next
+            s.AddRecord(d, r)
+        Next
+        s.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the modal dialogs a handler opens, in turn: a DialogResult; a String, typed into the dialog's
+    ''' text box (file name box of a file dialog) before OK/Open; or an action on the dialog. Keeps their captions.
+    ''' </summary>
+    Private Class Respuestas
+        Implements IDisposable
+        Private ReadOnly reloj As New Timer With {.Interval = 50}
+        Private ReadOnly pendientes As Queue(Of Object)
+        Public ReadOnly Titulos As New List(Of String)
+
+        Public Sub New(ByVal ParamArray r() As Object)
+            pendientes = New Queue(Of Object)(r)
+            AddHandler reloj.Tick, AddressOf Responde
+            reloj.Start()
+        End Sub
+
+        Private Sub Responde(ByVal sender As Object, ByVal e As EventArgs)
+            For Each d As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                If d.Modal AndAlso d.Visible AndAlso d.DialogResult = DialogResult.None AndAlso pendientes.Count > 0 Then
+                    Titulos.Add(d.Text)
+                    Dim r As Object = pendientes.Dequeue()
+                    If TypeOf r Is Action(Of Form) Then
+                        CType(r, Action(Of Form))(d)
+                    ElseIf TypeOf r Is String Then
+                        ' A text box (InputBox) or the empty file-name box of a file dialog.
+                        Controles(d).First(Function(c) TypeOf c Is TextBox OrElse (c.GetType Is GetType(ComboBox) AndAlso c.Text = "")).Text = CStr(r)
+                        Dim ok As Button = Controles(d).OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Open" Or b.Text = "OK")
+                        If ok Is Nothing Then d.DialogResult = DialogResult.OK Else ok.PerformClick()
+                    Else
+                        d.DialogResult = CType(r, DialogResult)
+                    End If
+                    Exit For
+                End If
+            Next
+        End Sub
+
+        Private Shared Iterator Function Controles(ByVal c As Control) As IEnumerable(Of Control)
+            Yield c
+            For Each h As Control In c.Controls
+                For Each n As Control In Controles(h)
+                    Yield n
+                Next
+            Next
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            reloj.Dispose()
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub MapAndCityFilesInAsciiAndShapeLoadDrawAndSurviveSaveAndOpen()
+        File.WriteAllText(Archivo("map.asc"), "1" & vbCrLf & "Coast" & vbCrLf & "4" & vbCrLf & "-102,16.5" & vbCrLf & "-97,16.5" & vbCrLf & "-97,19" & vbCrLf & "-102,19" & vbCrLf)
+        File.WriteAllText(Archivo("cities.asc"), "2" & vbCrLf & """Guerrero"",""Acapulco"",-99.88,16.85" & vbCrLf & """Mexico"",""Toluca"",-99.66,19.29" & vbCrLf)
+        Shape("map.shp", TiposShape.Polygon, {"NAME"}, {New Object() {New Double() {-102, 16.5, -102, 19, -97, 19, -97, 16.5, -102, 16.5}, "Coast"}})
+        Shape("cities.shp", TiposShape.Point, {"CITY", "STATE"}, {New Object() {New Double() {-99.88, 16.85}, "Acapulco", "Guerrero"},
+                                                                New Object() {New Double() {-99.66, 19.29}, "Toluca", "Mexico"}})
+        For Each ext As String In {".asc", ".shp"}
+            Assert.Equal(0, UBound(HM.Mapa.ReadMapFile(Archivo("map" & ext))))
+            Assert.Equal(0, UBound(HM.CityList.ReadListFile(Archivo("cities" & ext))))
+            Using f As New frmDatosMapa
+                f.Show()
+                Assert.Equal(Archivo("cities" & ext), f.Txtcityfile.Text)
+                ' The box covers the map and the cities (it is widened to the picture's shape).
+                Assert.Equal({"-102.0 ", "-97.0 "}, {f.lblxmin.Text, f.lblxmax.Text})
+                Assert.True(Val(f.lblymin.Text) <= 16.5 And Val(f.lblymax.Text) >= 19.29)
+                Llama(f, "picMapa_MouseMove", f.picMapa, Clic(Grafica(f, "G_PicMapa"), -99.88, 16.85))
+                Assert.Equal("Acapulco, Guerrero", f.lblciudad.Text)
+            End Using
+        Next
+        Assert.Contains("does not contain polygons", String.Join(" ", HM.Mapa.ReadMapFile(Archivo("cities.shp"))))
+        Assert.True(HM.Mapa.IsEmpty)
+        HM.Mapa.ReadMapFile(Archivo("map.shp"))
+        GuardaYAbre()
+        Assert.Equal({Archivo("map.shp"), Archivo("cities.shp")}, {HM.Mapa.FileName, HM.CityList.FileName})
+    End Sub
+    <Fact>
+    Public Sub GridOfSitesAndMouseDrawnReductionPolygonsSurviveSaveAndOpen()
+        File.WriteAllText(Archivo("sites.asc"), "2" & vbCrLf & """S"",""A"",-100.2,17.6" & vbCrLf & """S"",""B"",-99.2,17.8" & vbCrLf)
+        Using f As New points
+            f.Show()
+            Assert.Equal({"-100.5", "17.5", "3", "3"}, {f.TxtLOI.Text, f.TxtLAI.Text, f.TxtNLO.Text, f.TxtNLA.Text})
+            ' Four clicks around the sites of longitude -100: a polygon needs three vertices at least.
+            f.cmdStartPoligon.PerformClick()
+            Dim vertices(,) As Double = {{-100.2, 17.3}, {-99.8, 17.3}, {-99.8, 18.7}, {-100.2, 18.7}}
+            For i As Integer = 0 To 3
+                If i = 2 Then
+                    Using r As New Respuestas(DialogResult.OK)
+                        f.cmdEndPolygon.PerformClick()
+                        Assert.Equal(1, r.Titulos.Count)
+                    End Using
+                    Assert.Equal(0, HM.ComputationalGrid.NPolGrid)
+                End If
+                Llama(f, "PicGrid_MouseClick", f.PicGrid, Clic(Grafica(f, "G_PicGrid"), vertices(i, 0), vertices(i, 1)))
+            Next
+            f.cmdEndPolygon.PerformClick()
+            Assert.Equal(1, HM.ComputationalGrid.NPolGrid)
+            Dim dentro As Integer = 0
+            For i As Integer = 1 To 3
+                For j As Integer = 1 To 3
+                    If HM.ComputationalGrid.DentroPoligonosReductores(HM.ComputationalGrid.LongLat(i, j)) > 0 Then dentro += 1
+                Next
+            Next
+            Assert.Equal(3, dentro)
+            ' A list of sites instead: none given is refused; one read from a file draws.
+            f.optList.Checked = True
+            Using r As New Respuestas(DialogResult.OK)
+                f.Draw.PerformClick()
+                Assert.Equal(1, r.Titulos.Count)
+            End Using
+            Using r As New Respuestas(Archivo("sites.asc"))
+                Llama(f, "txtAddSites_DoubleClick", f.txtAddSites, EventArgs.Empty)
+            End Using
+            Assert.Equal(2, HM.ComputationalGrid.TotalNumberOfSites)
+            ' A title with a comma keeps the screen open; without it Exit stores the screen.
+            f.TxtTITLE.Text = "Sites, list"
+            Using r As New Respuestas(DialogResult.OK)
+                f.cmdExit.PerformClick()
+                Assert.Equal({"Important"}, r.Titulos)
+            End Using
+            Assert.True(f.Visible)
+            f.TxtTITLE.Text = "Sites list"
+            f.cmdExit.PerformClick()
+            Assert.False(f.Visible)
+        End Using
+        GuardaYAbre()
+        Assert.Equal("Sites list", HM.TitGen)
+        Assert.Equal(Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Lista, HM.ComputationalGrid.TipoSites)
+        Assert.Equal(Archivo("sites.asc"), HM.ComputationalGrid.Site_List.FileName)
+        Assert.Equal(1, HM.ComputationalGrid.NPolGrid)
+    End Sub
+End Class

@@ -1,0 +1,248 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Crisis2008.GeneralClasses
+Imports Xunit
+Imports Declaraciones = CRISIS2012.Declaraciones
+
+''' <summary>
+''' Run > Validate and run, Hazard > See hazard maps, Hazard > Disaggregation charts and File >
+''' Open logic tree, driven through the program's forms on models the tests write. A timer
+''' answers the modal dialogs the forms open: message boxes (OK / Yes), file dialogs (the next
+''' name of Archivos) and F_Salvar (Salvar).
+''' </summary>
+<Collection("Forms")>
+Public Class RunScreensTests
+    Implements IDisposable
+
+    ' Area source of 1° x 1° at 50 km (lambda0 0.002) and a fault at 20 km (lambda0 0.001),
+    ' DGarcia05, PGA and T = 1 s from 0.01 gal, a 3 x 3 grid from (-101, 17) with 0.5° steps;
+    ' .res, .gra, .fue and .smx asked for on line 2.
+    Private Const Modelo As String = "Two sources
+1,1,0,1,0,0,1,0
+Run screens test
+2,1,2,20
+0.0,0.01,1000.0,gal
+1.0,0.01,500.0,gal
+500,3,11,100,475,975,2475,5000
+-101.0,17.0,0.5,0.5,3,3
+0
+BUILT-IN Garcia05
+3,0,1
+Area1
+1,0,1,True
+4
+-101.0,17.0,50
+-100.0,17.0,50
+-100.0,18.0,50
+-101.0,18.0,50
+LAMBDA,2.0,0.0,7.5,0.0,0,5.0,7.5
+0
+Fault1
+1,1,1,True
+3
+-101.5,16.8,20
+-100.8,17.3,20
+-100.2,17.6,20
+0.001,1.8,0.0,7.8,0.0,0,5.5,7.8
+0
+Empty
+Empty
+"
+    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "RunScreensTests_" & Guid.NewGuid.ToString("N"))
+    Private WithEvents Reloj As New Timer With {.Interval = 50}
+    Private ReadOnly Archivos As New Queue(Of String)
+    Private Salvar As Action(Of CRISIS2012.F_Salvar)
+    Private ReadOnly Property Formas As CRISIS2012.My.MyProject.MyForms
+        Get
+            Return CRISIS2012.My.MyProject.Forms
+        End Get
+    End Property
+
+    Public Sub New()
+        Directory.CreateDirectory(carpeta)
+        Reloj.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Reloj.Dispose()
+        Directory.Delete(carpeta, True)
+    End Sub
+
+    Private Sub Responde(ByVal sender As Object, ByVal e As EventArgs) Handles Reloj.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+            If Not f.Visible Then Continue For
+            Dim botones = Controles(f).OfType(Of Button)()
+            Select Case f.GetType.Name
+                Case "MessageBoxForm"
+                    botones.First(Function(b) b.Text = "OK" Or b.Text = "Yes").PerformClick()
+                Case "DialogForm"
+                    Controles(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Archivos.Dequeue
+                    botones.First(Function(b) b.Text = "Save" Or b.Text = "Open").PerformClick()
+                Case "Validar"
+                    ' Exit is enabled only when validation failed and the dialog waits.
+                    If DirectCast(f, CRISIS2012.Validar).cmdExit.Enabled Then DirectCast(f, CRISIS2012.Validar).cmdExit.PerformClick()
+                Case "F_Salvar"
+                    Salvar(DirectCast(f, CRISIS2012.F_Salvar))
+            End Select
+        Next
+    End Sub
+
+    Private Shared Function Controles(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(h) {h}.Concat(Controles(h)))
+    End Function
+
+    Private Function Escribe(ByVal nombre As String, Optional ByVal lambda As String = "0.002") As String
+        Dim dat As String = Path.Combine(carpeta, nombre & ".dat")
+        File.WriteAllText(dat, Modelo.Replace("LAMBDA", lambda))
+        Return dat
+    End Function
+
+    ''' <summary>The model as File > Open leaves it in HM, with time frames of 50 and 100 years.</summary>
+    Private Function Abre(ByVal dat As String) As HazardModel
+        Declaraciones.HM = New HazardModel
+        Assert.Equal(0, UBound(Declaraciones.HM.ReadDataFile(dat)))
+        Declaraciones.HM.TimeFrames = New Double() {0, 50, 100}
+        Return Declaraciones.HM
+    End Function
+
+    ''' <summary>Exceedance probability in the .b&lt;n&gt; file: node (ix, iy), time frame itf, level ia.</summary>
+    Private Shared Function PE(ByVal hm As HazardModel, ByVal n As Integer, ByVal ix As Integer, ByVal iy As Integer, ByVal itf As Integer, ByVal ia As Integer) As Double
+        Dim b() As Byte = File.ReadAllBytes(hm.DataFileWithoutExtension & ".b" & n)
+        Return BitConverter.ToSingle(b, ((((ix - 1) * hm.ComputationalGrid.Ny + iy - 1) * hm.NumTimeFrames + itf - 1) * hm.NumIntensityPoints + ia - 1) * 4)
+    End Function
+
+    Private Shared Sub Clic(ByVal f As Form, ByVal pic As PictureBox, ByVal x As Double, ByVal y As Double)
+        Dim g As Crisis.Graph2.GraficaWELTEZO = f.GetType.GetField("G_PicMap", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+        Dim p As Drawing.Point = g.LogToPix(x, y)
+        GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pic, {New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub ValidateAndRunWritesTheChosenFilesAndTheRatesOfBothSources()
+        Dim hm As HazardModel = Abre(Escribe("dos"))
+        hm.FileMap = 1
+        Formas.Validar.ShowDialog()
+        Assert.Equal(100, Formas.Validar.pbsites.Value)
+        Assert.Contains("100.00%", Formas.Validar.lblSite.Text)
+        Assert.NotNull(Formas.Validar.PictureBox1.Image)
+        For Each ext As String In {".res", ".gra", ".fue", ".map", ".smx", ".b1", ".b2"}
+            Assert.True(New FileInfo(hm.DataFileWithoutExtension & ext).Length > 0, ext)
+        Next
+        Assert.Contains("Pct 50.000", File.ReadAllText(hm.DataFileWithoutExtension & ".smx"))
+        ' Every event exceeds 0.01 gal: at each site and time frame the rate of the lowest level
+        ' is that of both sources, 0.002 + 0.001 a year.
+        For Each ix As Integer In {1, 3}
+            For itf As Integer = 1 To 2
+                Assert.Equal(0.003, -Math.Log(1 - PE(hm, 2, ix, 2, itf, 1)) / hm(itf), 5)
+            Next
+        Next
+
+        ' Cancel, clicked once the first site is done, stops the run there.
+        Dim sinCancelar As Boolean = True
+        AddHandler hm.SiteIsFinished, Sub(p As Double, t1 As Double, t2 As Double, ByRef k As Boolean)
+                                          If sinCancelar Then sinCancelar = False : Formas.Validar.cmdCancel.PerformClick()
+                                      End Sub
+        Formas.Validar.ShowDialog()
+        Assert.InRange(Formas.Validar.pbsites.Value, 1, 99)
+
+        ' A model that fails validation lists the messages and runs nothing. (The same dialog
+        ' runs each time it is shown, as from the main screen.)
+        File.WriteAllText(Path.Combine(carpeta, "mal.dat"), Modelo.Replace("LAMBDA", "0.002").Replace("0.0,0.01,1000.0,gal", "6.0,0.01,1000.0,gal"))
+        hm = Abre(Path.Combine(carpeta, "mal.dat"))
+        Formas.Validar.ShowDialog()
+        Dim lineas As String() = Formas.Validar.ListLog.Items.Cast(Of String).ToArray
+        Formas.Validar.Dispose()
+        Assert.Contains(lineas, Function(l) l.StartsWith("Period 6 is not valid"))
+        Assert.Equal("Hazard computation cannot proceed", lineas.Last)
+        Assert.False(File.Exists(hm.DataFileWithoutExtension & ".b1"))
+    End Sub
+
+    <Fact>
+    Public Sub HazardMapsDrawAndSaveForTheChosenOrdinateAndTimeFrame()
+        Dim hm As HazardModel = Abre(Escribe("mapas"))
+        Assert.True(hm.ComputeHazardForGrid(False) >= 0)
+        Dim f As CRISIS2012.frmPeligro = Formas.frmPeligro
+        f.Show()
+        Assert.NotNull(f.picMap.Image)
+        Assert.NotNull(f.picScale.Image)
+        f.ComboPeriodos.SelectedIndex = 1
+        Clic(f, f.picMap, -100.5, 17.5)
+        Assert.NotNull(f.picUHS.Image)
+        Assert.NotNull(f.picCurve.Image)
+
+        ' Save as typed in F_Salvar's box: bitmap, Surfer grid, and XYZ for each time frame.
+        Dim guarda = Sub(nombre As String, formato As String)
+                         Salvar = Sub(s)
+                                      s.txtArchivo.Text = Path.Combine(carpeta, nombre & "." & formato)
+                                      s.optSurfer.Checked = formato = "grd"
+                                      s.optXYZ.Checked = formato = "xyz"
+                                      s.cmdOK.PerformClick()
+                                  End Sub
+                         f.cmdSave.PerformClick()
+                     End Sub
+        guarda("m", "bmp") : guarda("m", "grd") : guarda("m50", "xyz")
+        f.ComboTF.SelectedIndex = 1
+        guarda("m100", "xyz")
+        f.Close()
+        For Each T As String In {"_T0.000_PE0.1000", "_T1.000_PE0.1000"}
+            Dim m As String = Path.Combine(carpeta, "m" & T)
+            Assert.True(File.Exists(m & "-map.bmp") And File.Exists(m & "-sca.bmp"))
+            Assert.Equal("DSBB", New String(File.ReadAllText(m & ".grd").Take(4).ToArray))
+            ' Over 100 years a probability of 0.1 is reached at a higher intensity than over 50.
+            Dim z50() As Double = File.ReadAllLines(Path.Combine(carpeta, "m50" & T & ".xyz")).Select(Function(l) Val(l.Split(","c)(2))).ToArray
+            Dim z100() As Double = File.ReadAllLines(Path.Combine(carpeta, "m100" & T & ".xyz")).Select(Function(l) Val(l.Split(","c)(2))).ToArray
+            Assert.Equal(9, z50.Length)
+            Assert.All(Enumerable.Range(0, 9), Sub(i) Assert.True(z100(i) > z50(i)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DisaggregationForAClickedSiteIsSavedAsDes()
+        Dim hm As HazardModel = Abre(Escribe("des"))
+        Assert.True(hm.ComputeHazardForGrid(False) >= 0)
+        Dim f As CRISIS2012.frmDesagregar = Formas.frmDesagregar
+        f.Show()
+        ' A click near a node moves the site to it.
+        Clic(f, f.picMap, -100.47, 17.52)
+        Assert.Equal(-100.5, CDbl(f.txtX.Text))
+        Assert.Equal(17.5, CDbl(f.txtY.Text))
+        ' The automatic colour scale spans the chart's cells.
+        Assert.InRange(CDbl(f.txtPmax.Text), 0.001, 0.1)
+        Archivos.Enqueue(Path.Combine(carpeta, "sitio.des"))
+        f.cmdSave.PerformClick()
+        f.Close()
+        Dim des() As String = File.ReadAllLines(Path.Combine(carpeta, "sitio.des"))
+        Assert.Contains("Site:  -100.5000      17.5000", des)
+        Assert.Equal(10 + 1, des.Reverse.TakeWhile(Function(l) l.Trim <> "").Count)
+    End Sub
+
+    <Fact>
+    Public Sub LogicTreeBuiltSavedReopenedAndRunOpensTheCombination()
+        Dim a As String = Escribe("a"), b As String = Escribe("b", "0.004")
+        Dim ltc As String = Path.Combine(carpeta, "arbol.LTC")
+        Dim f As CRISIS2012.frmBatch = Formas.frmBatch
+        f.Show()
+        Archivos.Enqueue(a) : Archivos.Enqueue(b) : Archivos.Enqueue(ltc) : Archivos.Enqueue(ltc)
+        f.PegarToolStripButton.PerformClick()
+        f.PegarToolStripButton.PerformClick()
+        f.DataGridView1.CurrentCell = f.DataGridView1.Item("Weight", 1)
+        f.DataGridView1.Item("Weight", 1).Value = 3
+        f.GuardarToolStripButton.PerformClick()
+        Assert.Equal({a & " , 1", b & " , 3"}, File.ReadAllLines(ltc))
+        f.NuevoToolStripButton.PerformClick()
+        Assert.Equal(0, f.DataGridView1.RowCount)
+        f.AbrirToolStripButton.PerformClick()
+        Assert.Equal("0.750", f.DataGridView1.Item("Probability", 1).Value)
+        f.RunToolStripButton.PerformClick()
+        f.Close()
+
+        ' The main screen now holds the combination: probabilities weighted 1/4 and 3/4.
+        Dim hm As HazardModel = Declaraciones.HM
+        Assert.Equal("arbol_Ltc", hm.DataFileWithoutPathAndExtension)
+        Dim ha As New HazardModel, hb As New HazardModel
+        ha.ReadDataFile(a) : hb.ReadDataFile(b)
+        Assert.Equal(0.25 * PE(ha, 1, 2, 2, 1, 15) + 0.75 * PE(hb, 1, 2, 2, 1, 15), PE(hm, 1, 2, 2, 1, 15), 5)
+    End Sub
+
+End Class
