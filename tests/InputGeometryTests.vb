@@ -84,7 +84,7 @@ Public Class InputGeometryTests
 
     ''' <summary>
     ''' Answers the modal dialogs a handler opens, in turn: a DialogResult; a String, typed into the dialog's
-    ''' text box (file name box of a file dialog) before OK/Open; or an action on the dialog. Keeps their captions.
+    ''' text box before OK (InputBox); or an action on the dialog. Keeps their captions.
     ''' </summary>
     Private Class Respuestas
         Implements IDisposable
@@ -106,10 +106,8 @@ Public Class InputGeometryTests
                     If TypeOf r Is Action(Of Form) Then
                         CType(r, Action(Of Form))(d)
                     ElseIf TypeOf r Is String Then
-                        ' A text box (InputBox) or the empty file-name box of a file dialog.
-                        Controles(d).First(Function(c) TypeOf c Is TextBox OrElse (c.GetType Is GetType(ComboBox) AndAlso c.Text = "")).Text = CStr(r)
-                        Dim ok As Button = Controles(d).OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Open" Or b.Text = "OK")
-                        If ok Is Nothing Then d.DialogResult = DialogResult.OK Else ok.PerformClick()
+                        Controles(d).OfType(Of TextBox).First.Text = CStr(r)
+                        Controles(d).OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
                     Else
                         d.DialogResult = CType(r, DialogResult)
                     End If
@@ -192,9 +190,9 @@ Public Class InputGeometryTests
                 f.Draw.PerformClick()
                 Assert.Equal(1, r.Titulos.Count)
             End Using
-            Using r As New Respuestas(Archivo("sites.asc"))
-                Llama(f, "txtAddSites_DoubleClick", f.txtAddSites, EventArgs.Empty)
-            End Using
+            ' (the file dialog of txtAddSites puts the name in the box)
+            f.txtAddSites.Text = Archivo("sites.asc")
+            f.Draw.PerformClick()
             Assert.Equal(2, HM.ComputationalGrid.TotalNumberOfSites)
             ' A title with a comma keeps the screen open; without it Exit stores the screen.
             f.TxtTITLE.Text = "Sites, list"
@@ -212,5 +210,114 @@ Public Class InputGeometryTests
         Assert.Equal(Crisis2008.Enumeraciones.Enumeraciones.TipoSitios.Lista, HM.ComputationalGrid.TipoSites)
         Assert.Equal(Archivo("sites.asc"), HM.ComputationalGrid.Site_List.FileName)
         Assert.Equal(1, HM.ComputationalGrid.NPolGrid)
+    End Sub
+    <Fact>
+    Public Sub SourceVerticesEditedInTheGridsAreDrawnAskToBeSavedAndSurviveSaveAndOpen()
+        Using f As New frmGeom
+            f.Show()
+            Assert.Equal({"Area1", "Fault1"}, f.Combonom.Items.Cast(Of String))
+            Assert.False(f.comboSourceTypes.Items.Contains("AreaPlanes"))
+            ' Fault: a vertex inserted after the second one and filled in; the first one deleted.
+            f.Combonom.SelectedIndex = 1
+            Assert.Equal("Line", f.TabGeometry.SelectedTab.Name)
+            f.GL_Vertex.CurrentCell = f.GL_Vertex(0, 1)
+            f.InsertRow.PerformClick()
+            Dim nuevo() As Double = {-98.8, 17.8, 25}
+            For c As Integer = 0 To 2
+                f.GL_Vertex(c, 2).Value = nuevo(c)
+            Next
+            f.GL_Vertex.CurrentCell = f.GL_Vertex(0, 0)
+            f.DeleteRow.PerformClick()
+            Assert.Equal("3", f.txtNV.Text)
+            Using r As New Respuestas(New Action(Of Form)(Sub(d) CType(d, frmRuptureParameters).cmdOK.PerformClick()))
+                f.btnLineChoose.PerformClick()
+            End Using
+            Assert.Equal(CStr(RuptureParameters.K3(1)), f.GL_K1.Text)
+            f.Newdraw.PerformClick()
+            Assert.Equal(3, HM.Reg(2).NumVertex)
+            Assert.True(HM.NeedsToBeSaved)
+            ' Draw options redraw; the other plane tab draws the sections.
+            Dim antes As GraficaWELTEZO = Grafica(f, "G_PicFuente")
+            ' (as a click does: under Mono setting Checked raises no CheckStateChanged)
+            f.checkTrian.CheckState = CheckState.Checked
+            Assert.NotSame(antes, Grafica(f, "G_PicFuente"))
+            f.tabPlanes.SelectedTab = f.tpSeveral
+            f.Newdraw.PerformClick()
+            Assert.NotNull(Grafica(f, "G_PicHx").BM)
+            ' An area left with two vertices is refused and keeps its four.
+            f.Combonom.SelectedIndex = 0
+            f.GA_Vertex.CurrentCell = f.GA_Vertex(0, 0)
+            f.DeleteRow.PerformClick()
+            f.DeleteRow.PerformClick()
+            Using r As New Respuestas(DialogResult.OK)
+                f.Newdraw.PerformClick()
+                Assert.Equal({"Errors in geometry parameters"}, r.Titulos)
+            End Using
+            Assert.Equal(4, HM.Reg(1).NumVertex)
+        End Using
+        GuardaYAbre()
+        Using f As New frmGeom
+            f.Show()
+            f.Combonom.SelectedIndex = 1
+            Assert.Equal({-99.0, 17.5, 20, -98.8, 17.8, 25, -98.5, 18.0, 20},
+                         From fila As DataGridViewRow In f.GL_Vertex.Rows, c As DataGridViewCell In fila.Cells Select CDbl(c.Value))
+            Assert.Equal(CStr(RuptureParameters.K3(1)), f.GL_K1.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SourcesDeletedAddedRenamedSetAliveAndSelectedSurviveSaveAndOpen()
+        File.WriteAllText(Archivo("s.ssg"), "Smoothed h22" & vbCrLf & "2" & vbCrLf & "-98.0,16.8,15,0,0,1" & vbCrLf & "-97.8,17.0,15,0,0,1" & vbCrLf)
+        Using f As New frmGeom
+            f.Show()
+            ' Delete alone marks the model as changed (File > Open asks to save).
+            Using r As New Respuestas(DialogResult.Yes)
+                f.cmdDel.PerformClick()
+            End Using
+            Assert.True(HM.NeedsToBeSaved)
+            Assert.Equal({"Fault1"}, f.Combonom.Items.Cast(Of String))
+            ' A new SSG source takes its points from the chosen file.
+            f.comboSourceTypes.Text = "SSG"
+            f.btnAddSource.PerformClick()
+            Assert.Equal("SSG", f.TabGeometry.SelectedTab.Name)
+            f.SS_FileName.Text = Archivo("s.ssg")
+            f.Newdraw.PerformClick()
+            Assert.Equal("Smoothed h22", HM.Reg(2).GeometryDescription)
+            ' Rename: an empty name is ignored and a comma refused.
+            Using r As New Respuestas("", "Bad, name", DialogResult.OK, "Smoothed")
+                f.cmdRename.PerformClick()
+                f.cmdRename.PerformClick()
+                Assert.Equal("Source 2", HM.Reg(2).NombreReg)
+                f.cmdRename.PerformClick()
+            End Using
+            Assert.Equal({"Fault1", "Smoothed"}, f.Combonom.Items.Cast(Of String))
+            Using r As New Respuestas(New Action(Of Form)(Sub(d)
+                                                              CType(d, frmActiveSelection).cmdClearAll.PerformClick()
+                                                              CType(d, frmActiveSelection).cmdExit.PerformClick()
+                                                          End Sub))
+                f.btnActivas.PerformClick()
+            End Using
+            Assert.False(HM.Reg(1).Activa Or HM.Reg(2).Activa Or f.chkViva.Checked)
+            ' The selection dialog lists every source.
+            Dim nombres As New List(Of String)
+            Using r As New Respuestas(New Action(Of Form)(Sub(d)
+                                                              Dim s As frmSelfuentes = CType(d, frmSelfuentes)
+                                                              For Each fila As DataGridViewRow In s.Grid.Rows
+                                                                  nombres.Add(CStr(fila.Cells("SourceName").Value))
+                                                              Next
+                                                              s.cmdClearAll.PerformClick()
+                                                              s.Grid.Rows(1).Cells("Selected").Value = "OK"
+                                                              s.Cmdexit.PerformClick()
+                                                          End Sub))
+                f.Optselection.Checked = True
+            End Using
+            Assert.Equal({"Fault1", "Smoothed"}, nombres)
+            Assert.Equal({False, True}, {HM.Reg(1).IsSelected, HM.Reg(2).IsSelected})
+            f.cmdExit.PerformClick()
+        End Using
+        GuardaYAbre()
+        Assert.Equal({"Fault1", "Smoothed"}, {HM.Reg(1).NombreReg, HM.Reg(2).NombreReg})
+        Assert.Equal("SSG", HM.Reg(2).GeometryShortName)
+        Assert.False(HM.Reg(1).Activa Or HM.Reg(2).Activa)
     End Sub
 End Class
