@@ -11,7 +11,7 @@ Imports Declaraciones = CRISIS2012.Declaraciones
 ''' answers the modal dialogs the forms open: message boxes (OK / Yes), file dialogs (the next
 ''' name of Archivos) and F_Salvar (Salvar).
 ''' </summary>
-<Collection("Forms")>
+<Collection("frmBas")>
 Public Class RunScreensTests
     Implements IDisposable
 
@@ -53,6 +53,7 @@ Empty
     Private WithEvents Reloj As New Timer With {.Interval = 50}
     Private ReadOnly Archivos As New Queue(Of String)
     Private Salvar As Action(Of CRISIS2012.F_Salvar)
+    Private Pendiente As Date   ' no new answer before this, unless the last one ran
     Private ReadOnly Property Formas As CRISIS2012.My.MyProject.MyForms
         Get
             Return CRISIS2012.My.MyProject.Forms
@@ -69,22 +70,36 @@ Empty
         Directory.Delete(carpeta, True)
     End Sub
 
+    ' The answer runs after the tick: Mono does not tick a timer again while its handler runs, so
+    ' a dialog opened by the answer (a message box) would wait for ever.
     Private Sub Responde(ByVal sender As Object, ByVal e As EventArgs) Handles Reloj.Tick
+        If Now < Pendiente Then Exit Sub
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
             If Not f.Visible Then Continue For
-            Dim botones = Controles(f).OfType(Of Button)()
+            Dim forma As Form = f
+            Dim boton As Func(Of String, Button) = Function(t) Controles(forma).OfType(Of Button).FirstOrDefault(Function(b) b.Text = t)
+            Dim accion As Action = Nothing
             Select Case f.GetType.Name
                 Case "MessageBoxForm"
-                    botones.First(Function(b) b.Text = "OK" Or b.Text = "Yes").PerformClick()
+                    accion = Sub() Call If(boton("OK"), boton("Yes")).PerformClick()
                 Case "DialogForm"
-                    Controles(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Archivos.Dequeue
-                    botones.First(Function(b) b.Text = "Save" Or b.Text = "Open").PerformClick()
+                    accion = Sub()
+                                 Controles(forma).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Archivos.Dequeue
+                                 Call If(boton("Save"), boton("Open")).PerformClick()
+                             End Sub
                 Case "Validar"
                     ' Exit is enabled only when validation failed and the dialog waits.
-                    If DirectCast(f, CRISIS2012.Validar).cmdExit.Enabled Then DirectCast(f, CRISIS2012.Validar).cmdExit.PerformClick()
+                    If DirectCast(f, CRISIS2012.Validar).cmdExit.Enabled Then accion = Sub() boton("Exit").PerformClick()
                 Case "F_Salvar"
-                    Salvar(DirectCast(f, CRISIS2012.F_Salvar))
+                    accion = Sub() Salvar(DirectCast(forma, CRISIS2012.F_Salvar))
             End Select
+            If accion Is Nothing Then Continue For
+            Pendiente = Now.AddSeconds(1)
+            f.BeginInvoke(New MethodInvoker(Sub()
+                                                Pendiente = Date.MinValue
+                                                accion()
+                                            End Sub))
+            Exit Sub
         Next
     End Sub
 
@@ -202,6 +217,7 @@ Empty
         Dim hm As HazardModel = Abre(Escribe("des"))
         Assert.True(hm.ComputeHazardForGrid(False) >= 0)
         Dim f As CRISIS2012.frmDesagregar = Formas.frmDesagregar
+        f.DialSave.InitialDirectory = carpeta
         f.Show()
         ' A click near a node moves the site to it.
         Clic(f, f.picMap, -100.47, 17.52)
@@ -214,7 +230,8 @@ Empty
         f.Close()
         Dim des() As String = File.ReadAllLines(Path.Combine(carpeta, "sitio.des"))
         Assert.Contains("Site:  -100.5000      17.5000", des)
-        Assert.Equal(10 + 1, des.Reverse.TakeWhile(Function(l) l.Trim <> "").Count)
+        ' The table closes the file: a row of distance classes, then one row per magnitude class.
+        Assert.Equal(1 + CInt(f.NumMag.Value), des.Reverse.TakeWhile(Function(l) l.Trim <> "").Count)
     End Sub
 
     <Fact>
@@ -222,6 +239,8 @@ Empty
         Dim a As String = Escribe("a"), b As String = Escribe("b", "0.004")
         Dim ltc As String = Path.Combine(carpeta, "arbol.LTC")
         Dim f As CRISIS2012.frmBatch = Formas.frmBatch
+        f.OpenDial.InitialDirectory = carpeta
+        f.SaveDial.InitialDirectory = carpeta
         f.Show()
         Archivos.Enqueue(a) : Archivos.Enqueue(b) : Archivos.Enqueue(ltc) : Archivos.Enqueue(ltc)
         f.PegarToolStripButton.PerformClick()
