@@ -26,6 +26,9 @@ Public Class FileJobsTests
     Public Sub New()
         Directory.CreateDirectory(carpeta)
         File.WriteAllText(Archivo("dos.dat"), DosFuentes2007)
+        ' The dialogs start in the folder of the test files (Mono refuses a last folder that is gone).
+        f.CMDialog1Open.InitialDirectory = carpeta
+        f.CMDialog1Save.InitialDirectory = carpeta
         Respuestas.Arranca(f)
     End Sub
 
@@ -47,8 +50,7 @@ Public Class FileJobsTests
     End Function
 
     Private Sub EstadoAbierto(ByVal abierto As Boolean)
-        Assert.Equal(abierto, f.mnuExportShape.Enabled)
-        Assert.Equal(abierto, f.cmdSeismicity.Enabled And f.mnuResultados.Enabled)
+        Assert.Equal({abierto, abierto, abierto}, {f.mnuExportShape.Enabled, f.cmdSeismicity.Enabled, f.mnuResultados.Enabled})
     End Sub
 
     <Fact>
@@ -83,8 +85,8 @@ Public Class FileJobsTests
             Menu(f.mnuOpen, Archivo(guardado))
             Assert.EndsWith(" - " & Path.GetFileNameWithoutExtension(guardado), f.Text)
             EstadoAbierto(True)
-            Menu(f.mnuSave, Archivo("otra.DAT"))
-            Assert.Equal(dat, File.ReadAllText(Archivo("otra.DAT")))
+            Menu(f.mnuSave, Archivo(guardado & ".DAT"))
+            Assert.Equal(dat, File.ReadAllText(Archivo(guardado & ".DAT")))
         Next
     End Sub
 

@@ -14,6 +14,7 @@ Friend Class Respuestas
 
     Private ReadOnly reloj As New Timer With {.Interval = 50}
     Private ReadOnly pendientes As Queue(Of Object)
+    Private visto, respondido As Form
     Public ReadOnly Titulos As New List(Of String)
 
     Public Sub New(ByVal ParamArray r() As Object)
@@ -23,20 +24,28 @@ Friend Class Respuestas
     End Sub
 
     Private Sub Responde(ByVal sender As Object, ByVal e As EventArgs)
-        For Each d As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If d.Modal AndAlso d.Visible AndAlso d.DialogResult = DialogResult.None AndAlso pendientes.Count > 0 Then
-                Titulos.Add(d.Text)
-                Dim r As Object = pendientes.Dequeue()
-                If TypeOf r Is String Then
-                    ' Closing a file dialog any other way than by its accept button cancels it.
-                    CajaDeNombre(d).Text = CStr(r)
-                    d.AcceptButton.PerformClick()
-                Else
-                    d.DialogResult = CType(r, DialogResult)
-                End If
-                Exit For
-            End If
-        Next
+        ' The dialog on top. Mono keeps the DialogResult of a file dialog shown before, so a dialog
+        ' is answered once while it stays open, on the tick after it shows (once its modal loop runs).
+        Dim d As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
+        If d Is respondido Then Exit Sub
+        respondido = Nothing
+        If d Is Nothing OrElse d IsNot visto Then
+            visto = d
+            Exit Sub
+        End If
+        visto = Nothing
+        respondido = d
+        Titulos.Add(d.Text)
+        ' A dialog not foreseen is cancelled, so that the test fails instead of waiting.
+        Dim r As Object = If(pendientes.Count > 0, pendientes.Dequeue(), DialogResult.Cancel)
+        If TypeOf r Is String Then
+            ' Closing a file dialog any other way than by its accept button cancels it. The click
+            ' comes after this tick, so that a dialog it opens is answered too.
+            CajaDeNombre(d).Text = CStr(r)
+            d.BeginInvoke(New Action(AddressOf d.AcceptButton.PerformClick))
+        Else
+            d.DialogResult = CType(r, DialogResult)
+        End If
     End Sub
 
     Private Shared Function CajaDeNombre(ByVal c As Control) As ComboBox

@@ -45,6 +45,7 @@ Public Class HMXml
 
         'SpectralOrdinates() 
         HM.NumIntensityPoints = Me.NumIntenisityPoints
+        HM.Units = Me.Units
 
         For i As Integer = 1 To UBound(Me.SpectralOrdinates)
             HM.AddOspec(Me.SpectralOrdinates(i))
@@ -220,6 +221,7 @@ Public Class HMXml
     Public Property FileSMX As Boolean
     Public Property ComputationGrid As MallaCalculo
     Public Property NumIntenisityPoints As Integer
+    Public Property Units As String
     Public Property SpectralOrdinates As Ordenadas()
     Public Property Rmax As Double ' maximum distance to make the integration
     Public Property FactMin As Double

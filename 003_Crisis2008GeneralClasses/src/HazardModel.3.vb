@@ -224,6 +224,7 @@ Partial Public Class HazardModel
         imagen.FileSMX = mvarFILESMX <> 0
         imagen.ComputationGrid = ComputationalGrid
         imagen.NumIntenisityPoints = NumIntensityPoints
+        imagen.Units = Units
         imagen.SpectralOrdinates = mvarOspec
         imagen.Rmax = mvarRMAX
         imagen.FactMin = mvarFACT_MIN
