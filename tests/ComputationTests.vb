@@ -9,30 +9,9 @@ Imports Xunit
 Public Class ComputationTests
     Implements IDisposable
 
-    ' One 1° x 1° area source at 50 km depth, truncated G-R (lambda0 1, beta 2, M 5 to 7.5),
+    ' examples/minimal.dat: one 1° x 1° area source at 50 km depth, truncated G-R (lambda0 1, beta 2, M 5 to 7.5),
     ' DGarcia05, PGA levels 1..1000 gal, a 3 x 3 grid from (-100.5, 17.5) with 0.5° steps.
-    Private Const Modelo As String = "Minimal CRISIS test model (first line ignored)
-1,1,0,0,0,0,0,0
-Minimal test run
-1,1,1,20
-0.0,1.0,1000.0,gal
-500,3,11,100,475,975,2475,5000
--100.5,17.5,0.5,0.5,3,3
-0
-BUILT-IN Garcia05
-3,0,1
-Source1
-1,0,1,True
-4
--101.0,17.0,50
--100.0,17.0,50
--100.0,18.0,50
--101.0,18.0,50
-1.0,2.0,0.0,7.5,0.0,0,5.0,7.5
-0
-Empty
-Empty
-"
+
     ' Level 19 of 20 (about 700 gal): an exceedance probability of a few per cent in 100 years
     ' at the source centre.
     Private Const Nivel As Integer = 19
@@ -40,7 +19,7 @@ Empty
 
     Private Shared Function Escribe(ByVal carpeta As String, ByVal nombre As String) As String
         Dim dat As String = Path.Combine(carpeta, nombre & ".dat")
-        File.WriteAllText(dat, Modelo)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "minimal.dat"), dat, True)
         Return dat
     End Function
 

@@ -7,15 +7,6 @@ Imports Xunit
 Public Class DataFileTests
     Implements IDisposable
 
-    ''' <summary>The minimal CRISIS2007 file: one area source, one built-in model, a 3x3 grid.</summary>
-    Private Const Minimo2007 As String =
-        "Minimal CRISIS test model (first line ignored)" & vbCrLf & "1,1,0,0,0,0,0,0" & vbCrLf & "Minimal test run" & vbCrLf &
-        "1,1,1,20" & vbCrLf & "0.0,1.0,1000.0,gal" & vbCrLf & "500,3,11,100,475,975,2475,5000" & vbCrLf &
-        "-100.5,17.5,0.5,0.5,3,3" & vbCrLf & "0" & vbCrLf & "BUILT-IN Garcia05" & vbCrLf & "3,0,1" & vbCrLf &
-        "Source1" & vbCrLf & "1,0,1,True" & vbCrLf & "4" & vbCrLf & "-101.0,17.0,50" & vbCrLf & "-100.0,17.0,50" & vbCrLf &
-        "-100.0,18.0,50" & vbCrLf & "-101.0,18.0,50" & vbCrLf & "1.0,2.0,0.0,7.5,0.0,0,5.0,7.5" & vbCrLf & "0" & vbCrLf &
-        "Empty" & vbCrLf & "Empty" & vbCrLf
-
     Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "crisis-dat-" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
@@ -28,7 +19,7 @@ Public Class DataFileTests
 
     Private Function Lee2007() As HazardModel
         Dim archivo As String = Path.Combine(carpeta, "m2007.dat")
-        File.WriteAllText(archivo, Minimo2007)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "minimal.dat"), archivo, True)
         Dim hm As New HazardModel
         Assert.Equal(0, UBound(hm.ReadDataFile(archivo)))
         Return hm

@@ -16,33 +16,11 @@ Imports Xunit
 Public Class InputScreensTests
     Implements IDisposable
 
-    Private Const Modelo2007 As String = "Minimal
-1,1,0,0,0,0,0,0
-Minimal test run
-1,1,1,20
-0.0,1.0,1000.0,gal
-500,3,11,100,475,975,2475,5000
--100.5,17.5,0.5,0.5,3,3
-0
-BUILT-IN Garcia05
-3,0,1
-Source1
-1,0,1,True
-4
--101.0,17.0,50
--100.0,17.0,50
--100.0,18.0,50
--101.0,18.0,50
-1.0,2.0,0.0,7.5,0.0,0,5.0,7.5
-0
-Empty
-Empty
-"
     Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "crisis-screens-" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
         Directory.CreateDirectory(carpeta)
-        File.WriteAllText(Path.Combine(carpeta, "m.dat"), Modelo2007)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "minimal.dat"), Path.Combine(carpeta, "m.dat"), True)
         HM = New HazardModel
         Assert.Equal(0, UBound(HM.ReadDataFile(Path.Combine(carpeta, "m.dat"))))
     End Sub
