@@ -1,14 +1,12 @@
 ''' <summary>
-''' Help > About: program name and version of the running assembly; OK closes it.
+''' Help > About: the welcome box showing the name and version of the running assembly; OK closes it.
 ''' </summary>
 Public Class frmabout
+    Inherits frmWelcome
 
     Private Sub frmabout_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Me.Text = "About CRISIS"
         lblPrograma.Text = My.Application.Info.AssemblyName
         lblTexto.Text = "Version " & My.Application.Info.Version.ToString
-    End Sub
-
-    Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Me.Close()
     End Sub
 End Class
