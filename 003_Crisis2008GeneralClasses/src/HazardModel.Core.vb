@@ -275,11 +275,16 @@ Partial Public Class HazardModel
 
     ''' <summary>Quita la región index; las siguientes bajan un lugar (frmGeom, Delete).</summary>
     Public Sub RemoveRegion(ByVal index As Integer)
-        Dim n As Integer = UBound(Reg)
+        QuitaElemento(Reg, index)
+    End Sub
+
+    ''' <summary>Quita el elemento index de un arreglo 1..N; los siguientes bajan un lugar.</summary>
+    Private Sub QuitaElemento(Of T)(ByRef arreglo() As T, ByVal index As Integer)
+        Dim n As Integer = UBound(arreglo)
         For i As Integer = index To n - 1
-            Reg(i) = Reg(i + 1)
+            arreglo(i) = arreglo(i + 1)
         Next
-        ReDim Preserve Reg(n - 1)
+        ReDim Preserve arreglo(n - 1)
         mvarHasChanged = True
     End Sub
 
@@ -300,11 +305,7 @@ Partial Public Class HazardModel
     ''' (las que usaban el modelo quitado quedan sin modelo, 0).
     ''' </summary>
     Public Sub DeleteAttMod(ByVal index As Integer)
-        Dim n As Integer = UBound(AttMod)
-        For i As Integer = index To n - 1
-            AttMod(i) = AttMod(i + 1)
-        Next
-        ReDim Preserve AttMod(n - 1)
+        QuitaElemento(AttMod, index)
         For i As Integer = 1 To UBound(Reg)
             For p As Integer = 0 To Reg(i).Npolate
                 Dim m As Short = Reg(i).Imo(p)
@@ -368,12 +369,7 @@ Partial Public Class HazardModel
     End Sub
 
     Public Sub RemoveOspec(ByVal index As Integer)
-        Dim n As Integer = UBound(mvarOspec)
-        For i As Integer = index To n - 1
-            mvarOspec(i) = mvarOspec(i + 1)
-        Next
-        ReDim Preserve mvarOspec(n - 1)
-        mvarHasChanged = True
+        QuitaElemento(mvarOspec, index)
     End Sub
 
     ''' <summary>
