@@ -320,4 +320,16 @@ Public Class InputGeometryTests
         Assert.Equal("SSG", HM.Reg(2).GeometryShortName)
         Assert.False(HM.Reg(1).Activa Or HM.Reg(2).Activa)
     End Sub
+
+    <Fact>
+    Public Sub APlanClickOnAFreshlyOpenedLineSourceDrawsItsFoci()
+        Using f As New frmGeom
+            f.Show()
+            f.Combonom.SelectedIndex = 1
+            Dim g As GraficaWELTEZO = Grafica(f, "G_PicFuente")
+            Llama(f, "PicFuente_MouseClick", f.PicFuente, Clic(g, -99.0, 17.0))
+            Dim bm As Drawing.Bitmap = Grafica(f, "G_PicFuente").BM
+            Assert.Contains(Drawing.Color.Blue.ToArgb, From x In Enumerable.Range(0, bm.Width), y In Enumerable.Range(0, bm.Height) Select bm.GetPixel(x, y).ToArgb)
+        End Using
+    End Sub
 End Class

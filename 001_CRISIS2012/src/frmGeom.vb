@@ -447,7 +447,8 @@ Partial Friend Class frmGeom
         Dim sitio As New PointType(G_PicFuente.PixToLogX(e.X), G_PicFuente.PixToLogY(e.Y), 0)
         Dim nmod As Integer = HM.Reg(regActiva).GetAttenuationModel(sitio, HM.AttMod)
         ' The event set needs the source's attenuation model (its distance type).
-        If nmod < 1 Then Exit Sub
+        ' The foci come from what the geometry's validation builds, as before a run.
+        If nmod < 1 OrElse HM.Reg(regActiva).ValidateGeometry.Count > 0 Then Exit Sub
         Dim focos As List(Of Hypocenter) = HM.Reg(regActiva).GetCRISISEventSet(sitio.KiloNormaliza(HM.Reg(regActiva).KNPoint), sitio, 9, _
             HM.MaximumIntegrationDistance, HM.DistanceSizeRatio, HM.MinimumTriangleSize, HM.AttMod(nmod))
         Dibuja()

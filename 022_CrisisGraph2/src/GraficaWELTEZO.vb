@@ -85,11 +85,12 @@ Public Class GraficaWELTEZO
     End Sub
 
     ''' <summary>
-    ''' Shows BM in the picture box (an empty canvas clears it).
+    ''' Shows BM in the picture box (an empty canvas clears it) when the message loop next paints:
+    ''' under Mono an immediate Refresh is lost when the same handler refills the form's other controls.
     ''' </summary>
     Public Sub DibujaAPictureBox(ByVal pic As PictureBox)
         pic.Image = BM
-        pic.Refresh()
+        pic.Invalidate()
     End Sub
 
     Private Function Lapiz(ByVal c As Color, ByVal ancho As Single, ByVal estilo As DashStyle) As Pen
