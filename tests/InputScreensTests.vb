@@ -205,6 +205,28 @@ Public Class InputScreensTests
     End Sub
 
     <Fact>
+    Public Sub AddedSpecialRegionDrawsWithOneVertexAndWithThreeTyped()
+        Using f As New frmatte
+            f.Show()
+            f.tab1.SelectedTab = f.Source
+            f.Draw.PerformClick()
+            Dim sin As New Drawing.Bitmap(f.PicFuente.Image)
+            f.cmdAddPol.PerformClick()
+            f.Draw.PerformClick()
+            f.InsertRow.PerformClick()
+            f.InsertRow.PerformClick()
+            Dim vertices(,) As Double = {{-100.8, 17.2}, {-100.2, 17.2}, {-100.2, 17.8}}
+            For i As Integer = 0 To 2
+                f.Grid.Rows(i).Cells("Longitude").Value = vertices(i, 0)
+                f.Grid.Rows(i).Cells("Latitude").Value = vertices(i, 1)
+            Next
+            f.Draw.PerformClick()
+            Dim con As Drawing.Bitmap = CType(f.PicFuente.Image, Drawing.Bitmap)
+            Assert.True(Enumerable.Range(0, con.Width * con.Height).Any(Function(k) con.GetPixel(k Mod con.Width, k \ con.Width) <> sin.GetPixel(k Mod con.Width, k \ con.Width)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SpectralOrdinatesAreAddedAndAModelWithoutOrdinatesAsksBeforeExit()
         Using f As New Frminte
             f.Show()

@@ -108,9 +108,10 @@ Public Class GraficaWELTEZO
     End Sub
 
     ''' <summary>
-    ''' Open line through the points 1 to n of x() and y() (index 0 is not used).
+    ''' Open line through the points 1 to n of x() and y() (index 0 is not used); fewer than two draw nothing.
     ''' </summary>
     Public Sub DibujaPolilinea(ByVal x() As Double, ByVal y() As Double, ByVal n As Integer, ByVal c As Color, ByVal ancho As Single)
+        If n < 2 Then Exit Sub
         Using g As Graphics = Graphics.FromImage(BM), p As New Pen(c, ancho)
             g.DrawLines(p, Puntos(x, y, n))
         End Using
@@ -126,10 +127,12 @@ Public Class GraficaWELTEZO
 
     ''' <summary>
     ''' Closed polygon through the points 1 to n of x() and y() (index 0 is not used), outlined
-    ''' with lineColor (dashed if discontinua) and, if relleno, filled with fillColor.
+    ''' with lineColor (dashed if discontinua) and, if relleno, filled with fillColor. Fewer than
+    ''' two points (a new region has one) draw nothing.
     ''' </summary>
     Public Sub DibujaPoligonoArray(ByVal x() As Double, ByVal y() As Double, ByVal n As Integer, ByVal lineColor As Color, ByVal fillColor As Color,
                                    ByVal ancho As Single, Optional ByVal discontinua As Boolean = False, Optional ByVal relleno As Boolean = False)
+        If n < 2 Then Exit Sub
         Dim pts As PointF() = Puntos(x, y, n)
         Using g As Graphics = Graphics.FromImage(BM), p As Pen = Lapiz(lineColor, ancho, If(discontinua, DashStyle.Dash, DashStyle.Solid))
             If relleno Then
