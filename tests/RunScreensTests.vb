@@ -127,9 +127,20 @@ Empty
         Return BitConverter.ToSingle(b, ((((ix - 1) * hm.ComputationalGrid.Ny + iy - 1) * hm.NumTimeFrames + itf - 1) * hm.NumIntensityPoints + ia - 1) * 4)
     End Function
 
+    ''' <summary>Hazard > See hazard maps on the model run under the name nombre.</summary>
+    Private Function Peligro(ByVal nombre As String) As CRISIS2012.frmPeligro
+        Assert.True(Abre(Escribe(nombre)).ComputeHazardForGrid(False) >= 0)
+        Formas.frmPeligro.Show()
+        Return Formas.frmPeligro
+    End Function
+
+    ''' <summary>The canvas of the map the form shows.</summary>
+    Private Shared Function Mapa(ByVal f As Form) As Crisis.Graph2.GraficaWELTEZO
+        Return f.GetType.GetField("G_PicMap", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+    End Function
+
     Private Shared Sub Clic(ByVal f As Form, ByVal pic As PictureBox, ByVal x As Double, ByVal y As Double)
-        Dim g As Crisis.Graph2.GraficaWELTEZO = f.GetType.GetField("G_PicMap", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-        Dim p As Drawing.Point = g.LogToPix(x, y)
+        Dim p As Drawing.Point = Mapa(f).LogToPix(x, y)
         GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pic, {New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)})
     End Sub
 
@@ -175,10 +186,7 @@ Empty
 
     <Fact>
     Public Sub HazardMapsDrawAndSaveForTheChosenOrdinateAndTimeFrame()
-        Dim hm As HazardModel = Abre(Escribe("mapas"))
-        Assert.True(hm.ComputeHazardForGrid(False) >= 0)
-        Dim f As CRISIS2012.frmPeligro = Formas.frmPeligro
-        f.Show()
+        Dim f As CRISIS2012.frmPeligro = Peligro("mapas")
         Assert.NotNull(f.picMap.Image)
         Assert.NotNull(f.picScale.Image)
         f.ComboPeriodos.SelectedIndex = 1
@@ -210,6 +218,19 @@ Empty
             Assert.Equal(9, z50.Length)
             Assert.All(Enumerable.Range(0, 9), Sub(i) Assert.True(z100(i) > z50(i)))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub IntensityMapOfOneProbabilityEverywhereDrawsOneColour()
+        Dim f As CRISIS2012.frmPeligro = Peligro("llano")
+        ' At its default, the lowest intensity, every site has the probability of both sources' rate.
+        f.optIntensity.Checked = True
+        ' The north-west quarter of the grid between its nodes, clear of the fault.
+        Dim a As Drawing.Point = Mapa(f).LogToPix(-100.95, 17.95), b As Drawing.Point = Mapa(f).LogToPix(-100.55, 17.55)
+        Dim bm As Drawing.Bitmap = f.picMap.Image
+        Dim colores = (From x In Enumerable.Range(a.X, b.X - a.X) From y In Enumerable.Range(a.Y, b.Y - a.Y) Select bm.GetPixel(x, y).ToArgb).Distinct.ToArray
+        f.Close()
+        Assert.Single(colores)
     End Sub
 
     <Fact>

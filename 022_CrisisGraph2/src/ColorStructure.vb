@@ -7,10 +7,11 @@ Public Class ColorStructure
     Public Niveles As Double()
 
     ''' <summary>
-    ''' Colour of valor on a scale from minimo to maximo; values outside it take the end colours.
+    ''' Colour of valor on a scale from minimo to maximo; values outside it take the end colours,
+    ''' and all values the top one when maximo &lt;= minimo.
     ''' </summary>
     Public Function GetColor(ByVal valor As Double, ByVal maximo As Double, ByVal minimo As Double) As Color
-        Dim f As Double = (valor - minimo) / (maximo - minimo)
+        Dim f As Double = If(maximo > minimo, (valor - minimo) / (maximo - minimo), 1)
         If f <= Niveles(0) Then Return Colores(0)
         For k As Integer = 1 To UBound(Niveles)
             If f <= Niveles(k) Then
