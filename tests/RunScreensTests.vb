@@ -221,6 +221,43 @@ Empty
     End Sub
 
     <Fact>
+    Public Sub BingMapsSaveWritesQuadkeyTilesOfOneLevelOverTheGridInTheMapColours()
+        Dim f As CRISIS2012.frmPeligro = Peligro("teselas")
+        f.chkSources.Checked = False   ' the area source's fill would tint the map
+        Salvar = Sub(s)
+                     s.txtArchivo.Text = Path.Combine(carpeta, "t")
+                     s.optBing.Checked = True
+                     s.cmdOK.PerformClick()
+                 End Sub
+        f.cmdSave.PerformClick()
+        Dim q As Drawing.Point = Mapa(f).LogToPix(-100.75, 17.75)
+        Dim pantalla As Drawing.Color = DirectCast(f.picMap.Image, Drawing.Bitmap).GetPixel(q.X, q.Y)
+        f.Close()
+        Assert.True(Directory.Exists(Path.Combine(carpeta, "t_T1.000_PE0.1000")))
+        Dim claves() As String = Directory.GetFiles(Path.Combine(carpeta, "t_T0.000_PE0.1000"), "*.png").Select(Function(a) Path.GetFileNameWithoutExtension(a)).ToArray
+        ' The grid is 1° wide: 364 pixels at level 9, 728 at level 10, the nearer to the map's 550.
+        Assert.All(claves, Sub(c) Assert.Matches("^[0-3]{10}$", c))
+        ' A quadkey's digits give, from the highest bit down, a bit of the tile's x (1) and y (2).
+        Dim teselas = claves.Select(Function(c) New Drawing.Point(c.Aggregate(0, Function(x, d) 2 * x + (AscW(d) - 48) Mod 2), c.Aggregate(0, Function(y, d) 2 * y + (AscW(d) - 48) \ 2))).ToList
+        Dim tx = Function(lon As Double) (lon + 180) / 360 * 1024
+        Dim ty = Function(lat As Double) (1 - Math.Log(Math.Tan(lat * Math.PI / 180) + 1 / Math.Cos(lat * Math.PI / 180)) / Math.PI) / 2 * 1024
+        ' The tiles are those that the grid's box (-101 to -100, 17 to 18) touches.
+        Dim x0 As Integer = Int(tx(-101)), x1 As Integer = Int(tx(-100)), y0 As Integer = Int(ty(18)), y1 As Integer = Int(ty(17))
+        Assert.Equal((x1 - x0 + 1) * (y1 - y0 + 1), teselas.Count)
+        Assert.All(teselas, Sub(t) Assert.True(t.X >= x0 And t.X <= x1 And t.Y >= y0 And t.Y <= y1))
+        ' Off the grid a tile is transparent; over it, it has the screen map's colour.
+        Using bm As New Drawing.Bitmap(Path.Combine(carpeta, "t_T0.000_PE0.1000", claves(teselas.IndexOf(New Drawing.Point(x0, y0))) & ".png"))
+            Assert.Equal(0, bm.GetPixel(0, 0).A)
+        End Using
+        Dim i As Integer = teselas.IndexOf(New Drawing.Point(Int(tx(-100.75)), Int(ty(17.75))))
+        Using bm As New Drawing.Bitmap(Path.Combine(carpeta, "t_T0.000_PE0.1000", claves(i) & ".png"))
+            Dim c As Drawing.Color = bm.GetPixel(CInt(Int(256 * (tx(-100.75) Mod 1))), CInt(Int(256 * (ty(17.75) Mod 1))))
+            Assert.Equal(255, c.A)
+            Assert.InRange(Math.Abs(CInt(c.R) - pantalla.R) + Math.Abs(CInt(c.G) - pantalla.G) + Math.Abs(CInt(c.B) - pantalla.B), 0, 30)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub IntensityMapOfOneProbabilityEverywhereDrawsOneColour()
         Dim f As CRISIS2012.frmPeligro = Peligro("llano")
         ' At its default, the lowest intensity, every site has the probability of both sources' rate.

@@ -170,7 +170,7 @@ Public Class frmPeligro
     End Sub
 
     ''' <summary>
-    ''' Writes one file (or -map/-sca bitmap pair) per period and exceedance probability chosen in
+    ''' Writes one file (a -map/-sca bitmap pair, or a folder of tiles) per period and exceedance probability chosen in
     ''' F_Salvar, for the current time frame, named &lt;file&gt;_T&lt;period&gt;_PE&lt;probability&gt;.
     ''' </summary>
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
@@ -179,10 +179,6 @@ Public Class frmPeligro
         F_Salvar.Inicia(HM.ComputationalGrid.TipoSites)
         Dim tipo As String = CStr(F_Salvar.Tag)
         If tipo = "0" Then Exit Sub
-        If tipo = "4" Then
-            MsgBox("Bing tiles cannot be written", MsgBoxStyle.Information, "Saving map file")
-            Exit Sub
-        End If
 
         ' From the box itself: the name may have been typed there rather than picked with a
         ' double click, which alone sets mvarSM_FileName.
@@ -212,6 +208,8 @@ Public Class frmPeligro
                                     WriteLine(id, P.x, P.y, P.z)
                                 Next
                                 FileClose(id)
+                            Case "4"
+                                EscribeTeselas(nombre, iPer, pe)
                         End Select
                     End If
                 Next k
@@ -221,6 +219,48 @@ Public Class frmPeligro
 
         If mLog.Count > 0 Then MsgBox(Crisis2008.Text.Text.ConvierteArrayListEnCadena(mLog), MsgBoxStyle.Critical, "Saving map file")
 
+    End Sub
+
+    ''' <summary>
+    ''' Writes the map of period iPer at exceedance probability pe as 256 x 256 PNG tiles of the
+    ''' Bing Maps tile system (spherical Mercator), each named by its quadkey, in the folder carpeta;
+    ''' one level, the one at which the grid is about as wide in pixels as picMap. A pixel over the
+    ''' grid takes the screen map's colour for its point; the others stay transparent.
+    ''' </summary>
+    Private Sub EscribeTeselas(ByVal carpeta As String, ByVal iPer As Integer, ByVal pe As Double)
+        Dim malla As MallaCalculo = HM.ComputationalGrid
+        Dim Ruta As WELTEZO.FileTypes.ModGRN = HM.ComputeHazardGrd(iPer, SelectedTimeFrame, pe, True)
+        Dim ancho As Double = (malla.Lof - malla.Loi) / 360 * 256   ' grid width in pixels at level 0
+        Dim nivel As Integer = 1
+        Do While nivel < 23 AndAlso Math.Abs(ancho * 2 ^ (nivel + 1) - picMap.Width) < Math.Abs(ancho * 2 ^ nivel - picMap.Width)
+            nivel += 1
+        Loop
+        Dim n As Integer = 1 << nivel   ' tiles across the world
+        ' Tile that holds a longitude or latitude (the last one for the world's edge).
+        Dim teselaX = Function(lon As Double) Math.Min(CInt(Math.Floor((lon + 180) / 360 * n)), n - 1)
+        Dim teselaY = Function(lat As Double) Math.Min(CInt(Math.Floor((1 - Math.Log(Math.Tan((90 + lat) * Math.PI / 360)) / Math.PI) / 2 * n)), n - 1)
+        Dim P As New PointType
+        System.IO.Directory.CreateDirectory(carpeta)
+        For tx As Integer = teselaX(malla.Loi) To teselaX(malla.Lof)
+            For ty As Integer = teselaY(malla.Laf) To teselaY(malla.Lai)
+                Using bm As New Bitmap(256, 256)
+                    For i As Integer = 0 To 255
+                        P.x = (tx + (i + 0.5) / 256) / n * 360 - 180
+                        For j As Integer = 0 To 255
+                            P.y = Math.Atan(Math.Sinh(Math.PI * (1 - 2 * (ty + (j + 0.5) / 256) / n))) * 180 / Math.PI
+                            If malla.PerteneceMalla(P) AndAlso malla.DentroPoligonosReductores(P) Then
+                                bm.SetPixel(i, j, G_PicMap.SacaColor(Ruta.GetZValue(P, WELTEZO.FileTypes.TipoInterpolacion.Sea), Ruta.Zhi, Ruta.Zlo))
+                            End If
+                        Next
+                    Next
+                    Dim clave As String = ""
+                    For k As Integer = nivel - 1 To 0 Step -1
+                        clave &= CStr(((tx >> k) And 1) + 2 * ((ty >> k) And 1))
+                    Next
+                    bm.Save(System.IO.Path.Combine(carpeta, clave & ".png"), System.Drawing.Imaging.ImageFormat.Png)
+                End Using
+            Next
+        Next
     End Sub
 
     Private Sub Salir(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExit.Click
