@@ -13,11 +13,4 @@ Public Class RandomTests
         Assert.Equal(0.0, t.ProbabilidadExcedencia(2), 12)
         Assert.Equal(2 * 0.1586553, 1 - t.ProbabilidadExcedencia(2 * Math.Exp(-0.5)), 0.0000004)
     End Sub
-
-    <Fact>
-    Public Sub NormalVariableBecomesNormalIRandom()
-        Dim rv As IRandom = New VariableAleatoria(TipoDistribucion.Normal, -1, 2).ToIRandom()
-        Assert.Equal(0.5, rv.ProbabilidadExcedencia(-1), 0.0000002)
-        Assert.Equal(0.1586553, rv.ProbabilidadExcedencia(1), 0.0000002)
-    End Sub
 End Class

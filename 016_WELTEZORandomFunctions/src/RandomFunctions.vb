@@ -55,38 +55,54 @@ Imports System.Math
         End Set
     End Property
 
-    Public ReadOnly Property Truncada() As Boolean
+    Public Property Truncada() As Boolean
         Get
             Return mvarTruncada
         End Get
+        Set(ByVal value As Boolean)
+            mvarTruncada = value
+            UpDateP0P1()
+        End Set
     End Property
 
     ''' <summary>
     ''' Variable lower truncation.
     ''' </summary>
-    Public ReadOnly Property Xmin() As Double
+    Public Property Xmin() As Double
         Get
             Return mvarXmin
         End Get
+        Set(ByVal value As Double)
+            mvarXmin = value
+            UpDateP0P1()
+        End Set
     End Property
 
 
     ''' <summary>
     ''' Variable upper truncation.
     ''' </summary>
-    Public ReadOnly Property Xmax() As Double
+    Public Property Xmax() As Double
         Get
             Return mvarXmax
         End Get
+        Set(ByVal value As Double)
+            mvarXmax = value
+            UpDateP0P1()
+        End Set
     End Property
 
     ''' <summary>
     ''' Variable distribution type.
     ''' </summary>
-    Public ReadOnly Property Tipo() As TipoDistribucion
+    Public Property Tipo() As TipoDistribucion
         Get
             Return mvarTipo
         End Get
+        Set(ByVal value As TipoDistribucion)
+            mvarTipo = value
+            UpDateP0P1()
+        End Set
     End Property
 
     ''' <summary>
@@ -122,6 +138,12 @@ Imports System.Math
         UpDateP0P1()
     End Sub
 
+
+    ''' <summary>
+    ''' A standard normal, untruncated: the field defaults.
+    ''' </summary>
+    Public Sub New()
+    End Sub
 
     ''' <summary>
     ''' Default constructor, which build a default RandomVariable
@@ -192,7 +214,7 @@ Imports System.Math
             Case TipoDistribucion.LogNormal
                 Return New RvLognormal(mvarCentral, mvarDispersion, mvarXmin, mvarXmax)
             Case TipoDistribucion.Normal
-                Return New RvTruncatedNormal(mvarCentral, mvarDispersion, mvarXmin, mvarXmax)
+                Return New RvLognormal(mvarCentral, mvarDispersion, mvarXmin, mvarXmax)
             Case Else
                 Throw New InvalidCastException("Interface IRandom not implemented for random variables of type " + mvarTipo.ToString)
         End Select
@@ -1006,6 +1028,8 @@ Public Enum TipoDistribucion
     LogNormal = 2
     Beta = 3
     Gamma = 4
+    LogLaplace = 5
+    LogWeibull = 6
 End Enum
 
 #End Region
