@@ -42,6 +42,18 @@ Public Class GMPETests
     End Sub
 
     <Fact>
+    Public Sub SEA99TruncatedAtAGivenIntensity()
+        ' A positive sigma truncation caps the lognormal at that value over the units coefficient
+        ' (1): P(X > x) = 1 - F(x)/F(cap) below the cap, 0 from it on.
+        Dim modelo As New Crisis2008.NewAttenuation.AttenuationClasses.SEA99
+        Dim libre = Mediana(modelo, 6, 10, 20, 0.1)
+        Assert.Empty(modelo.SetParameters(New Hashtable From {{"Sigma truncation", 2 * libre.Central}}))
+        Dim sa = Mediana(modelo, 6, 10, 20, 0.1)
+        Assert.Equal(0.0, sa.ProbEx(2 * libre.Central), 12)
+        Assert.Equal(1 - 0.5 / libre.ProbNoEx(2 * libre.Central), sa.ProbEx(libre.Central), 6)
+    End Sub
+
+    <Fact>
     Public Sub EveryShippedModelIsCreatedUnderItsOwnShortName()
         Dim ini As String = Path.Combine(Path.GetDirectoryName(GetType(AttenuationModelFactory).Assembly.Location), "Crisis2012.ini")
         Dim clases = File.ReadAllLines(ini).Where(Function(l) l.Trim <> "" AndAlso Not l.StartsWith("#")).Select(Function(l) l.Split(","c)(0)).ToList

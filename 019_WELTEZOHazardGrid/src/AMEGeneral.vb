@@ -233,7 +233,8 @@ Public MustInherit Class AMEGeneral
 
         Dim PointCalcGrid As New PointType
 
-        Dim varAleat_Escenario As New VariableAleatoria(Me.RandomVariableType)
+        Dim varAleat_Escenario As New VariableAleatoria
+        varAleat_Escenario.Tipo = Me.RandomVariableType
 
         'Computing Hazard in Zones For each exceedence curve
         For NumScenario As Integer = 1 To Me.NumScenarios
@@ -262,7 +263,7 @@ Public MustInherit Class AMEGeneral
                                 Dim Fact As Double = 1.0
                                 For s As Integer = 1 To UBound(SiteEffects)
                                     If SiteEffects(s).ContainsSite(PointCalcGrid) Then
-                                        Dim varSiteEffect As VariableAleatoria = New VariableAleatoria(Me.RandomVariableType)
+                                        Dim varSiteEffect As VariableAleatoria = New VariableAleatoria
                                         ' The site-effect level is always taken from intensity 1,
                                         ' moment 1, whatever NumIntensity is.
                                         varSiteEffect.Central = GetIntensidad(NumScenario, 1, 1, PointCalcGrid, Nothing)

@@ -587,6 +587,7 @@ Namespace AttenuationClasses
             Aux = InterExtraPolate(Period, Aux1, Lny1, Aux2, Lny2)
             ' Central leaves SacaAcel in cm/s/s and is rescaled here by UnitsCoefficient.
             Aux.Central = (Aux.Central) / Un
+            Aux.Tipo = TipoDistribucion.LogNormal
             ' Truncation at SigmaTruncation is applied last, after the unit rescaling.
             getAcceleration = Trunca(Aux, Sigma)
         End Function

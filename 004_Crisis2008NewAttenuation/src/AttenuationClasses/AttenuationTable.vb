@@ -106,7 +106,7 @@ Public Class AttenuationTable
         Dim Sa As WELTEZO.RandomFunctions.VariableAleatoria
         Dim WAm As Double
 
-        Sa = New VariableAleatoria(TipoDistribucion.Normal, 0, 1)
+        Sa = New VariableAleatoria
         SacaPeriodosInterpolacion(Period, T1, T2, IT1, IT2)
 
         Saz1 = SacaAceleracion(IT1, Site, hypocenter)
@@ -392,7 +392,7 @@ Public Class AttenuationTable
         Dim imagnitud, ir As Integer
         Dim tmpmag, tmpr, difmag, difr As Double
         Dim Aceleracion As WELTEZO.RandomFunctions.VariableAleatoria
-        Aceleracion = New VariableAleatoria(Me.ResidualDistribution, 0, 1)
+        Aceleracion = New VariableAleatoria
         
         r = Foco.GetDistance(Sitio, mvarTipoDis)
         prof = Foco.GetProf(Sitio)
@@ -449,6 +449,7 @@ Public Class AttenuationTable
             ' the dispersion.
             Aceleracion.Dispersion = (1.0# - AM1) * mvarSla(IT).Value(imagnitud, 0) + AM1 * mvarSla(IT).Value(imagnitud + 1, 0)
         End If
+        Aceleracion.Tipo = Me.ResidualDistribution
         Return Aceleracion
 
     End Function

@@ -126,7 +126,7 @@ Namespace AttenuationClasses
                 If IsValidPeriod(Period) Then
                     ProbAttenCurva(i).A = MyModel.getAcceleration(Period, ipSite, ipSite, ptHypo)
                 Else
-                    ProbAttenCurva(i).A = New VariableAleatoria(TipoDistribucion.Normal, 0, 1)
+                    ProbAttenCurva(i).A = New VariableAleatoria
                 End If
             Next
 
@@ -158,7 +158,7 @@ Namespace AttenuationClasses
                 If Periods(i) >= MinValidPeriod And Periods(i) <= MaxValidPeriod Then
                     Curve(i).A = MyModel.getAcceleration(Periods(i), SiteKn, SiteKn, H)
                 Else
-                    Curve(i).A = New VariableAleatoria(TipoDistribucion.Normal, 0, 1)
+                    Curve(i).A = New VariableAleatoria
                 End If
             Next
             Return Curve
@@ -405,7 +405,7 @@ Namespace AttenuationClasses
                 ' DibujaEnBM flag. Normal uses one decimal for intensity; every other type uses
                 ' scientific notation.
                 Select Case MyModel.ResidualDistribution
-                    Case TipoDistribucion.LogNormal
+                    Case TipoDistribucion.LogLaplace, TipoDistribucion.LogNormal, TipoDistribucion.LogWeibull
                         pDeceed = True
                         Formato = "0E+00"
                     Case TipoDistribucion.Normal
@@ -827,39 +827,53 @@ Namespace AttenuationClasses
 
             Dim newAccel As VariableAleatoria = acelOriginal
             Dim sigmaTruncation As Double = truncParameter
-            Dim Xmin As Double = newAccel.Xmin, Xmax As Double = newAccel.Xmax
 
 
-            'truncamiento unilateral hacia la derecha
-            If sigmaTruncation > 0 Then
-                Select Case newAccel.Tipo
-                    Case TipoDistribucion.LogNormal
-                        Xmin = 0
-                    Case TipoDistribucion.Normal
-                        Xmin = acelOriginal.Central - 10 * acelOriginal.Dispersion
-                End Select
-                ' A positive value is an absolute cap in the model's units: the value divided
-                ' by the units coefficient. For example, 1.5 with coefficient 10 caps at 0.15.
-                ' For types other than the two listed, Xmin keeps its previous value.
-                Xmax = truncParameter / UnitsCoefficient
+            ' Zero clears Truncada and leaves Xmin and Xmax as they were.
+            If sigmaTruncation = 0 Then
+                newAccel.Truncada = False
+
+                'truncamiento unilateral hacia la derecha
+            ElseIf sigmaTruncation > 0 Then
+                newAccel.Truncada = True
+                With newAccel
+                    Select Case .Tipo
+                        Case TipoDistribucion.LogLaplace _
+                        , TipoDistribucion.LogNormal, TipoDistribucion.LogWeibull
+                            .Xmin = 0
+                        Case TipoDistribucion.Normal
+                            .Xmin = acelOriginal.Central - 10 * acelOriginal.Dispersion
+                    End Select
+                    ' A positive value is an absolute cap in the model's units: the value divided
+                    ' by the units coefficient. For example, 1.5 with coefficient 10 caps at 0.15.
+                    ' For types other than the four listed, Xmin keeps its previous value.
+                    .Xmax = truncParameter / UnitsCoefficient
+                End With
 
             ElseIf sigmaTruncation < 0 Then
-                ' A negative value caps at |value| dispersions above the central value; the
-                ' lower bound is 0 for the logarithmic type.
-                Select Case newAccel.Tipo
-                    Case TipoDistribucion.LogNormal
-                        Xmin = 0
-                        ' For LogNormal the cap is also limited to 1.
-                        Xmax = Math.Min(1, acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion)
-                    Case TipoDistribucion.Normal
-                        Xmin = acelOriginal.Central - 10 * acelOriginal.Dispersion
-                        Xmax = acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion
-                End Select
+                newAccel.Truncada = True
+                With newAccel
+                    ' A negative value caps at |value| dispersions above the central value; the
+                    ' lower bound is 0 for the logarithmic types.
+                    Select Case .Tipo
+                        Case TipoDistribucion.LogNormal
+                            .Xmin = 0
+                            ' For LogNormal the cap is also limited to 1.
+                            .Xmax = Math.Min(1, acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion)
+                        Case TipoDistribucion.LogWeibull
+                            .Xmin = 0
+                            .Xmax = acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion
+                        Case TipoDistribucion.LogLaplace
+                            .Xmin = 0
+                            ' For LogLaplace the cap is multiplicative: value -2, dispersion 0.5
+                            ' and central 0.2 give 0.2·e ≈ 0.54.
+                            .Xmax = Math.Exp(Math.Abs(truncParameter) * acelOriginal.Dispersion) * acelOriginal.Central
+                        Case TipoDistribucion.Normal
+                            .Xmin = acelOriginal.Central - 10 * acelOriginal.Dispersion
+                            .Xmax = acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion
+                    End Select
+                End With
             End If
-            ' Zero clears Truncada and leaves Xmin and Xmax as they were.
-            With newAccel
-                .Llena(.Central, .Dispersion, Xmin, Xmax, .Peso, .Tipo, sigmaTruncation <> 0)
-            End With
             Return newAccel
         End Function
 

@@ -509,6 +509,9 @@ Namespace AttenuationClasses
             ' SacaAcel returns cm/s/s, as OriginalUnits reports. Dividing by UnitsCoefficient
             ' converts to the output units before truncation.
             SaSalida.Central = SaSalida.Central / Conversion
+            ' Tipo is set again so the value passed to Trunca is lognormal, whatever
+            ' InterExtraPolate returned.
+            SaSalida.Tipo = TipoDistribucion.LogNormal
             'sin coeficientes malos
             Return Trunca(SaSalida, ValorTrunca)
 

@@ -587,8 +587,8 @@ Namespace AttenuationClasses
 
             Dim px As PointType
             Dim result As VariableAleatoria
-            Dim para1 As New VariableAleatoria(mvarRandomType, 0, 1)
-            Dim para2 As New VariableAleatoria(mvarRandomType, 0, 1)
+            Dim para1 As New VariableAleatoria
+            Dim para2 As New VariableAleatoria
 
             ' Output nodes follow the grid of the first period and moment. Every grid is sampled
             ' at those node coordinates with cubic interpolation, not by node index.
@@ -765,11 +765,11 @@ Namespace AttenuationClasses
 
             ' *** We interpolate the parameters
 
-            Dim result As New VariableAleatoria(mvarRandomType, 0, 1)
+            Dim result As New VariableAleatoria
 
             ' Sites outside the grid of the first period and moment skip interpolation. They
-            ' return the zero-initialised result, of the file's distribution type, with the unit
-            ' scaling below.
+            ' return the zero-initialised result, which still gets the file's distribution type
+            ' and the unit scaling below.
             If mvarCurrentScenario.Grid(1, 1).InsideGrid(SiteInDegrees) Then
 
                 Dim p1 As Integer, p2 As Integer
@@ -779,8 +779,8 @@ Namespace AttenuationClasses
                 ' to the one in GetGrid.
                 SacaPeriodosInterpolacion(Period, w2, w1, p2, p1)
 
-                Dim para1 As New VariableAleatoria(mvarRandomType, 0, 1)
-                Dim para2 As New VariableAleatoria(mvarRandomType, 0, 1)
+                Dim para1 As New VariableAleatoria
+                Dim para2 As New VariableAleatoria
 
                 para2.Central = mvarCurrentScenario.Grid(p2, 1).GetZValue(SiteInDegrees, TipoInterpolacion.Cubica)
                 para2.Dispersion = mvarCurrentScenario.Grid(p2, 2).GetZValue(SiteInDegrees, TipoInterpolacion.Cubica)
@@ -791,6 +791,8 @@ Namespace AttenuationClasses
                 result = InterExtraPolate(Period, para2, w2, para1, w1)
 
             End If
+
+            result.Tipo = mvarRandomType
 
             Dim fact As Double = UnitsCoefficient
 

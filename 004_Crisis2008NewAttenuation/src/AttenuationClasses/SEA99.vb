@@ -509,6 +509,8 @@ Namespace AttenuationClasses
             AccInterpolada = InterExtraPolate(Period, AccLimAlto, PeriodLimAlto, AccLimBajo, PeriodLimBajo)
             ' Convertimos a unidades de CRISIS (g)
             AccInterpolada.Central /= factor
+            ' Aseguramos que el tipo de distribución es LN
+            AccInterpolada.Tipo = TipoDistribucion.Lognormal
             ' Comprobamos que el valor es menor que el limite de truncado y Actualizamos el valor a devolver
             Return Trunca(AccInterpolada, SigmaAJUSTE)
 
@@ -594,6 +596,7 @@ Namespace AttenuationClasses
             ' Dispersion comes straight from the same row as the central value and is not scaled
             ' by anything here.
             Accel.Dispersion = Coef_Sigma(I)
+            Accel.Tipo = TipoDistribucion.Lognormal
 
             Return Accel
 
@@ -809,6 +812,8 @@ Namespace AttenuationClasses
             AccInterpolada = InterExtraPolate(Period, AccLimAlto, PeriodLimAlto, AccLimBajo, PeriodLimBajo)
             ' Convertimos a unidades de CRISIS (g)
             AccInterpolada.Central /= factor
+            ' Aseguramos que el tipo de distribución es LN
+            AccInterpolada.Tipo = TipoDistribucion.Lognormal
             ' Comprobamos que el valor es menor que el limite de truncado y Actualizamos el valor a devolver
             Return Trunca(AccInterpolada, SigmaAJUSTE)
 
@@ -907,6 +912,7 @@ Namespace AttenuationClasses
             ' Dispersion comes from the same row as the central value; depth, magnitude and
             ' distance do not affect it.
             Accel.Dispersion = Coef_Sigma(I)
+            Accel.Tipo = TipoDistribucion.Lognormal
             Return Accel
 
         End Function

@@ -299,6 +299,7 @@ Namespace AttenuationClasses
 		ag = InterExtraPolate(Period, agad, PIs, agai, PSD)
 
 		ag.Central = ag.Central / UnitsFactor
+		ag.Tipo = TipoDistribucion.LogNormal
 
 		Return Trunca(ag, SigmaTruncate)
 
@@ -399,6 +400,7 @@ Namespace AttenuationClasses
 
 		' Exp undoes the natural log, and 981 converts g to cm/s/s to match OriginalUnits.
 		acel.Central = Math.Exp(LnACEL) * 981
+		acel.Tipo = TipoDistribucion.LogNormal
 
 		SacaAcel = acel
 
