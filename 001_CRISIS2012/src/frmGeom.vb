@@ -1,11 +1,5 @@
 Imports Crisis.Graph2
 Imports WELTEZO.RandomFunctions
-Imports Crisis.Geometry
-Imports Crisis2008.GeneralClasses
-Imports Crisis2008.NewSourceGeometry
-Imports Crisis2008.Parametros.Interfases
-Imports Crisis2008.Parametros.Parameters
-Imports Crisis2008.Seismicity
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class frmGeom

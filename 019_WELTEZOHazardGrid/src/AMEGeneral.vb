@@ -4,8 +4,10 @@ Imports WELTEZO.FileTypes
 Imports WELTEZO.MetadatosCAPRA
 Imports WELTEZO.SiteEffects
 Imports Crisis.Geometry
+Imports Crisis.Attenuation
 Imports Crisis.Graph2
-Imports Crisis2008.GeneralClasses
+Imports Crisis.GeneralClasses
+Imports Crisis.GeneralFunctions
 
 ''' <summary>
 ''' Base for hazard sources made of event scenarios. Scenario names and frequencies are indexed from

@@ -3,9 +3,11 @@ Imports WELTEZO.RandomFunctions
 Imports WELTEZO.MetadatosCAPRA
 Imports Crisis.Geometry
 Imports Crisis.Graph2
+Imports Crisis.GeneralFunctions
 Imports System.IO
 Imports System.Drawing
-Imports Crisis2008.GeneralClasses
+Imports Crisis.Attenuation
+Imports Crisis.GeneralClasses
 Imports WELTEZO.SiteEffects
 
 ''' <summary>

@@ -3,7 +3,8 @@ Imports WELTEZO.MetadatosCAPRA
 Imports System.Runtime.InteropServices
 Imports Crisis.Geometry
 Imports Crisis.Graph2
-Imports WELTEZO.RandomFunctions
+Imports Crisis.Attenuation
+Imports Crisis.GeneralClasses
 Imports WELTEZO.SiteEffects
 
 ''' <summary>

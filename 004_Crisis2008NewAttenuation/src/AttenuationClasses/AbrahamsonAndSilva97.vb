@@ -1,5 +1,5 @@
 Imports Crisis2008.NewAttenuation.AttenuationInterfaces
-Imports Crisis2008.Parametros.Parameters
+Imports Crisis2008.NewAttenuation.Parameters
 Imports Crisis2008.NewAttenuation.DimensionClasses
 Imports WELTEZO.RandomFunctions
 Imports Crisis2008.Seismicity

@@ -3,7 +3,7 @@ Option Explicit On
 Imports Crisis.Geometry
 Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports Crisis2008.Seismicity
-Imports Crisis2008.Parametros.Parameters
+Imports Crisis2008.NewAttenuation.Parameters
 Imports Crisis2008.Text
 Imports WELTEZO.RandomFunctions
 Imports System.IO

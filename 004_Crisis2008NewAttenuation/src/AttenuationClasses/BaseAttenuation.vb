@@ -1,8 +1,7 @@
 Imports Crisis.Geometry
 Imports WELTEZO.MiniGraph
 Imports Crisis2008.NewAttenuation.AttenuationInterfaces
-Imports Crisis2008.Parametros.Interfases
-Imports Crisis2008.Parametros.Parameters
+Imports Crisis2008.NewAttenuation.Parameters
 Imports Crisis2008.Seismicity
 Imports WELTEZO.RandomFunctions
 Imports Crisis2008.NewSourceGeometry

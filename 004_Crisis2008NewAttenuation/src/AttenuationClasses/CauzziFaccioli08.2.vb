@@ -1,6 +1,5 @@
 Imports Crisis2008.NewAttenuation.DimensionClasses
-Imports Crisis2008.Parametros.Interfases
-Imports Crisis2008.Parametros.Parameters
+Imports Crisis2008.NewAttenuation.Parameters
 Imports WELTEZO.RandomFunctions
 Imports CrisisSpectral = Crisis2008.NewAttenuation
 

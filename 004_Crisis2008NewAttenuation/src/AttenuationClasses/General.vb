@@ -8,7 +8,6 @@ Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports WELTEZO.RandomFunctions
 Imports WELTEZO.MiniGraph
 Imports Crisis.Graph2
-Imports Crisis2008.Parametros
 
 Namespace AttenuationClasses
     ''' <summary>

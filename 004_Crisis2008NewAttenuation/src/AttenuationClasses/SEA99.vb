@@ -1,6 +1,5 @@
 Imports System.Math
 Imports WELTEZO.RandomFunctions
-Imports Crisis2008.Parametros
 
 
 Namespace AttenuationClasses

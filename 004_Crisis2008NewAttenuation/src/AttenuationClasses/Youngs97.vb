@@ -1,13 +1,13 @@
 Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports WELTEZO.RandomFunctions
 Imports WELTEZO.RandomFunctions.ProbabilityFunctions
-Imports Crisis2008.NewAttenuation.AttenuationClasses
+Imports Crisis2008.NewAttenuation.ClassBehavior
 Imports Crisis2008.Seismicity.SeismicityClasses
 Imports System.Math
 Imports System.Runtime.InteropServices
 Imports Crisis2008.NewAttenuation.AttenuationInterfaces
 Imports Crisis.Geometry
-Imports Crisis2008.Parametros.Parameters
+Imports Crisis2008.NewAttenuation.Parameters
 Imports Crisis2008.NewAttenuation.DimensionClasses
 
 

@@ -1,5 +1,6 @@
 Imports Crisis2008.NewAttenuation.AttenuationClasses
 Imports Crisis2008.NewAttenuation.DimensionClasses
+Imports Crisis2008.NewAttenuation.Parameters
 Imports WELTEZO.RandomFunctions
 Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports Crisis2008.Seismicity

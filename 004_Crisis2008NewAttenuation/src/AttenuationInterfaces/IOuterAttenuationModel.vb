@@ -1,7 +1,5 @@
 Imports System.Drawing
 Imports WELTEZO.MiniGraph
-Imports Crisis.Geometry
-Imports Crisis2008.Enumeraciones.Enumeraciones
 
 Namespace AttenuationInterfaces
 ''' <summary>
