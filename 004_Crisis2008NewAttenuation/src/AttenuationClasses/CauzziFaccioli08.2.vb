@@ -1,6 +1,5 @@
 Imports Crisis2008.NewAttenuation.DimensionClasses
-Imports Crisis2008.Parametros.Interfases
-Imports Crisis2008.Parametros.Parameters
+Imports Crisis2008.NewAttenuation.Parameters
 Imports WELTEZO.RandomFunctions
 Imports CrisisSpectral = Crisis2008.NewAttenuation
 
@@ -509,6 +508,9 @@ Namespace AttenuationClasses
             ' SacaAcel returns cm/s/s, as OriginalUnits reports. Dividing by UnitsCoefficient
             ' converts to the output units before truncation.
             SaSalida.Central = SaSalida.Central / Conversion
+            ' Tipo is set again so the value passed to Trunca is lognormal, whatever
+            ' InterExtraPolate returned.
+            SaSalida.Tipo = TipoDistribucion.LogNormal
             'sin coeficientes malos
             Return Trunca(SaSalida, ValorTrunca)
 

@@ -1,6 +1,5 @@
 Imports System.Math
 Imports WELTEZO.RandomFunctions
-Imports Crisis2008.Parametros
 
 
 Namespace AttenuationClasses
@@ -509,6 +508,8 @@ Namespace AttenuationClasses
             AccInterpolada = InterExtraPolate(Period, AccLimAlto, PeriodLimAlto, AccLimBajo, PeriodLimBajo)
             ' Convertimos a unidades de CRISIS (g)
             AccInterpolada.Central /= factor
+            ' Aseguramos que el tipo de distribución es LN
+            AccInterpolada.Tipo = TipoDistribucion.Lognormal
             ' Comprobamos que el valor es menor que el limite de truncado y Actualizamos el valor a devolver
             Return Trunca(AccInterpolada, SigmaAJUSTE)
 
@@ -594,6 +595,7 @@ Namespace AttenuationClasses
             ' Dispersion comes straight from the same row as the central value and is not scaled
             ' by anything here.
             Accel.Dispersion = Coef_Sigma(I)
+            Accel.Tipo = TipoDistribucion.Lognormal
 
             Return Accel
 
@@ -809,6 +811,8 @@ Namespace AttenuationClasses
             AccInterpolada = InterExtraPolate(Period, AccLimAlto, PeriodLimAlto, AccLimBajo, PeriodLimBajo)
             ' Convertimos a unidades de CRISIS (g)
             AccInterpolada.Central /= factor
+            ' Aseguramos que el tipo de distribución es LN
+            AccInterpolada.Tipo = TipoDistribucion.Lognormal
             ' Comprobamos que el valor es menor que el limite de truncado y Actualizamos el valor a devolver
             Return Trunca(AccInterpolada, SigmaAJUSTE)
 
@@ -907,6 +911,7 @@ Namespace AttenuationClasses
             ' Dispersion comes from the same row as the central value; depth, magnitude and
             ' distance do not affect it.
             Accel.Dispersion = Coef_Sigma(I)
+            Accel.Tipo = TipoDistribucion.Lognormal
             Return Accel
 
         End Function

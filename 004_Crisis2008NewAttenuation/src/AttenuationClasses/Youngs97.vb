@@ -1,13 +1,13 @@
 Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports WELTEZO.RandomFunctions
 Imports WELTEZO.RandomFunctions.ProbabilityFunctions
-Imports Crisis2008.NewAttenuation.AttenuationClasses
+Imports Crisis2008.NewAttenuation.ClassBehavior
 Imports Crisis2008.Seismicity.SeismicityClasses
 Imports System.Math
 Imports System.Runtime.InteropServices
 Imports Crisis2008.NewAttenuation.AttenuationInterfaces
 Imports Crisis.Geometry
-Imports Crisis2008.Parametros.Parameters
+Imports Crisis2008.NewAttenuation.Parameters
 Imports Crisis2008.NewAttenuation.DimensionClasses
 
 
@@ -299,6 +299,7 @@ Namespace AttenuationClasses
 		ag = InterExtraPolate(Period, agad, PIs, agai, PSD)
 
 		ag.Central = ag.Central / UnitsFactor
+		ag.Tipo = TipoDistribucion.LogNormal
 
 		Return Trunca(ag, SigmaTruncate)
 
@@ -399,6 +400,7 @@ Namespace AttenuationClasses
 
 		' Exp undoes the natural log, and 981 converts g to cm/s/s to match OriginalUnits.
 		acel.Central = Math.Exp(LnACEL) * 981
+		acel.Tipo = TipoDistribucion.LogNormal
 
 		SacaAcel = acel
 
