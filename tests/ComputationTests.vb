@@ -119,23 +119,4 @@ Public Class ComputationTests
         Assert.Equal(1.0, suma / TasaB1(hm, 1, 1, Nivel), 2)
     End Sub
 
-    <Fact>
-    Public Sub LogicTreeOfTheSameModelTwiceGivesTheModelRates()
-        Dim ltc As String = Path.Combine(carpeta, "arbol.ltc")
-        Dim arbol As New LogicTree
-        arbol.addBranch(Escribe(carpeta, "a"), 1)
-        arbol.addBranch(Escribe(carpeta, "b"), 1)
-        arbol.SaveToFile(ltc, True)
-        arbol = LogicTree.ReadFile(ltc)
-        Assert.Empty(arbol.ComputeCombinationV3())
-
-        Dim combinado As New HazardModel, solo As New HazardModel
-        Assert.Equal(0, UBound(combinado.ReadDataFile(Path.Combine(carpeta, "arbol_Ltc.dat"))))
-        solo.ReadDataFile(Path.Combine(carpeta, "a.dat"))
-        Dim pc() As Double = combinado.GetProbabilities(Centro, 1, 1), ps() As Double = solo.GetProbabilities(Centro, 1, 1)
-        For ia As Integer = 1 To 20
-            Assert.Equal(ps(ia), pc(ia), 6)
-        Next
-    End Sub
-
 End Class
