@@ -31,10 +31,10 @@ Public Class AttenuationTests
 
     <Fact>
     Public Sub FactoryLoadsShippedListAndNamesRowsItCannotLoad()
-        ' The rows of this part's own models (the other parts' rows need their assemblies).
+        ' Every row of the shipped list, from each part's assembly, is loaded at start-up.
         Dim ini As String = Path.Combine(Path.GetDirectoryName(GetType(AttenuationModelFactory).Assembly.Location), "Crisis2012.ini")
-        Dim listadas = File.ReadAllLines(ini).Where(Function(l) l.EndsWith(",Crisis2008.NewAttenuation")).Select(Function(l) l.Split(","c)(0)).ToList
-        Assert.Equal(6, listadas.Count)
+        Dim listadas = File.ReadAllLines(ini).Where(Function(l) l.Trim <> "" AndAlso Not l.StartsWith("#")).Select(Function(l) l.Split(","c)(0)).ToList
+        Assert.Equal(listadas.Count, AttenuationModelFactory.Count)
         For Each clase As String In listadas
             Dim m As IAttenuationModel = AttenuationModelFactory.getAttenuationModel(clase)
             Assert.Equal(AttenuationModelFactory.clasesIncluidas(clase), m.ShortName)

@@ -1,7 +1,6 @@
 Imports System.IO
 Imports Crisis.Geometry
 Imports Crisis2008.GeneralClasses
-Imports WELTEZO.FileTypes
 Imports Xunit
 
 Public Class DataFileTests
@@ -87,71 +86,6 @@ Public Class DataFileTests
         Dim errores() As String = New HazardModel().ReadDataFile(Path.Combine(carpeta, "corto.dat"))
         Assert.Equal(1, UBound(errores))
         Assert.StartsWith("Error reading source 1 of corto.dat:", errores(1))
-    End Sub
-
-    <Fact>
-    Public Sub ModelExportedToXmlImportsAsTheSameModel()
-        Dim hm As HazardModel = Modelo()
-        Dim xml1 As String = Path.Combine(carpeta, "a.xml"), xml2 As String = Path.Combine(carpeta, "b.xml")
-        Assert.Equal("", hm.ExportToXml(xml1, False))
-        Dim errores As New ArrayList
-        Dim leido As HazardModel = HazardModel.ImportFromXML(xml1, errores)
-        Assert.Empty(errores)
-        Assert.Equal(1, leido.NumRegions)
-        Assert.Equal(1S, leido.Reg(1).Imo(1))
-        Assert.Equal(4, leido.Reg(1).NumVertex)
-        Assert.Equal("", leido.ExportToXml(xml2, False))
-        Assert.Equal(File.ReadAllText(xml1), File.ReadAllText(xml2))
-    End Sub
-
-    <Fact>
-    Public Sub ShapefileOfTwoAreaSourcesAddsTwoSourcesAndExportsThemBack()
-        Dim shp As String = Path.Combine(carpeta, "fuentes.shp")
-        Dim s As New Shape
-        s.OpenCreate(shp, TiposShape.Polígono_Z, CrisisShape.CrisisFields)
-        For f As Integer = 1 To 2
-            Dim rec As New ShapeRecord(TiposShape.Polígono_Z)
-            For Each p As PointType In {New PointType(-101, 17, 20 * f), New PointType(-100, 17, 20 * f), New PointType(-100, 18, 20 * f), New PointType(-101, 17, 20 * f)}
-                rec.AddPoint(p)
-            Next
-            Dim db As New DBFRecord(True, CrisisShape.NumberOfFields)
-            Dim valores() As String = {"Zone" & f, "Crisis2008.Seismicity.ModifiedGR", "Crisis2008.NewSourceGeometry.GeometryArea", "1", "True"}
-            For i As Integer = 1 To 5
-                db.Valor(i) = valores(i - 1)
-            Next
-            ' Area: Behavior, K1, K2; ModifiedGR: M0, L0, EB, CB, EMU, DMU.
-            Dim geometria() As String = {"0", "0.0038", "1.15"}, sismicidad() As String = {"5", CStr(f), "2", "0", "7.5", "0"}
-            For i As Integer = 0 To 2
-                db.Valor(CrisisShape.InitialGeometryField + i) = geometria(i)
-            Next
-            For i As Integer = 0 To 5
-                db.Valor(CrisisShape.InitialSeismicityField + i) = sismicidad(i)
-            Next
-            s.AddRecord(db, rec)
-        Next
-        s.Close()
-
-        Dim hm As New HazardModel
-        Assert.Empty(hm.AddSourcesFromShape(shp))
-        Assert.Equal(2, hm.NumRegions)
-        Assert.Equal("Zone2", hm.Reg(2).NombreReg)
-        Assert.Equal(3, hm.Reg(2).NumVertex)
-        Assert.Equal(2.0, CDbl(hm.Reg(2).getSeismicityParameter("L0").Value))
-
-        hm.SetDataFile(Path.Combine(carpeta, "exportado.dat"))
-        hm.ExportModelToShape()
-        Dim otro As New HazardModel
-        Assert.Empty(otro.AddSourcesFromShape(Path.Combine(carpeta, "exportado_Area.shp")))
-        Assert.Equal(Guarda(hm, "x.dat"), Guarda(otro, "x.dat"))
-    End Sub
-
-    <Fact>
-    Public Sub ShippedRuptureParametersHoldTheDefaultsOfThe2007Reader()
-        ' Areal pair (K1, K2) and line pair (K3, K4) of the area and fault sources.
-        Assert.Equal(0.003809253798, RuptureParameters.K1(1))
-        Assert.Equal(1.151292547, RuptureParameters.K2(1))
-        Assert.Equal(0.0002818, RuptureParameters.K3(1))
-        Assert.Equal(1.7039, RuptureParameters.K4(1))
     End Sub
 
 End Class

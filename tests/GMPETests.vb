@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Crisis.Geometry
 Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports Crisis2008.NewAttenuation.AttenuationInterfaces
@@ -51,16 +50,5 @@ Public Class GMPETests
         Dim sa = Mediana(modelo, 6, 10, 20, 0.1)
         Assert.Equal(0.0, sa.ProbEx(2 * libre.Central), 12)
         Assert.Equal(1 - 0.5 / libre.ProbNoEx(2 * libre.Central), sa.ProbEx(libre.Central), 6)
-    End Sub
-
-    <Fact>
-    Public Sub EveryShippedModelIsCreatedUnderItsOwnShortName()
-        Dim ini As String = Path.Combine(Path.GetDirectoryName(GetType(AttenuationModelFactory).Assembly.Location), "Crisis2012.ini")
-        Dim clases = File.ReadAllLines(ini).Where(Function(l) l.Trim <> "" AndAlso Not l.StartsWith("#")).Select(Function(l) l.Split(","c)(0)).ToList
-        For Each clase As String In clases
-            Assert.True(AttenuationModelFactory.clasesIncluidas.ContainsKey(clase), clase)
-        Next
-        Dim nombres = AttenuationModelFactory.clasesIncluidas.Values.Cast(Of String).ToList
-        Assert.Equal(nombres.Count, nombres.Distinct.Count)
     End Sub
 End Class
