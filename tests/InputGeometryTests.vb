@@ -82,54 +82,6 @@ Public Class InputGeometryTests
         s.Close()
     End Sub
 
-    ''' <summary>
-    ''' Answers the modal dialogs a handler opens, in turn: a DialogResult; a String, typed into the dialog's
-    ''' text box before OK (InputBox); or an action on the dialog. Keeps their captions.
-    ''' </summary>
-    Private Class Respuestas
-        Implements IDisposable
-        Private ReadOnly reloj As New Timer With {.Interval = 50}
-        Private ReadOnly pendientes As Queue(Of Object)
-        Public ReadOnly Titulos As New List(Of String)
-
-        Public Sub New(ByVal ParamArray r() As Object)
-            pendientes = New Queue(Of Object)(r)
-            AddHandler reloj.Tick, AddressOf Responde
-            reloj.Start()
-        End Sub
-
-        Private Sub Responde(ByVal sender As Object, ByVal e As EventArgs)
-            For Each d As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                If d.Modal AndAlso d.Visible AndAlso d.DialogResult = DialogResult.None AndAlso pendientes.Count > 0 Then
-                    Titulos.Add(d.Text)
-                    Dim r As Object = pendientes.Dequeue()
-                    If TypeOf r Is Action(Of Form) Then
-                        CType(r, Action(Of Form))(d)
-                    ElseIf TypeOf r Is String Then
-                        Controles(d).OfType(Of TextBox).First.Text = CStr(r)
-                        Controles(d).OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
-                    Else
-                        d.DialogResult = CType(r, DialogResult)
-                    End If
-                    Exit For
-                End If
-            Next
-        End Sub
-
-        Private Shared Iterator Function Controles(ByVal c As Control) As IEnumerable(Of Control)
-            Yield c
-            For Each h As Control In c.Controls
-                For Each n As Control In Controles(h)
-                    Yield n
-                Next
-            Next
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            reloj.Dispose()
-        End Sub
-    End Class
-
     <Fact>
     Public Sub MapAndCityFilesInAsciiAndShapeLoadDrawAndSurviveSaveAndOpen()
         File.WriteAllText(Archivo("map.asc"), "1" & vbCrLf & "Coast" & vbCrLf & "4" & vbCrLf & "-102,16.5" & vbCrLf & "-97,16.5" & vbCrLf & "-97,19" & vbCrLf & "-102,19" & vbCrLf)

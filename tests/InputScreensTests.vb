@@ -48,39 +48,6 @@ Public Class InputScreensTests
         Return CDbl(HM.Reg(1).getSeismicityParameters().Cast(Of Crisis2008.Parametros.Interfases.IParameter).First(Function(p) p.Name = nombre).Value)
     End Function
 
-    ''' <summary>Answers in turn the modal dialogs a handler opens (a DialogResult, a text for an input box, or an action) and keeps their captions.</summary>
-    Private Class Respuestas
-        Implements IDisposable
-        Private ReadOnly reloj As New Timer With {.Interval = 50}
-        Private ReadOnly pendientes As Queue(Of Object)
-        Public ReadOnly Titulos As New List(Of String)
-
-        Public Sub New(ByVal ParamArray r() As Object)
-            pendientes = New Queue(Of Object)(r)
-            AddHandler reloj.Tick, AddressOf Responde
-            reloj.Start()
-        End Sub
-
-        Private Sub Responde(ByVal sender As Object, ByVal e As EventArgs)
-            Dim d As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso x.DialogResult = DialogResult.None)
-            If d Is Nothing OrElse pendientes.Count = 0 Then Return
-            Titulos.Add(d.Text)
-            Dim r As Object = pendientes.Dequeue()
-            If TypeOf r Is Action(Of Form) Then
-                CType(r, Action(Of Form))(d)
-            ElseIf TypeOf r Is String Then
-                Todos(d).OfType(Of TextBox).First().Text = CStr(r)
-                d.DialogResult = DialogResult.OK
-            Else
-                d.DialogResult = CType(r, DialogResult)
-            End If
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            reloj.Dispose()
-        End Sub
-    End Class
-
     <Fact>
     Public Sub SeismicityClassAndParametersChangeAndOutOfBoundsValueIsRefused()
         Dim griddedPermitido As Boolean = True
