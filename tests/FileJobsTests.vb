@@ -43,10 +43,7 @@ Public Class FileJobsTests
 
     ''' <summary>Clicks a menu item of frmBas; r answers its dialogs (see Respuestas). Returns their captions.</summary>
     Private Function Menu(ByVal item As ToolStripMenuItem, ByVal ParamArray r() As Object) As List(Of String)
-        Using resp As New Respuestas(r)
-            item.PerformClick()
-            Return resp.Titulos
-        End Using
+        Return Respuestas.Durante(AddressOf item.PerformClick, r)
     End Function
 
     Private Sub EstadoAbierto(ByVal abierto As Boolean)

@@ -13,7 +13,7 @@ Friend Class Respuestas
 
     Private ReadOnly reloj As New Timer With {.Interval = 50}
     Private ReadOnly pendientes As Queue(Of Object)
-    Private visto, respondido As Form
+    Private visto, respondido, propio As Form
     Public ReadOnly Titulos As New List(Of String)
 
     Public Sub New(ByVal ParamArray r() As Object)
@@ -25,7 +25,7 @@ Friend Class Respuestas
     Private Sub Responde(ByVal sender As Object, ByVal e As EventArgs)
         ' The dialog on top. Mono keeps the DialogResult of a file dialog shown before, so a dialog
         ' is answered once while it stays open, on the tick after it shows (once its modal loop runs).
-        Dim d As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
+        Dim d As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso x IsNot propio)
         If d Is respondido Then Exit Sub
         respondido = Nothing
         If d Is Nothing OrElse d IsNot visto Then
@@ -75,11 +75,24 @@ Friend Class Respuestas
         If respondido IsNot Nothing Then RemoveHandler respondido.VisibleChanged, AddressOf Oculto
     End Sub
 
+    ''' <summary>Runs accion, answering with r the dialogs it opens; returns their captions.</summary>
+    Public Shared Function Durante(ByVal accion As Action, ByVal ParamArray r() As Object) As List(Of String)
+        Using resp As New Respuestas(r)
+            accion()
+            Return resp.Titulos
+        End Using
+    End Function
+
     ''' <summary>Shows f as the program's start does and closes frmWelcome. f stays open: closing it runs Salir, which ends the process.</summary>
     Public Shared Function Arranca(ByVal f As frmBas) As List(Of String)
-        Using r As New Respuestas(DialogResult.OK)
-            f.Show()
-            Return r.Titulos
+        Return Durante(AddressOf f.Show, DialogResult.OK)
+    End Function
+
+    ''' <summary>Shows d as a modal dialog, as the program does, answering with r the dialogs it opens; d closes on its own.</summary>
+    Public Shared Function Muestra(ByVal d As Form, ByVal ParamArray r() As Object) As List(Of String)
+        Using resp As New Respuestas(r) With {.propio = d}
+            d.ShowDialog()
+            Return resp.Titulos
         End Using
     End Function
 End Class

@@ -7,9 +7,7 @@ Imports Declaraciones = CRISIS2012.Declaraciones
 
 ''' <summary>
 ''' Run > Validate and run, Hazard > See hazard maps, Hazard > Disaggregation charts and File >
-''' Open logic tree, driven through the program's forms on models the tests write. A timer
-''' answers the modal dialogs the forms open: message boxes (OK / Yes), file dialogs (the next
-''' name of Archivos) and F_Salvar (Salvar).
+''' Open logic tree, driven through the program's forms on models the tests write.
 ''' </summary>
 <Collection("frmBas")>
 Public Class RunScreensTests
@@ -50,10 +48,6 @@ Empty
 Empty
 "
     Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "RunScreensTests_" & Guid.NewGuid.ToString("N"))
-    Private WithEvents Reloj As New Timer With {.Interval = 50}
-    Private ReadOnly Archivos As New Queue(Of String)
-    Private Salvar As Action(Of CRISIS2012.F_Salvar)
-    Private Pendiente As Date   ' no new answer before this, unless the last one ran
     Private ReadOnly Property Formas As CRISIS2012.My.MyProject.MyForms
         Get
             Return CRISIS2012.My.MyProject.Forms
@@ -62,50 +56,11 @@ Empty
 
     Public Sub New()
         Directory.CreateDirectory(carpeta)
-        Reloj.Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Reloj.Dispose()
         Directory.Delete(carpeta, True)
     End Sub
-
-    ' The answer runs after the tick: Mono does not tick a timer again while its handler runs, so
-    ' a dialog opened by the answer (a message box) would wait for ever.
-    Private Sub Responde(ByVal sender As Object, ByVal e As EventArgs) Handles Reloj.Tick
-        If Now < Pendiente Then Exit Sub
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
-            If Not f.Visible Then Continue For
-            Dim forma As Form = f
-            Dim boton As Func(Of String, Button) = Function(t) Controles(forma).OfType(Of Button).FirstOrDefault(Function(b) b.Text = t)
-            Dim accion As Action = Nothing
-            Select Case f.GetType.Name
-                Case "MessageBoxForm"
-                    accion = Sub() Call If(boton("OK"), boton("Yes")).PerformClick()
-                Case "DialogForm"
-                    accion = Sub()
-                                 Controles(forma).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Archivos.Dequeue
-                                 Call If(boton("Save"), boton("Open")).PerformClick()
-                             End Sub
-                Case "Validar"
-                    ' Exit is enabled only when validation failed and the dialog waits.
-                    If DirectCast(f, CRISIS2012.Validar).cmdExit.Enabled Then accion = Sub() boton("Exit").PerformClick()
-                Case "F_Salvar"
-                    accion = Sub() Salvar(DirectCast(forma, CRISIS2012.F_Salvar))
-            End Select
-            If accion Is Nothing Then Continue For
-            Pendiente = Now.AddSeconds(1)
-            f.BeginInvoke(New MethodInvoker(Sub()
-                                                Pendiente = Date.MinValue
-                                                accion()
-                                            End Sub))
-            Exit Sub
-        Next
-    End Sub
-
-    Private Shared Function Controles(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(h) {h}.Concat(Controles(h)))
-    End Function
 
     Private Function Escribe(ByVal nombre As String, Optional ByVal lambda As String = "0.002") As String
         Dim dat As String = Path.Combine(carpeta, nombre & ".dat")
@@ -148,7 +103,7 @@ Empty
     Public Sub ValidateAndRunWritesTheChosenFilesAndTheRatesOfBothSources()
         Dim hm As HazardModel = Abre(Escribe("dos"))
         hm.FileMap = 1
-        Formas.Validar.ShowDialog()
+        Respuestas.Muestra(Formas.Validar, DialogResult.OK)
         Assert.Equal(100, Formas.Validar.pbsites.Value)
         Assert.Contains("100.00%", Formas.Validar.lblSite.Text)
         Assert.NotNull(Formas.Validar.PictureBox1.Image)
@@ -169,14 +124,14 @@ Empty
         AddHandler hm.SiteIsFinished, Sub(p As Double, t1 As Double, t2 As Double, ByRef k As Boolean)
                                           If sinCancelar Then sinCancelar = False : Formas.Validar.cmdCancel.PerformClick()
                                       End Sub
-        Formas.Validar.ShowDialog()
+        Respuestas.Muestra(Formas.Validar, DialogResult.Yes, DialogResult.OK)
         Assert.InRange(Formas.Validar.pbsites.Value, 1, 99)
 
-        ' A model that fails validation lists the messages and runs nothing. (The same dialog
-        ' runs each time it is shown, as from the main screen.)
+        ' A model that fails validation lists the messages, runs nothing and waits to be closed.
+        ' (The same dialog runs each time it is shown, as from the main screen.)
         File.WriteAllText(Path.Combine(carpeta, "mal.dat"), Modelo.Replace("LAMBDA", "0.002").Replace("0.0,0.01,1000.0,gal", "6.0,0.01,1000.0,gal"))
         hm = Abre(Path.Combine(carpeta, "mal.dat"))
-        Formas.Validar.ShowDialog()
+        Respuestas.Durante(Sub() Formas.Validar.ShowDialog(), DialogResult.Cancel)
         Dim lineas As String() = Formas.Validar.ListLog.Items.Cast(Of String).ToArray
         Formas.Validar.Dispose()
         Assert.Contains(lineas, Function(l) l.StartsWith("Period 6 is not valid"))
@@ -196,13 +151,14 @@ Empty
 
         ' Save as typed in F_Salvar's box: bitmap, Surfer grid, and XYZ for each time frame.
         Dim guarda = Sub(nombre As String, formato As String)
-                         Salvar = Sub(s)
-                                      s.txtArchivo.Text = Path.Combine(carpeta, nombre & "." & formato)
-                                      s.optSurfer.Checked = formato = "grd"
-                                      s.optXYZ.Checked = formato = "xyz"
-                                      s.cmdOK.PerformClick()
-                                  End Sub
-                         f.cmdSave.PerformClick()
+                         Dim salvar As Action(Of Form) = Sub(d)
+                                                             Dim s As CRISIS2012.F_Salvar = CType(d, CRISIS2012.F_Salvar)
+                                                             s.txtArchivo.Text = Path.Combine(carpeta, nombre & "." & formato)
+                                                             s.optSurfer.Checked = formato = "grd"
+                                                             s.optXYZ.Checked = formato = "xyz"
+                                                             s.cmdOK.PerformClick()
+                                                         End Sub
+                         Respuestas.Durante(AddressOf f.cmdSave.PerformClick, salvar)
                      End Sub
         guarda("m", "bmp") : guarda("m", "grd") : guarda("m50", "xyz")
         f.ComboTF.SelectedIndex = 1
@@ -224,12 +180,13 @@ Empty
     Public Sub BingMapsSaveWritesQuadkeyTilesOfOneLevelOverTheGridInTheMapColours()
         Dim f As CRISIS2012.frmPeligro = Peligro("teselas")
         f.chkSources.Checked = False   ' the area source's fill would tint the map
-        Salvar = Sub(s)
-                     s.txtArchivo.Text = Path.Combine(carpeta, "t")
-                     s.optBing.Checked = True
-                     s.cmdOK.PerformClick()
-                 End Sub
-        f.cmdSave.PerformClick()
+        Dim salvar As Action(Of Form) = Sub(d)
+                                             Dim s As CRISIS2012.F_Salvar = CType(d, CRISIS2012.F_Salvar)
+                                             s.txtArchivo.Text = Path.Combine(carpeta, "t")
+                                             s.optBing.Checked = True
+                                             s.cmdOK.PerformClick()
+                                         End Sub
+        Respuestas.Durante(AddressOf f.cmdSave.PerformClick, salvar)
         Dim q As Drawing.Point = Mapa(f).LogToPix(-100.75, 17.75)
         Dim pantalla As Drawing.Color = DirectCast(f.picMap.Image, Drawing.Bitmap).GetPixel(q.X, q.Y)
         f.Close()
@@ -283,8 +240,7 @@ Empty
         Assert.Equal(17.5, CDbl(f.txtY.Text))
         ' The automatic colour scale spans the chart's cells.
         Assert.InRange(CDbl(f.txtPmax.Text), 0.001, 0.1)
-        Archivos.Enqueue(Path.Combine(carpeta, "sitio.des"))
-        f.cmdSave.PerformClick()
+        Respuestas.Durante(AddressOf f.cmdSave.PerformClick, Path.Combine(carpeta, "sitio.des"))
         f.Close()
         Dim des() As String = File.ReadAllLines(Path.Combine(carpeta, "sitio.des"))
         Assert.Contains("Site:  -100.5000      17.5000", des)
@@ -300,16 +256,17 @@ Empty
         f.OpenDial.InitialDirectory = carpeta
         f.SaveDial.InitialDirectory = carpeta
         f.Show()
-        Archivos.Enqueue(a) : Archivos.Enqueue(b) : Archivos.Enqueue(ltc) : Archivos.Enqueue(ltc)
-        f.PegarToolStripButton.PerformClick()
-        f.PegarToolStripButton.PerformClick()
+        Respuestas.Durante(Sub()
+                               f.PegarToolStripButton.PerformClick()
+                               f.PegarToolStripButton.PerformClick()
+                           End Sub, a, b)
         f.DataGridView1.CurrentCell = f.DataGridView1.Item("Weight", 1)
         f.DataGridView1.Item("Weight", 1).Value = 3
-        f.GuardarToolStripButton.PerformClick()
+        Respuestas.Durante(AddressOf f.GuardarToolStripButton.PerformClick, ltc)
         Assert.Equal({a & " , 1", b & " , 3"}, File.ReadAllLines(ltc))
-        f.NuevoToolStripButton.PerformClick()
+        Respuestas.Durante(AddressOf f.NuevoToolStripButton.PerformClick, DialogResult.Yes)
         Assert.Equal(0, f.DataGridView1.RowCount)
-        f.AbrirToolStripButton.PerformClick()
+        Respuestas.Durante(AddressOf f.AbrirToolStripButton.PerformClick, ltc)
         Assert.Equal("0.750", f.DataGridView1.Item("Probability", 1).Value)
         f.RunToolStripButton.PerformClick()
         f.Close()

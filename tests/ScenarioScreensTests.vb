@@ -40,31 +40,6 @@ Public Class ScenarioScreensTests
         Return f.GetType.GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
     End Function
 
-    ''' <summary>Runs a handler answering each modal dialog it opens with OK (Save in a file dialog).</summary>
-    Private Shared Sub ConDialogos(ByVal handler As Action)
-        Using reloj As New Timer With {.Interval = 50}
-            AddHandler reloj.Tick, Sub()
-                                       For Each d As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                           If d.Modal AndAlso d.Visible AndAlso d.DialogResult = DialogResult.None Then
-                                               Dim b As Button = Botones(d).FirstOrDefault(Function(x) x.Text.Replace("&", "") = "Save")
-                                               If b Is Nothing Then d.DialogResult = DialogResult.OK Else b.PerformClick()
-                                           End If
-                                       Next
-                                   End Sub
-            reloj.Start()
-            handler()
-        End Using
-    End Sub
-
-    Private Shared Iterator Function Botones(ByVal c As Control) As IEnumerable(Of Button)
-        For Each h As Control In c.Controls
-            If TypeOf h Is Button Then Yield CType(h, Button)
-            For Each b As Button In Botones(h)
-                Yield b
-            Next
-        Next
-    End Function
-
     ''' <summary>Number of scenarios in an AME file and the sum of their frequencies.</summary>
     Private Shared Function LeeAME(ByVal archivo As String) As Tuple(Of Integer, Double)
         Dim ame As IAME = AMEFactory.getAME(archivo)
@@ -91,7 +66,7 @@ Public Class ScenarioScreensTests
         Using f As New frmCAPRA
             f.txtMmin.Text = "5" : f.txtNM.Text = "4" : f.txtTamMin.Text = "500"
             f.txtAME.Text = Path.Combine(carpeta, "m.AME")
-            ConDialogos(Sub() f.EQSingleModel(Nothing, EventArgs.Empty))
+            Respuestas.Durante(Sub() f.EQSingleModel(Nothing, EventArgs.Empty), DialogResult.OK, DialogResult.OK, DialogResult.OK)
             Dim r As Tuple(Of Integer, Double) = LeeAME(f.txtAME.Text)
             Assert.Equal(8, r.Item1)
             Assert.Equal(1.0, r.Item2, 6)
@@ -99,10 +74,10 @@ Public Class ScenarioScreensTests
             Assert.True(File.Exists(Path.ChangeExtension(dat, ".shp")))
 
             f.listDataFiles.Items.AddRange({dat & ", 0.75", dat & ", 0.75"})
-            ConDialogos(Sub() Llama(f, "CalcularAMELogicTree", Nothing, EventArgs.Empty))
+            Respuestas.Durante(Sub() Llama(f, "CalcularAMELogicTree", Nothing, EventArgs.Empty), DialogResult.OK)
             Assert.False(File.Exists(Path.Combine(carpeta, "m_Part 1.ame")))
             f.listDataFiles.Items(1) = dat & ", 0.25"
-            ConDialogos(Sub() Llama(f, "CalcularAMELogicTree", Nothing, EventArgs.Empty))
+            Respuestas.Durante(Sub() Llama(f, "CalcularAMELogicTree", Nothing, EventArgs.Empty), DialogResult.OK, DialogResult.OK)
             Assert.Equal(0.75, LeeAME(Path.Combine(carpeta, "m_Part 1.ame")).Item2, 6)
             Assert.Equal(0.25, LeeAME(Path.Combine(carpeta, "m_Part 2.ame")).Item2, 6)
 
@@ -111,10 +86,10 @@ Public Class ScenarioScreensTests
             Llama(f, "Locate", Nothing, EventArgs.Empty)
             Assert.Equal("7.500", f.txtMag.Text)
             f.txtMag.Text = "8"
-            ConDialogos(Sub() f.EQSingleScenario(Nothing, EventArgs.Empty))
+            Respuestas.Durante(Sub() f.EQSingleScenario(Nothing, EventArgs.Empty), DialogResult.OK, DialogResult.OK)
             Assert.False(File.Exists(f.txtAME.Text))
             f.txtMag.Text = "6.5"
-            ConDialogos(Sub() f.EQSingleScenario(Nothing, EventArgs.Empty))
+            Respuestas.Durante(Sub() f.EQSingleScenario(Nothing, EventArgs.Empty), DialogResult.OK, DialogResult.OK, DialogResult.OK)
             Assert.Equal(1, LeeAME(f.txtAME.Text).Item1)
         End Using
     End Sub
@@ -130,7 +105,7 @@ Public Class ScenarioScreensTests
             f.txtX.Text = "-100.5" : f.txtY.Text = "17.5"
             Llama(f, "CalculaEventSet", Nothing, Nothing)
             f.dialSave.FileName = Path.Combine(carpeta, "e.evs")
-            ConDialogos(Sub() Llama(f, "cmdSave_Click", Nothing, EventArgs.Empty))
+            Respuestas.Durante(Sub() Llama(f, "cmdSave_Click", Nothing, EventArgs.Empty), f.dialSave.FileName)
             Dim filas = File.ReadAllLines(f.dialSave.FileName).Select(Function(l) l.Split(","c).Select(Function(c) Double.Parse(c, Globalization.CultureInfo.InvariantCulture)).ToArray()).ToArray()
             Assert.NotEmpty(filas)
             For Each foco In filas.GroupBy(Function(c) c(0) & " " & c(1))
@@ -148,7 +123,7 @@ Public Class ScenarioScreensTests
     <Fact>
     Public Sub GMPECurvePointsAreTheModelMedian()
         Using f As New frmGMPE
-            ConDialogos(Sub() f.Inicia())
+            Respuestas.Durante(AddressOf f.Inicia, DialogResult.OK)
             f.ComboDistance.SelectedItem = "Rrup"
             f.optCurve.Checked = True
             Dim c As Curva = CType(GetType(frmGMPE).GetField("G_PicAtt", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), MiniGRAPH).Curve(1)
