@@ -121,11 +121,14 @@ Public Class InputScreensTests
         Assert.Equal({"1", "0", "1"}, {CStr(valores("Soil type")), CStr(valores("Sigma truncation")), CStr(valores("Units coefficient"))})
         GuardaYAbre()
         Assert.Equal("SEA99", CType(HM.AttMod(2), IOuterAttenuationModel).UserName)
+        ' Deleting the first model renumbers the source that uses the second.
+        HM.Reg(1).SetImo(0, 2)
         Using f As New frmatte
             f.Show()
-            f.comboAvailable.SelectedIndex = 1
+            f.comboAvailable.SelectedIndex = 0
             f.cmdDeleteModel.PerformClick()
             Assert.Equal(1, HM.NumAttModels)
+            Assert.Equal(1S, HM.Reg(1).Imo(0))
         End Using
     End Sub
 
