@@ -7,7 +7,7 @@ Imports Xunit
 
 ''' <summary>Runs of the minimal model of jobs.md 9.1 and what is computed from their results.</summary>
 Public Class ComputationTests
-    Implements IDisposable
+    Inherits CarpetaDePrueba
 
     ' examples/minimal.dat: one 1° x 1° area source at 50 km depth, truncated G-R (lambda0 1, beta 2, M 5 to 7.5),
     ' DGarcia05, PGA levels 1..1000 gal, a 3 x 3 grid from (-100.5, 17.5) with 0.5° steps.
@@ -16,22 +16,6 @@ Public Class ComputationTests
     ' at the source centre.
     Private Const Nivel As Integer = 19
     Private Shared ReadOnly Centro As New PointType(-100.5, 17.5, 0)
-
-    Private Shared Function Escribe(ByVal carpeta As String, ByVal nombre As String) As String
-        Dim dat As String = Path.Combine(carpeta, nombre & ".dat")
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "minimal.dat"), dat, True)
-        Return dat
-    End Function
-
-    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "ComputationTests_" & Guid.NewGuid.ToString("N"))
-
-    Public Sub New()
-        Directory.CreateDirectory(carpeta)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(carpeta, True)
-    End Sub
 
     Private Shared Function Corre(ByVal dat As String) As HazardModel
         Dim hm As New HazardModel
@@ -49,7 +33,7 @@ Public Class ComputationTests
 
     <Fact>
     Public Sub RunRatesAgreeWithTheSourceIntegratedIndependently()
-        Dim hm As HazardModel = Corre(Escribe(carpeta, "m"))
+        Dim hm As HazardModel = Corre(Ejemplo("m.dat"))
         Assert.True(New FileInfo(hm.DataFileWithoutExtension & ".res").Length > 0)
         Assert.Equal(9L * 20 * 4, New FileInfo(hm.DataFileWithoutExtension & ".b1").Length)
 
@@ -84,7 +68,7 @@ Public Class ComputationTests
 
     <Fact>
     Public Sub IntensityForFixedProbabilityInvertsTheProbabilityAndMatchesTheMap()
-        Dim hm As HazardModel = Corre(Escribe(carpeta, "m"))
+        Dim hm As HazardModel = Corre(Ejemplo("m.dat"))
         Dim nbin As Integer
         Dim a As Double = hm.GetIntensityForFixedProbability(Centro, 0.05, 1, 1, nbin)
         Assert.Equal(0, nbin)
@@ -95,7 +79,7 @@ Public Class ComputationTests
 
     <Fact>
     Public Sub DeaggregationCellsAddUpToTheSiteRate()
-        Dim hm As HazardModel = Corre(Escribe(carpeta, "m"))
+        Dim hm As HazardModel = Corre(Ejemplo("m.dat"))
         Dim avance As Double = 0
         AddHandler hm.DisRegionIsFinished, Sub(p As Double) avance = p
         Dim des As String = hm.DataFileWithoutExtension & ".des"

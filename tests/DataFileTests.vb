@@ -4,21 +4,10 @@ Imports Crisis2008.GeneralClasses
 Imports Xunit
 
 Public Class DataFileTests
-    Implements IDisposable
-
-    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "crisis-dat-" & Guid.NewGuid.ToString("N"))
-
-    Public Sub New()
-        Directory.CreateDirectory(carpeta)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(carpeta, True)
-    End Sub
+    Inherits CarpetaDePrueba
 
     Private Function Lee2007() As HazardModel
-        Dim archivo As String = Path.Combine(carpeta, "m2007.dat")
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "minimal.dat"), archivo, True)
+        Dim archivo As String = Ejemplo("m2007.dat")
         Dim hm As New HazardModel
         Assert.Equal(0, UBound(hm.ReadDataFile(archivo)))
         Return hm

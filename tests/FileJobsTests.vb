@@ -8,7 +8,7 @@ Imports Xunit
 ''' <summary>The File and Help jobs of frmBas, run through its menu items as a user clicks them.</summary>
 <Collection("frmBas")>
 Public Class FileJobsTests
-    Implements IDisposable
+    Inherits CarpetaDePrueba
 
     ''' <summary>CRISIS2007 model: an area and a fault source, two spectral ordinates.</summary>
     Private Const DosFuentes2007 As String =
@@ -20,11 +20,9 @@ Public Class FileJobsTests
         "Fault1" & vbCrLf & "1,1,1,True" & vbCrLf & "3" & vbCrLf & "-101.5,16.5,20" & vbCrLf & "-101.0,16.8,20" & vbCrLf &
         "-100.5,17.0,20" & vbCrLf & "0.5,2.2,0.0,7.8,0.0,0,5.0,7.8" & vbCrLf & "0" & vbCrLf & "Empty" & vbCrLf & "Empty" & vbCrLf
 
-    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "crisis-jobs-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly f As New frmBas
 
     Public Sub New()
-        Directory.CreateDirectory(carpeta)
         File.WriteAllText(Archivo("dos.dat"), DosFuentes2007)
         ' The dialogs start in the folder of the test files (Mono refuses a last folder that is gone).
         f.CMDialog1Open.InitialDirectory = carpeta
@@ -32,14 +30,10 @@ Public Class FileJobsTests
         Respuestas.Arranca(f)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         f.Hide()
-        Directory.Delete(carpeta, True)
+        MyBase.Dispose()
     End Sub
-
-    Private Function Archivo(ByVal nombre As String) As String
-        Return Path.Combine(carpeta, nombre)
-    End Function
 
     ''' <summary>Clicks a menu item of frmBas; r answers its dialogs (see Respuestas). Returns their captions.</summary>
     Private Function Menu(ByVal item As ToolStripMenuItem, ByVal ParamArray r() As Object) As List(Of String)

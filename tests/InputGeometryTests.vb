@@ -12,7 +12,7 @@ Imports Xunit
 ''' <summary>Input screens Maps, Grid of sites and Source Geometry, run on a model read from a file as a user opens it.</summary>
 <Collection("frmBas")>
 Public Class InputGeometryTests
-    Implements IDisposable
+    Inherits CarpetaDePrueba
 
     ''' <summary>CRISIS2007 model: an area and a fault source, a 3x3 grid.</summary>
     Private Const Modelo2007 As String =
@@ -23,22 +23,11 @@ Public Class InputGeometryTests
         "-99.5,17.0,20" & vbCrLf & "-99.0,17.5,20" & vbCrLf & "-98.5,18.0,20" & vbCrLf & "1.0,2.0,0.0,7.5,0.0,0,5.0,7.5" & vbCrLf & "0" & vbCrLf &
         "Empty" & vbCrLf & "Empty" & vbCrLf
 
-    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "crisis-input-" & Guid.NewGuid.ToString("N"))
-
     Public Sub New()
-        Directory.CreateDirectory(carpeta)
         File.WriteAllText(Archivo("m.dat"), Modelo2007)
         HM = New HazardModel
         Assert.Equal(0, UBound(HM.ReadDataFile(Archivo("m.dat"))))
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(carpeta, True)
-    End Sub
-
-    Private Function Archivo(ByVal nombre As String) As String
-        Return Path.Combine(carpeta, nombre)
-    End Function
 
     ''' <summary>File > Save As (DAT) and File > Open of the same file.</summary>
     Private Sub GuardaYAbre()

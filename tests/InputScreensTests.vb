@@ -14,19 +14,11 @@ Imports Xunit
 ''' </summary>
 <Collection("frmBas")>
 Public Class InputScreensTests
-    Implements IDisposable
-
-    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "crisis-screens-" & Guid.NewGuid.ToString("N"))
+    Inherits CarpetaDePrueba
 
     Public Sub New()
-        Directory.CreateDirectory(carpeta)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "minimal.dat"), Path.Combine(carpeta, "m.dat"), True)
         HM = New HazardModel
-        Assert.Equal(0, UBound(HM.ReadDataFile(Path.Combine(carpeta, "m.dat"))))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(carpeta, True)
+        Assert.Equal(0, UBound(HM.ReadDataFile(Ejemplo("m.dat"))))
     End Sub
 
     Private Sub GuardaYAbre()

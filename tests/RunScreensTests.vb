@@ -11,7 +11,7 @@ Imports Declaraciones = CRISIS2012.Declaraciones
 ''' </summary>
 <Collection("frmBas")>
 Public Class RunScreensTests
-    Implements IDisposable
+    Inherits CarpetaDePrueba
 
     ' Area source of 1° x 1° at 50 km (lambda0 0.002) and a fault at 20 km (lambda0 0.001),
     ' DGarcia05, PGA and T = 1 s from 0.01 gal, a 3 x 3 grid from (-101, 17) with 0.5° steps;
@@ -47,20 +47,11 @@ Fault1
 Empty
 Empty
 "
-    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "RunScreensTests_" & Guid.NewGuid.ToString("N"))
     Private ReadOnly Property Formas As CRISIS2012.My.MyProject.MyForms
         Get
             Return CRISIS2012.My.MyProject.Forms
         End Get
     End Property
-
-    Public Sub New()
-        Directory.CreateDirectory(carpeta)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(carpeta, True)
-    End Sub
 
     Private Function Escribe(ByVal nombre As String, Optional ByVal lambda As String = "0.002") As String
         Dim dat As String = Path.Combine(carpeta, nombre & ".dat")

@@ -11,7 +11,7 @@ Imports Xunit
 ''' <summary>The toolbar's scenario screens: CAPRA AME files, event set at a site, GMPE viewer (jobs J22 to J24).</summary>
 <Collection("frmBas")>
 Public Class ScenarioScreensTests
-    Implements IDisposable
+    Inherits CarpetaDePrueba
 
     ' The minimal model of jobs.md 9.1 (one 1° x 1° area source at 50 km, G-R with lambda0 = 1 from M 5
     ' to 7.5, DGarcia05 for PGA) with a 60 km integration distance.
@@ -21,19 +21,13 @@ Public Class ScenarioScreensTests
         "-101.0,17.0,50" & vbCrLf & "-100.0,17.0,50" & vbCrLf & "-100.0,18.0,50" & vbCrLf & "-101.0,18.0,50" & vbCrLf &
         "1.0,2.0,0.0,7.5,0.0,0,5.0,7.5" & vbCrLf & "0" & vbCrLf & "Empty" & vbCrLf & "Empty" & vbCrLf
 
-    Private ReadOnly carpeta As String = Path.Combine(Path.GetTempPath(), "crisis-scen-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly dat As String = Path.Combine(carpeta, "m.dat")
 
     Public Sub New()
-        Directory.CreateDirectory(carpeta)
         File.WriteAllText(dat, Modelo)
         HM = New HazardModel
         HM.SetDataFile(dat)
         Assert.Equal(0, UBound(HM.ReadDataFile(dat)))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(carpeta, True)
     End Sub
 
     Private Shared Function Llama(ByVal f As Object, ByVal metodo As String, ByVal ParamArray args() As Object) As Object
