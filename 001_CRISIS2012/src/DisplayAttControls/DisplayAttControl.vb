@@ -282,7 +282,7 @@ Namespace DisplayAttControls
 
             'permitir un punto, cuando se digita un simbolo punto por primera vez
             If buscar(Me.text_pp.Text, car) And car = "." Then
-                If buscar(Me.text_pp.Text, "E") Or buscar(Me.text_pp.Text, "e") Then
+                If buscar(Me.text_pp.Text, "E") And buscar(Me.text_pp.Text, "e") Then
                     e.Handled = False
                 Else
                     e.Handled = True
@@ -305,7 +305,7 @@ Namespace DisplayAttControls
 
 
             'permitir un exponente con el signo menos o mas despues de un numero
-            If buscar(Me.text_pp.Text, car) And (car = "E" Or car = "e") Then
+            If buscar(Me.text_pp.Text, "E") And buscar(Me.text_pp.Text, "e") And (car = "E" Or car = "e") Then
                 ' Text cannot be empty here, so Mid reads its last character. A lone '.' blocks
                 ' the exponent, while '1.' accepts it and gives '1.E'.
                 If Convert.ToChar(Mid(Me.text_pp.Text, Me.text_pp.Text.Length, 1)) = "." And Me.text_pp.Text.Length < 2 Then
@@ -317,9 +317,8 @@ Namespace DisplayAttControls
             End If
 
             'permitir un signo + o - despues del exponente
-            If buscar(Me.text_pp.Text, car) And (car = "+" Or car = "-") Then
-                ' A sign is accepted only right after E or e, for example '2E' + '-' gives '2E-',
-                ' and only if that sign is not already in the text.
+            If (car = "+" Or car = "-") Then
+                ' A sign is accepted only right after E or e, for example '2E' + '-' gives '2E-'.
                 If Convert.ToChar(Mid(Me.text_pp.Text, Me.text_pp.Text.Length, 1)) = "E" Or _
                 Convert.ToChar(Mid(Me.text_pp.Text, Me.text_pp.Text.Length, 1)) = "e" Then
                     e.Handled = False
