@@ -183,7 +183,7 @@ Namespace DisplayAttControls
                         If current_hor + Parameters(i).size.Width > VisibleWidth Then
                             current_hor = factor_escala
                             current_vert = current_vert + numradiobuttons + factor_escala
-                            maxrange_vert = maxrange_vert + numradiobuttons
+                            maxrange_vert = maxrange_vert + numradiobuttons + factor_escala
                         End If
                         Parameters(i).Location = New Point(current_hor, current_vert)
                         Parameters(i).size = New Size(Parameters(i).size.Width, numradiobuttons)
