@@ -45,7 +45,6 @@ Friend Class F_Salvar
 
     Private Sub Text1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtArchivo.DoubleClick
         Dim Result As DialogResult
-        Dim Path As String
 
         DialSave.CheckPathExists = True
         If optBMP.Checked = True Then
@@ -66,11 +65,10 @@ Friend Class F_Salvar
         Else
             txtArchivo.Text = DialSave.FileName
             'verifica el nombre del archivo sin la extensión ni el path y se guarda en mvarFileName
-            Path = System.IO.Path.GetDirectoryName(txtArchivo.Text)
-            mvarFileName = VB.Replace(txtArchivo.Text, Path + "\", "")
+            mvarFileName = System.IO.Path.GetFileName(txtArchivo.Text)
             ' DefaultExt was set above from the chosen format, so removing it leaves the bare file
             ' name without path or extension.
-            mvarFileName = VB.Replace(mvarFileName, "." + DialSave.DefaultExt, "")
+            mvarFileName = VB.Replace(mvarFileName, "." + DialSave.DefaultExt, "", , , VB.CompareMethod.Text)
         End If
 
     End Sub
