@@ -90,7 +90,7 @@ Partial Friend Class Frminte
 
     Private Sub ValidatingNa(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles TxtNA.Validating
         Dim Cancel As Boolean = eventArgs.Cancel
-        If CInt(TxtNA.Text) < 2 Then
+        If Not IsNumeric(TxtNA.Text) OrElse CInt(TxtNA.Text) < 2 Then
             MsgBox("The number of points must be at least 2", MsgBoxStyle.Critical)
             Cancel = True
         Else
@@ -112,6 +112,7 @@ Partial Friend Class Frminte
             Exit Sub
         End If
         If NuevoNT = ViejoNT Then Exit Sub
+        If ViejoNT > 0 Then HM.SetOspec(OrdActiva, TxtAO.Text, TxtAU.Text, txtT.Text)
         If NuevoNT > ViejoNT Then
             ' New ordinates take the last existing ordinate's limits and period as starting
             ' values.
