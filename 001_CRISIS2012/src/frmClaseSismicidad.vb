@@ -43,7 +43,7 @@ Public Class frmClaseSismicidad
       AllowedGeomChoices.Clear()
       For ir As Integer = 0 To Reg.Npolate
         modeloAtt = Reg.Imo(ir)
-        If modeloAtt > 0 Then AllowedGeomChoices = DirectCast(Atmods(modeloAtt), IOuterAttenuationModel).CheckCoherencyGeometrySeismicityAttenuation(sourceTyp, seism, True)
+        If modeloAtt > 0 Then AllowedGeomChoices.AddRange(DirectCast(Atmods(modeloAtt), IOuterAttenuationModel).CheckCoherencyGeometrySeismicityAttenuation(sourceTyp, seism, True))
       Next
       Dim rad As New RadioButton
       rad.Name = aSeismicClass.Key.ToString
@@ -77,7 +77,7 @@ Public Class frmClaseSismicidad
     For Each ctrl As Control In Me.Controls
       If TypeOf ctrl Is RadioButton Then
         Dim myrad As RadioButton = DirectCast(ctrl, RadioButton)
-        If myrad.Checked Then selectedClass = myrad.Text
+        If myrad.Checked Then selectedClass = myrad.Name
       End If
     Next
     Me.DialogResult = System.Windows.Forms.DialogResult.OK
