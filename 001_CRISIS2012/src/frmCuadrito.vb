@@ -1,7 +1,10 @@
 Public Class frmCuadrito
 
+  Private pAncla As Nullable(Of Point)
+
   Private Sub frmCuadrito_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
-    Dim pclient As Point = Me.Location
+    If Not pAncla.HasValue Then pAncla = Me.Location
+    Dim pclient As Point = pAncla.Value
     Dim psc As Point = Me.PointToScreen(e.Location)
     Dim off As New Point
     ' Using the smaller coordinate as the corner keeps the size positive when the cursor moves up
