@@ -56,7 +56,9 @@ Friend Class frmDS
             MsgBox(Crisis2008.Text.Text.ConvierteArrayListEnCadena(lErrConf), MsgBoxStyle.Critical, "Region " & regActiva.ToString)
         End If
 
+        Dim oldImage As Image = Me.picImage.Image
         Me.picImage.Image = BM
+        If oldImage IsNot Nothing AndAlso oldImage IsNot BM Then oldImage.Dispose()
         G.DrawImage(BM, 0, 0)
         G.Dispose()
         ' This lets the picture and grid repaint before the caller continues.
