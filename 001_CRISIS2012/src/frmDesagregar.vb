@@ -565,6 +565,9 @@ Partial Public Class frmDesagregar
             ' and scale are not redrawn.
             mLog = HM.WriteDissagregatedHazardJPG(SelectedSite, RPTMP, INTLOC, optRP.Checked, SelectedPeriod, SelectedTimeFrame, SelectedEpsilon, CType(txtMmin.Text, Double), CType(txtMmax.Text, Double), CType(NumMag.Value, Integer), CType(txtRmin.Text, Double), CType(txtRmax.Text, Double), CType(NumDist.Value, Integer), normFactor, picGra.Width, picGra.Height, ColorStructure.DefaultStructure(255), picGra.Height \ 2, picGra.Height, chkAutoScale.Checked, PMINPLOT, PMAXPLOT, G_PicGra, "", DialSave.FileName)
             ProgressBar1.Value = 100
+            If mLog.Count > 0 Then
+                MsgBox(Crisis2008.Text.Text.ConvierteArrayListEnCadena(mLog), MsgBoxStyle.Critical, "Impossible to save disaggregation")
+            End If
         End If
     End Sub
 
