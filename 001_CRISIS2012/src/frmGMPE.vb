@@ -125,6 +125,12 @@ Public Class frmGMPE
         End If
 
 
+        If Not IsNumeric(txtPercentile.Text) OrElse Not IsNumeric(txtDepth.Text) OrElse
+            (Not optMag.Checked AndAlso Not IsNumeric(txtMag.Text)) Then
+            MsgBox("Magnitude, percentile and depth must be numbers", MsgBoxStyle.Exclamation, "Drawing attenuation models")
+            Exit Sub
+        End If
+
         If optSpectrum.Checked Then
             DibujaEspectro()
         End If
