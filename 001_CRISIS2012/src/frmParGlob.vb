@@ -8,16 +8,16 @@ Friend Class frmParGlob
         Dim i, j As Integer
         Dim Rcat, Rcar, FacMin As Double
 
-        ' Val turns non-numeric text into 0, which the positivity check then rejects.
-        Rcat = Val(TxtRMAX.Text)
+        ' Text that is not a number leaves 0, which the positivity check then rejects.
+        If IsNumeric(TxtRMAX.Text) Then Rcat = CDbl(TxtRMAX.Text)
         If Rcat <= 0.0# Then
             SavevarArray.Add("Maximum integration distance must be positive")
         End If
-        FacMin = Val(txtFacMin.Text)
+        If IsNumeric(txtFacMin.Text) Then FacMin = CDbl(txtFacMin.Text)
         If FacMin <= 0.0# Then
             SavevarArray.Add("Minimum ratio must be positive")
         End If
-        Rcar = Val(txtRmin.Text)
+        If IsNumeric(txtRmin.Text) Then Rcar = CDbl(txtRmin.Text)
         If Rcar <= 0.0# Then
             SavevarArray.Add("Minimum triangle size must be positive")
         End If
@@ -41,16 +41,16 @@ Friend Class frmParGlob
 
         If SavevarArray.Count = 0 Then
 
-            Declaraciones.HM.MaximumIntegrationDistance = CDbl(TxtRMAX.Text)
-            Declaraciones.HM.DistanceSizeRatio = CDbl(txtFacMin.Text)
-            Declaraciones.HM.MinimumTriangleSize = CDbl(txtRmin.Text)
+            Declaraciones.HM.MaximumIntegrationDistance = Rcat
+            Declaraciones.HM.DistanceSizeRatio = FacMin
+            Declaraciones.HM.MinimumTriangleSize = Rcar
             Declaraciones.HM.TimeFrames = sngTF
             Declaraciones.HM.MapReturnPeriods = PReturn
             Me.Close()
         Else
             MsgBox(Crisis2008.Text.Text.ConvierteArrayListEnCadena(SavevarArray), MsgBoxStyle.Critical, "Invalid values")
         End If
-        cargando = True
+        cargando = False
 
     End Sub
 
