@@ -7,11 +7,11 @@ Public Class frmRuptureParameters
     Public cancelo As Boolean = False
     ''' <summary>
     ''' Must be called before the form loads, because Load fills the list from ruptureType; it also
-    ''' clears a cancel flag left by earlier use.
+    ''' sets the cancel flag, which only Select clears.
     ''' </summary>
     Public Sub Initialize(ByVal rupType As Crisis2008.Enumeraciones.Enumeraciones.TipoRuptura)
         Me.ruptureType = rupType
-        Me.cancelo = False
+        Me.cancelo = True
     End Sub
 
     Private Sub OK(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
