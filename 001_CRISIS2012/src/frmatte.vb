@@ -399,13 +399,13 @@ Friend Class frmatte
 
     Private Sub InsertRow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InsertRow.Click
         ' The new row goes just below the current row, and lblNV follows the new count.
-        Grid.Rows.Insert(Grid.CurrentRow.Index + 1)
+        If Grid.CurrentRow IsNot Nothing Then Grid.Rows.Insert(Grid.CurrentRow.Index + 1)
         Me.lblNV.Text = CStr(Grid.RowCount)
     End Sub
 
     Private Sub DeleteRow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteRow.Click
         ' At least one row always remains.
-        If Grid.RowCount = 1 Then Exit Sub
+        If Grid.RowCount = 1 OrElse Grid.CurrentRow Is Nothing Then Exit Sub
         Grid.Rows.Remove(Grid.CurrentRow)
         Me.lblNV.Text = CStr(Grid.RowCount)
     End Sub
