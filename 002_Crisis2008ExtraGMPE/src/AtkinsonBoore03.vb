@@ -434,6 +434,7 @@ Public Class AtkinsonBoore03
         MW_ = hypocenter.Magnitud
         R = hypocenter.GetDistance(Site, DistanceType)
         h_ = hypocenter.GetProf(Site)
+        R = Math.Sqrt(R ^ 2 + h_ ^ 2)
 
         imodFault_ = 0
         imodSlab_ = 0
@@ -607,6 +608,7 @@ Public Class AtkinsonBoore03
         R = hypocenter.GetDistance(Site, DistanceType)
         ' Here G holds the depth, not a frequency, and it gets the same 100 cap as h_.
         G = hypocenter.GetProf(Site)
+        R = Math.Sqrt(R ^ 2 + G ^ 2)
 
         imodFault_ = 0
         imodSlab_ = 0
