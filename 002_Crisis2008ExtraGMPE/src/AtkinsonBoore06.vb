@@ -338,7 +338,7 @@ Public Class AtkinsonBoore06
         c6(4, 1) = -2.99
         c6(5, 0) = -3.39
         c6(5, 1) = -3.04
-        c6(6, 0) = 2.97
+        c6(6, 0) = -2.97
         c6(6, 1) = -2.88
         c6(7, 0) = -2.49
         c6(7, 1) = -2.53
@@ -738,7 +738,7 @@ Public Class AtkinsonBoore06
 
     ''' <summary>
     ''' The range properties only report validity limits. getAccelerationIndexedPeriod does not
-    ''' clamp magnitude or distance to them.
+    ''' clamp magnitude to them, and applies MinimumValidDistance only inside the Z1 and Z3 log terms.
     ''' </summary>
     Public ReadOnly Property MinimumValidDistance() As Double Implements NewAttenuation.AttenuationInterfaces.IAttenuationModel.MinimumValidDistance
         Get
@@ -828,10 +828,10 @@ Public Class AtkinsonBoore06
 
         ' Near-source term. With Rjb = 5, log10(10 / 5) = 0.301. For Rjb of 10 or more, Max
         ' clamps it to 0.
-        Z1 = Max(Log((Rh1 / Rjb), 10), 0.0)
+        Z1 = Max(Log((Rh1 / Max(Rjb, MinimumValidDistance)), 10), 0.0)
         ' With Rjb = 30, Z3 = log10(30) = 1.477. For Rjb of 70 or more it stays at log10(70) =
         ' 1.845.
-        Z3 = Min(Log(Rjb, 10), Log(Rh2, 10))
+        Z3 = Min(Log(Max(Rjb, MinimumValidDistance), 10), Log(Rh2, 10))
         ' Far-distance term. With Rjb = 280, Z4 = log10(2) = 0.301. For Rjb up to 140 it is 0.
         Z4 = Max(Log(Rjb / Rh3, 10), 0.0)
         Vsb = 180.0
@@ -848,8 +848,8 @@ Public Class AtkinsonBoore06
             perioddep = (b1(I) - b2(I)) * Log((Vs30 / Vo)) / Log((Vsb / Vo)) + b2(I)
         ElseIf Vs30 > Vo And Vs30 <= Vhyp Then
             ' For Vs30 = 525, the ratio Log(525 / 760) / Log(300 / 760) = -0.370 / -0.930 =
-            ' 0.398. With I = 1, b2 = -0.144 and perioddep = 0.398 * -0.144 - 0.144 = -0.201.
-            perioddep = b2(I) * Log(Vs30 / Vhyp) / Log(Vo / Vhyp) + b2(I)
+            ' 0.398. With I = 1, b2 = -0.144 and perioddep = 0.398 * -0.144 = -0.057.
+            perioddep = b2(I) * Log(Vs30 / Vhyp) / Log(Vo / Vhyp)
         ElseIf Vs30 > Vhyp Then
             perioddep = 0.0
         End If
@@ -865,22 +865,22 @@ Public Class AtkinsonBoore06
         If (paramsoiltype = 0) Then
             Rhyp = 0.0
         Else
-            Rhyp = c1(1, 1) + c2(1, 1) * mw + c3(1, 1) * mw ^ 2 + (c4(1, 1) + c5(1, 1) * mw) * Z3 + (c6(1, 1) + c7(1, 1) * mw) * Z4 + (c8(1, 1) + c9(1, 1) * mw) * Z1 + c10(1, 1) * Rjb
+            Rhyp = 10 ^ (c1(1, 1) + c2(1, 1) * mw + c3(1, 1) * mw ^ 2 + (c4(1, 1) + c5(1, 1) * mw) * Z3 + (c6(1, 1) + c7(1, 1) * mw) * Z4 + (c8(1, 1) + c9(1, 1) * mw) * Z1 + c10(1, 1) * Rjb)
         End If
 
-        ' Hard rock gets no site term. For the other codes, F2 = blin * ln(Vs30 / 760) +
-        ' perioddep * ln(x). Log(Exp(v)) returns v for finite v.
+        ' Hard rock gets no site term. For the other codes, F2 = log10(exp(blin * ln(Vs30 / 760) +
+        ' perioddep * ln(x))). Log10(Exp(v)) returns v / ln 10 for finite v.
         If (paramsoiltype = 0) Then
             F2 = 0.0
         Else
             ' When Rhyp is 60 or less, the second factor is fixed at ln(0.6) = -0.511. Above
             ' 60 it becomes ln(Rhyp / 100), which is positive once Rhyp exceeds 100.
             If (Rhyp <= 60) Then
-                ' For code 1 (Vs30 = 1880) and I = 1: F2 = -0.361 * ln(2.474) + 0 = -0.361 *
-                ' 0.906 = -0.327.
-                F2 = Log(Exp(blin(I) * Log(Vs30 / Vhyp) + perioddep * Log((0.6))))
+                ' For code 1 (Vs30 = 1880) and I = 1: F2 = log10(exp(-0.361 * ln(2.474) + 0)) =
+                ' -0.327 / 2.303 = -0.142.
+                F2 = Log10(Exp(blin(I) * Log(Vs30 / Vhyp) + perioddep * Log((0.6))))
             Else
-                F2 = Log(Exp(blin(I) * Log(Vs30 / Vhyp) + perioddep * Log((Rhyp / 100))))
+                F2 = Log10(Exp(blin(I) * Log(Vs30 / Vhyp) + perioddep * Log((Rhyp / 100))))
             End If
         End If
 
