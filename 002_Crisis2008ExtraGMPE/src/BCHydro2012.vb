@@ -544,7 +544,7 @@ Public Class BCHydro2012
     mechanism = CInt(Me.Parameter("Fault Mechanism").Value)
 
     ' Any mechanism value other than 1 is handled as interface. F_SS = 1 also turns on the depth
-    ' term q11*(Ztor - 60) and the q10 and q14 terms.
+    ' term q11*(min(Ztor, 120) - 60) and the q10 and q14 terms.
     If mechanism = 1 Then 'intraslab
       F_SS = 1
     Else
@@ -583,7 +583,7 @@ Public Class BCHydro2012
     End If
 
     'depth term
-    Fd = q11(I) * (Ztor - 60) * F_SS
+    Fd = q11(I) * (Math.Min(Ztor, 120.0) - 60) * F_SS
 
     'forearc/backarc term
     If F_SS = 1 Then
