@@ -1105,7 +1105,7 @@ Public Class BooreAtkinson08
             ' I=1 and vs30=250: ratio = ln(250/300)/ln(0.6) = 0.3569, so -0.50*0.3569 - 0.14 =
             ' -0.3185.
             medfnl1 = (b1(I) - b2(I)) * (Math.Log(vs30Value / vs30max) / Math.Log(vs30min / vs30max)) + b2(I)  '[-]
-        ElseIf (vs30Value > vs30max And vs30Value < medfnl1aux) Then
+        ElseIf (vs30Value >= vs30max And vs30Value < medfnl1aux) Then
             ' Example for I=1 and vs30=490: ln(490/760)/ln(300/760) = -0.4390/-0.9295 = 0.4722,
             ' times -0.14 gives -0.0661. The value tends to 0 as vs30 approaches 760.
             medfnl1 = b2(I) * (Math.Log(vs30Value / medfnl1aux) / Math.Log(vs30max / medfnl1aux))   '[-]
@@ -1113,7 +1113,7 @@ Public Class BooreAtkinson08
             medfnl1 = 0
         End If
         ' calculo de parametros del comportamiento Trilinear
-        aux2 = Math.Log(Ustress / Mstress)
+        aux2 = Math.Log(Mstress / Ustress)
         aux2t = medfnl1 * Math.Log(Mstress / pgaLow)
         kappa = (3 * aux2t - medfnl1 * aux2) / (aux2 ^ 2)
         etha = -(2 * aux2t - medfnl1 * aux2) / (aux2 ^ 3)
@@ -1124,7 +1124,7 @@ Public Class BooreAtkinson08
         If pga4nl <= Ustress Then
             medf1nl = medfnl1 * Math.Log(pgaLow / 0.1)
         ElseIf (pga4nl > Ustress And pga4nl < Mstress) Then
-            medf1nl = medfnl1 * Math.Log(pga4nl / 0.1) + _
+            medf1nl = medfnl1 * Math.Log(pgaLow / 0.1) + _
                       kappa * (Math.Log(pga4nl / Ustress)) ^ 2 + _
                       etha * (Math.Log(pga4nl / Ustress)) ^ 3
         Else
@@ -1187,8 +1187,8 @@ Public Class BooreAtkinson08
 
         ' This RM is set separately from the RM in getAccelerationIndexedPeriod, so changing
         ' either one does not change the other. Example with M = Mref and Rjb = 0: Rclin = 1.35,
-        ' so medc1 = -0.6605*ln(0.27) - 0.01151*(1.35 - 5) ≈ 0.8648 + 0.0420 = 0.907.
-        RM = 5.0
+        ' so medc1 = -0.6605*ln(1.35) - 0.01151*(1.35 - 1) ≈ -0.1982 - 0.0040 = -0.202.
+        RM = 1.0
         medc1 = (c1(j) + c2(j) * (m - Mref)) * Math.Log(Rclin / RM) + c3(j) * (Rclin - RM)
 
         ' This mapping must be kept identical to the one in getAccelerationIndexedPeriod.
