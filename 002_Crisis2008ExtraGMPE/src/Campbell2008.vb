@@ -847,7 +847,7 @@ Public Class Campbell2008
         End Select
 
         'Mean Value of Rock Motion in g
-        rx = Math.Exp(Pga_rock + f2 + f4 + F_HangRock + F_Z25Rock)
+        rx = Math.Exp(Pga_rock + f2 + f4 + F_HangRock + F_Z25Rock + (c10(1) + k2(1) * coefN) * Math.Log(1100 / k1(1)))
 
         'Mean value of Soil Motion in g
         Select Case Vs30
@@ -892,7 +892,7 @@ Public Class Campbell2008
                 ' at periods where k2 is 0.
                 b = k2(I) * rx * ((rx + coefC * (Vs30 / k1(I)) ^ coefN) ^ (-1.0) - (rx + coefC) ^ (-1.0))
                 ' rho(I) couples the period-I term to the rock one; rho(1) is 1.
-                phi = Math.Sqrt(snlin ^ 2.0 + lnYref ^ 2.0 + (b ^ 2.0) * (lnYref ^ 2.0) + 2.0 * b * rho(I) * snlin ^ 2.0 * lnYref ^ 2.0)
+                phi = Math.Sqrt(snlin ^ 2.0 + rho_tr1 ^ 2.0 + (b ^ 2.0) * (lnYref ^ 2.0) + 2.0 * b * rho(I) * snlin * lnYref)
                 ' Adds the between-event term tlny in quadrature.
                 sigma = Math.Sqrt(phi ^ 2.0 + tlny(I) ^ 2.0)
 
