@@ -967,7 +967,7 @@ Imports Crisis2008.NewAttenuation.AttenuationInterfaces
         Mw = hypocenter.Magnitud
 
         va = New VariableAleatoria(TipoDistribucion.LogNormal)
-        ' Both distances are needed. Rjb drives var and f5, and RRup is used only by the f2
+        ' Both distances are needed. RRup drives var and f5, and Rjb drives the f2
         ' gate.
         Rjb = hypocenter.GetDistance(Site, TipoDistancia.JyB)
         RRup = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
@@ -1045,21 +1045,21 @@ Imports Crisis2008.NewAttenuation.AttenuationInterfaces
         ' Soil-dependent saturation factor. Only its square enters var, so its sign has no
         ' effect.
         zeta = (c_5(I, k) + (c_6(I, k) * (A1 + A2)) + (c_7(I, k) * A3))
-        ' Squared effective distance: Rjb squared plus the square of the magnitude-dependent
-        ' saturation term. Example for row 1, horizontal, firm soil, Mw 6.5, Rjb 10: zeta is
+        ' Squared effective distance: RRup squared plus the square of the magnitude-dependent
+        ' saturation term. Example for row 1, horizontal, firm soil, Mw 6.5, RRup 10: zeta is
         ' 0.041 and exp(0.766*6.5 + 0.034*4) is about 166.5. That gives var of about 100 +
-        ' 46.6 = 146.6. var stays above zero even at Rjb 0 as long as zeta is not zero, which
+        ' 46.6 = 146.6. var stays above zero even at RRup 0 as long as zeta is not zero, which
         ' keeps the Log below defined.
-        var = Pow(Rjb, 2) + Pow(zeta, 2) * Pow(Exp(c_8(I, k) * Mw + c_9(I, k) * myY), 2)
+        var = Pow(RRup, 2) + Pow(zeta, 2) * Pow(Exp(c_8(I, k) * Mw + c_9(I, k) * myY), 2)
 
         f4 = (c_10(I, k) * Frv) + (c_11(I, k) * Fth)
         f3 = (c_12(I, k) * A1) + (c_13(I, k) * A2) + (c_14(I, k) * A3)
 
-        ' f2 is zero inside 5 km rupture distance. Beyond that, classes with A1+A2 = 1 give 1.
-        ' Firm rock at RRup 10 gives (5-10)/5 = -1. Firm soil, with all flags zero, gives 0 at
+        ' f2 is zero at 5 km Joyner-Boore distance and beyond. Inside that, it tapers linearly from
+        ' A1+A2+A3 at Rjb 0 to 0 at 5 km. Firm soil, with all flags zero, gives 0 at
         ' every distance.
-        If RRup >= 5 Then
-            f2 = (A1 + A2) + ((A3 * (5 - RRup)) / 5)
+        If Rjb < 5 Then
+            f2 = ((A1 + A2 + A3) * (5 - Rjb)) / 5
         Else
             f2 = 0
         End If
@@ -1073,13 +1073,13 @@ Imports Crisis2008.NewAttenuation.AttenuationInterfaces
             fHwM = 1
         End If
 
-        ' Ramps c_15 linearly from 0 at Rjb 0 to its full value at 8 km. Rjb 4 gives half of
+        ' Ramps c_15 linearly from 0 at RRup 0 to its full value at 8 km. RRup 4 gives half of
         ' c_15.
-        If (Rjb < 8) Then f5 = (c_15(I, k) * Rjb) / 8 Else f5 = (c_15(I, k))
+        If (RRup < 8) Then f5 = (c_15(I, k) * RRup) / 8 Else f5 = (c_15(I, k))
 
 
         ' y9 is zero whenever any factor is zero. That covers strike-slip or normal faulting
-        ' (Frv+Fth = 0), RRup under 5, and Mw under 5.5.
+        ' (Frv+Fth = 0), Rjb of 5 or more, and Mw under 5.5.
         y9 = f2 * f4 * fHwM * f5 * (Frv + Fth)
 
         ' c_4 times ln(sqrt(var)) is the distance term. Continuing the example with strike
@@ -1090,9 +1090,14 @@ Imports Crisis2008.NewAttenuation.AttenuationInterfaces
         ' A paramSD of 0 takes the spread from the PGA estimate. Any other value takes it from
         ' magnitude.
         If Me.paramSD = 0 Then
-            ' Reuses the f1, var, f4, f3 and y9 already computed for period I; only c_1 and
-            ' c_4 come from row 1.
-            x5 = pga(k, f1, var, f4, f3, y9)
+            ' The f1, var, f4, f3 and y9 terms are recomputed with row-1 coefficients, so the
+            ' estimate is PGA whatever the period.
+            Dim f1p As Double = (c_2(1, k) * Mw) + (c_3(1, k) * myY)
+            Dim varp As Double = Pow(RRup, 2) + Pow(c_5(1, k) + (c_6(1, k) * (A1 + A2)) + (c_7(1, k) * A3), 2) * Pow(Exp(c_8(1, k) * Mw + c_9(1, k) * myY), 2)
+            Dim f4p As Double = (c_10(1, k) * Frv) + (c_11(1, k) * Fth)
+            Dim f3p As Double = (c_12(1, k) * A1) + (c_13(1, k) * A2) + (c_14(1, k) * A3)
+            Dim y9p As Double = f2 * f4p * fHwM * ((c_15(1, k) * Min(RRup, 8)) / 8) * (Frv + Fth)
+            x5 = pga(k, f1p, varp, f4p, f3p, y9p)
             ' The three pieces join with no step. -0.132*ln(0.07) is about 0.351 and
             ' -0.132*ln(0.25) is about 0.183, so sigma moves smoothly from c_17+0.351 down to
             ' c_17+0.183 across the middle band. x5 comes from Exp, so it is always positive
