@@ -961,7 +961,7 @@ Public Class Chiou2008
         ln_Y = Dummy1 + Dummy2 + Dummy3 + Y3 + Y4 + Y5
 
         ' SITE EFFECT
-        Dim e As Double = 28.5 - 0.4775 * Log(vs ^ 8 + 378.7 ^ 8)
+        Dim e As Double = Exp(28.5 - 0.4775 * Log(vs ^ 8 + 378.7 ^ 8))
 
         If vs > 1130 Then
             A = 0
