@@ -75,7 +75,7 @@ Public Class Idriss2008
         ' Sigma is in natural-log units and uses the raw period, not the floored Tn. For example,
         ' T = 1.0 and M = 7.0 give 1.28 + 0 - 0.56 = 0.72, and T = 0.01 and M = 6.0 give 1.28 -
         ' 0.230 - 0.48 = 0.570.
-        sigma = 1.28 + 0.05 * Math.Log(mvarPeriodo(I)) - 0.08 * M
+        sigma = 1.28 + 0.05 * Math.Log(mvarPeriodo(I)) - 0.08 * Math.Min(M, 7.5)
         ' The spread handed to the caller is sigma in log units, and Central holds the median
         ' itself, not its logarithm.
         sigmalnY = New WELTEZO.RandomFunctions.VariableAleatoria(TipoDistribucion.LogNormal)
