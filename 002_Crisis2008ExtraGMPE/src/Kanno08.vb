@@ -383,8 +383,8 @@ Public Class Kanno08
         q(37) = 1.5
         q(38) = 1.46
 
-        ' s1 is the dispersion for depth up to 30 and s2 for deeper events. Both are passed on
-        ' unchanged as the Dispersion of the result.
+        ' s1 is the dispersion for depth up to 30 and s2 for deeper events. Both are in base-10
+        ' log units and are converted to natural-log units for the Dispersion of the result.
         s1(1) = 0.37
         s1(2) = 0.37
         s1(3) = 0.38
@@ -625,8 +625,8 @@ Public Class Kanno08
 
         Intensity = New VariableAleatoria(TipoDistribucion.Lognormal)
         Intensity.Central = medianIntensit
-        ' The scatter is taken straight from the coefficient table, with no change of log base.
-        Intensity.Dispersion = residual
+        ' The scatter from the coefficient table is converted from base-10 to natural-log units.
+        Intensity.Dispersion = residual * Math.Log(10.0)
 
         Return Intensity
     End Function
