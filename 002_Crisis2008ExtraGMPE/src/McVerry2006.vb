@@ -1274,7 +1274,7 @@ Public Class McVerry2006
         Pga = C11PGA + (C12PGA + (C15PGA - C17PGA) * C19PGA) * (M - 6.0) + C13PGA * (10.0 - M) ^ 3 + C17PGA * Log(Rrup + C18PGA * Exp(C19PGA * M)) + C20PGA * depth + C24PGA * NS + C46PGA * WaveLengthVolcanic * (1 - RV)
         Pga = Exp(Pga)
 
-        LnPga = Log(Pga) + C29PGA * RockSoil + (C30PGA * Log(MedianPgaBase + 0.03) + C43PGA) * HardSoil
+        LnPga = Log(Pga) + C29PGA * RockSoil + (C30PGA * Log(Pga + 0.03) + C43PGA) * HardSoil
 
 
         LnPga = Exp(LnPga)
