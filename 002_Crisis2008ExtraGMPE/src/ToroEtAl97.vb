@@ -319,16 +319,16 @@ Imports Crisis2008.Parametros.FuentesLineales
         ' only past 100 km. For example, rmw 200 gives ln 2 = 0.693.
         Dim R As Double = Math.Max(Math.Log(rmw / 100.0), 0.0)
 
-        ' Magnitude part of sigma, linear between table magnitudes 5, 5.5 and 8. For example,
+        ' Magnitude part of sigma, linear between table magnitudes 5, mLimiteInf and mLimit. For example,
         ' moment magnitude 6.5 at I = 1 gives 0.59 + 1.0 * (0.50 - 0.59) / 2.5 = 0.554.
         If Mag <= 5 Then
             sigmaAR = vam50(I, tipMag)
         ElseIf Mag > 5 And Mag < mLimiteInf Then
-            sigmaAR = vam50(I, tipMag) + (Mag - 5) * (vam55(I, tipMag) - vam50(I, tipMag)) / 0.5
+            sigmaAR = vam50(I, tipMag) + (Mag - 5) * (vam55(I, tipMag) - vam50(I, tipMag)) / (mLimiteInf - 5)
         ElseIf Mag = mLimiteInf Then
             sigmaAR = vam55(I, tipMag)
         ElseIf Mag > mLimiteInf And Mag < mLimit Then
-            sigmaAR = vam55(I, tipMag) + (Mag - 5.5) * (vam80(I, tipMag) - vam55(I, tipMag)) / 2.5
+            sigmaAR = vam55(I, tipMag) + (Mag - mLimiteInf) * (vam80(I, tipMag) - vam55(I, tipMag)) / (mLimit - mLimiteInf)
         ElseIf Mag >= mLimit Then
             sigmaAR = vam80(I, tipMag)
         End If
