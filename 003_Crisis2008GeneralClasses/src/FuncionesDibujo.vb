@@ -273,6 +273,8 @@ Public Class FuncionesDibujo
         Dim LapizFrontera As New Pen(Nfrontera)
         If Map.IsEmpty() Then
             'No dibuja nada
+            PincelFrontera.Dispose()
+            LapizFrontera.Dispose()
         Else
             Dim M As GraphicsPath
             M = Map.ClonaRegion
@@ -392,6 +394,7 @@ Public Class FuncionesDibujo
             For C = 1 To erroresValidacion.Count
                 errArray.Add("Error creating hazard map: " & erroresValidacion(C - 1).ToString())
             Next
+            g.Dispose()
             Return Nothing
         End If
 
@@ -451,6 +454,7 @@ Public Class FuncionesDibujo
                     g.FillEllipse(B, centro.X - diametro \ 2, centro.Y - diametro \ 2, diametro, diametro)
                 Next
         End Select
+        B.Dispose()
 
         If fileName <> "" Then
             'save to file
@@ -536,6 +540,7 @@ Public Class FuncionesDibujo
             End If
         Next
 
+        g.Dispose()
         Return G_Picture1
 
     End Function
