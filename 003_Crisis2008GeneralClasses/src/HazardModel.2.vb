@@ -128,6 +128,7 @@ Partial Public Class HazardModel
             buffdata = New IO.FileStream(pFile, FileMode.Open, FileAccess.Read, FileShare.Read)
             'abro el buffer
             i = New BinaryReader(buffdata)
+            Try
 
 
             ' Each node holds one value per level for every time frame, not just the one
@@ -151,8 +152,10 @@ Partial Public Class HazardModel
                     Next iInt
                 Next iNy
             Next iNx
-            buffdata.Close()
-            i.Close()
+            Finally
+                buffdata.Close()
+                i.Close()
+            End Try
         Next iPer
         ' This is set only after every period has been read, so a read that throws leaves the
         ' old value and the next call retries.
@@ -326,6 +329,7 @@ Partial Public Class HazardModel
 
             'Una vez leida  tomamos el vector de probabilidades
             If pMalla.ContainsSite(Site) Then Return pMalla
+            pMalla.Close()
 
 
         Next
