@@ -163,7 +163,12 @@ Partial Public Class HazardModel
             Return errores
         End If
         FileOpen(NF, DataFile, OpenMode.Input)
-        aux = LineInput(NF)
+        Try
+            aux = LineInput(NF)
+        Catch
+            FileClose(NF)
+            Throw
+        End Try
         ' A first line with neither tag is read as the oldest format. Each reader reopens the
         ' file, so it is closed first.
         If InStr(aux, "CRISIS2012") > 0 Then
