@@ -776,6 +776,7 @@ Partial Public Class HazardModel
             Dim strings As String() = LogDescription.Split(":"c)
             If strings(0).Trim = "Error" Then
                 stringsVacias.Add(strings(1).Trim)
+                fuente.Dispose()
                 Return stringsVacias
             End If
             ' Any message that is not an error is the extrapolation warning, so it becomes a
@@ -863,6 +864,7 @@ Partial Public Class HazardModel
             picTasa.BM.Save(fileBaseName + "-EXP.bmp", System.Drawing.Imaging.ImageFormat.Bmp)
         End If
 
+        fuente.Dispose()
         Return stringsVacias
 
     End Function
