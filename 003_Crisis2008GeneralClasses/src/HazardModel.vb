@@ -628,17 +628,16 @@ Partial Public Class HazardModel
                 Next
             Next
 
-            ' After this line startTicks holds elapsed milliseconds, and the Finally block
-            ' passes it to GetRESFile. On a stop or an exception it still holds the start
-            ' tick. For example, 90000 ms returns 1.5 minutes.
-            startTicks = My.Computer.Clock.TickCount - startTicks
-            Return startTicks / 1000 / 60
+            ' The elapsed milliseconds are returned in minutes, and the Finally block passes
+            ' the elapsed milliseconds to GetRESFile in every case. For example, 90000 ms
+            ' returns 1.5 minutes.
+            Return (My.Computer.Clock.TickCount - startTicks) / 1000 / 60
 
         Finally
             ' The RES file is written in Finally, so it is produced on normal completion, on a
             ' stop and on an exception.
             Dim numFileRes As Integer = OpenCRISISFile("RES")
-            Dim resFile As ResResults = GetRESFile(startTime, startTicks)
+            Dim resFile As ResResults = GetRESFile(startTime, My.Computer.Clock.TickCount - startTicks)
             For iLine As Integer = 0 To resFile.Count - 1
                 PrintLine(numFileRes, resFile.Line(iLine))
             Next
