@@ -186,7 +186,11 @@ Public Class Interpolation
                 End Try               
                 ' For example, linear x = 1 and 2, Y = 10 and 20, YDado = 15 gives 1.5. A YDado
                 ' equal to Y(I-1) returns x(I-1).
-                InterpolaSacaX = X1 + (B - Y1) / m
+                If Y1 = Y2 Then
+                    InterpolaSacaX = X1
+                Else
+                    InterpolaSacaX = X1 + (B - Y1) / m
+                End If
                 If BanLogX = True Then
                     InterpolaSacaX = Math.Exp(InterpolaSacaX)
                 End If
