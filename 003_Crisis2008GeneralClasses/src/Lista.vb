@@ -271,9 +271,12 @@ Public Class Lista
             End If
         End If
 
-        From_SHP_to_Lista(ListaSHP)
-        mvarArchivo = ArchSitios
-        ListaSHP.Close()
+        Try
+            From_SHP_to_Lista(ListaSHP)
+            mvarArchivo = ArchSitios
+        Finally
+            ListaSHP.Close()
+        End Try
         Return Arr
 
     End Function
