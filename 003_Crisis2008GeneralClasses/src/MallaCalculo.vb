@@ -742,7 +742,7 @@ Public Class MallaCalculo
       ' Min and Max keep the box ordered when the increments are negative.
       GetBounds.Xmin = Math.Min(Loi, Lof)
       GetBounds.Xmax = Math.Max(Loi, Lof)
-      GetBounds.Ymin = Math.Min(Lai, Lai)
+      GetBounds.Ymin = Math.Min(Lai, Laf)
       GetBounds.Ymax = Math.Max(Lai, Laf)
     Else
       Return Site_List.GetBounds()
