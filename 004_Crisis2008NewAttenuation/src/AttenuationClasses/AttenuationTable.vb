@@ -313,6 +313,13 @@ Public Class AttenuationTable
 
             k = 0
             Do
+                ' Blank lines before a period line are skipped, and only blank text left at the
+                ' end of the file ends the read.
+                resq = LineInput(nf)
+                Do While resq.Trim = "" AndAlso Not EOF(nf)
+                    resq = LineInput(nf)
+                Loop
+                If resq.Trim = "" Then Exit Do
                 k = k + 1
                 ReDim Preserve mvarAcel(k)
                 ' All tables are indexed from 1. In mvarSla, cell (0,0) holds either a constant
@@ -324,7 +331,6 @@ Public Class AttenuationTable
                 ReDim Preserve mvarPeriodo(k)
                 ReDim Preserve mvarCoefH(k)
                 ReDim Preserve mvarWAmax(k)
-                resq = LineInput(nf)
                 contador2 = Crisis2008.Text.Text.Descifra(resq, parametros)
                 ' Each period line holds the period and sigma, then an optional WAmax and an
                 ' optional depth coefficient, each defaulting to 0.
@@ -347,11 +353,11 @@ Public Class AttenuationTable
                 For j = 1 To mvarNMag
                     For m = 1 To mvarNr
                         Input(nf, MagMax)
-                        ' Negative values are reported. A zero passes this check and becomes
-                        ' negative infinity through Math.Log.
-                        If MagMax < 0 Then
+                        ' Zero and negative values are reported, so Math.Log only receives
+                        ' positive values.
+                        If MagMax <= 0 Then
                             retorno.Add("Null acceleration value found for element " & CStr(k) & "," & CStr(j) & "," & CStr(m) & " in file " & NomTab)
-                            mvarAcel(k).Value(j, m) = 0.00000000000000000001
+                            mvarAcel(k).Value(j, m) = Math.Log(0.00000000000000000001)
                         Else
                             mvarAcel(k).Value(j, m) = Math.Log(MagMax)
                         End If
