@@ -857,8 +857,8 @@ Namespace AttenuationClasses
                     Select Case .Tipo
                         Case TipoDistribucion.LogNormal
                             .Xmin = 0
-                            ' For LogNormal the cap is also limited to 1.
-                            .Xmax = Math.Min(1, acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion)
+                            ' For LogNormal the cap is multiplicative, as for LogLaplace.
+                            .Xmax = Math.Exp(Math.Abs(truncParameter) * acelOriginal.Dispersion) * acelOriginal.Central
                         Case TipoDistribucion.LogWeibull
                             .Xmin = 0
                             .Xmax = acelOriginal.Central + Math.Abs(truncParameter) * acelOriginal.Dispersion
