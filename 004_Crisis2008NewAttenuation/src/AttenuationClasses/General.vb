@@ -531,6 +531,7 @@ Namespace AttenuationClasses
             ' file read, but alternating between two scenarios rereads the file on every call.
             If generalNumber = mvarCurrenScenarioNumber Then Exit Sub
             Dim fs As New IO.FileStream(FileName, FileMode.Open, FileAccess.Read)
+            Try
             Dim br As New IO.BinaryReader(fs)
 
             ' Offsets are indexed from 0 while general indexes start at 1, hence the - 1.
@@ -542,6 +543,7 @@ Namespace AttenuationClasses
 
             ' Grids are stored period by period, and within a period moment 1 (central value)
             ' comes before moment 2 (dispersion). This loop order must match the file layout.
+            mvarCurrenScenarioNumber = 0
             ReDim mvarCurrentScenario.Grid(NumPeriods, mvarNumMoments)
 
             For p As Integer = 1 To NumPeriods
@@ -551,7 +553,9 @@ Namespace AttenuationClasses
                 Next
             Next
 
-            fs.Close()
+            Finally
+                fs.Close()
+            End Try
 
             mvarCurrenScenarioNumber = generalNumber
 
@@ -616,6 +620,11 @@ Namespace AttenuationClasses
             Dim res As New ArrayList
             Dim nf As String = Parameter("Generalized attenuation file").Value.ToString
 
+            If Not IO.File.Exists(nf) Then
+                res.Add("Generalized attenuation file " & nf & " does not exist")
+                Return res
+            End If
+
             Dim fs As New IO.FileStream(nf, FileMode.Open, FileAccess.Read)
             Dim br As New IO.BinaryReader(fs)
 
@@ -675,8 +684,9 @@ Namespace AttenuationClasses
             Catch ex As Exception
                 fs.Close()
                 ' On an exception the stream is closed and the cache cleared, and res is returned
-                ' without a message.
+                ' with the error message.
                 mvarCurrenScenarioNumber = 0
+                res.Add("Unexpected error reading generalized attenuation file: " & ex.Message)
             End Try
 
             Return res
