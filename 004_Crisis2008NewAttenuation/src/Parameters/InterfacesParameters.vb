@@ -261,6 +261,7 @@ Namespace Parameters
                         ' Conversion runs before the separator check, so text that does not
                         ' convert fails with the conversion message.
                         Dim int_value As Integer = CType(value, Integer)
+                        If CType(value, Double) <> int_value Then Throw New Exception(value.ToString & " is not a properly formatted integer value. Please do not use decimal separator")
                         If TypeOf (value) Is String Then
                             ' For text input, the separator that is not OurDecimalSeparator is
                             ' rejected. Example: with "." as the separator, "1,5" fails.
