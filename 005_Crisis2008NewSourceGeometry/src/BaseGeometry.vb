@@ -26,13 +26,13 @@ Imports Crisis2008.Exceptions
       myObject = myEnum.Current
       myValue = CType(myObject, DictionaryEntry)
       If mvarParametros.ContainsKey(Trim(myValue.Key.ToString)) Then
-        Dim oClass As IParameterClass = DirectCast(mvarParametros(myValue.Key), IParameter).getParameterClass
+        Dim oClass As IParameterClass = DirectCast(mvarParametros(Trim(myValue.Key.ToString)), IParameter).getParameterClass
         ' File-type values are made absolute against datFilePath before validation, so relative
         ' paths in a data file are read from its folder.
         If oClass.isFile Then myValue.Value = getAbsoluteFileName(myValue.Value.ToString.Trim, datFilePath, FilePaths)
         Try
           oClass.isValidValue(myValue.Value, True)
-          myOrderedPars.Add(myValue.Key, myValue.Value)
+          myOrderedPars.Add(Trim(myValue.Key.ToString), myValue.Value)
         Catch ex As Exception
           myLoadParameters.Add(ex.Message)
         End Try
