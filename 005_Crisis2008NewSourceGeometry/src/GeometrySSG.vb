@@ -112,21 +112,21 @@ Public Class GeometrySSG
                 ' Depth is negated so deeper points plot lower on the section.
                 y(1) = -Limite.Zmin
                 x(2) = Limite.Xmax
-                y(2) = -Limite.Zmax
+                y(2) = -Limite.Zmin
                 x(3) = Limite.Xmax
                 y(3) = -Limite.Zmax
                 x(4) = Limite.Xmin
-                y(4) = -Limite.Zmin
+                y(4) = -Limite.Zmax
             Case 3
                 'YZ
                 x(1) = Limite.Ymin
                 y(1) = -Limite.Zmin
                 x(2) = Limite.Ymax
-                y(2) = -Limite.Zmax
+                y(2) = -Limite.Zmin
                 x(3) = Limite.Ymax
                 y(3) = -Limite.Zmax
                 x(4) = Limite.Ymin
-                y(4) = -Limite.Zmin
+                y(4) = -Limite.Zmax
         End Select
         ' Alpha 10 of 255 keeps the bounding area faint so the point markers drawn afterwards stay
         ' visible.
@@ -329,7 +329,7 @@ Public Class GeometrySSG
         Dim l As New ArrayList
         l.Add(SSGFile)
         ' K1 and K2 go on one line separated by a comma, the form LoadFrom2012DatFile reads back.
-        l.Add(K1.ToString & "," & K2.ToString)
+        l.Add(K1.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & K2.ToString(System.Globalization.CultureInfo.InvariantCulture))
         Return l
     End Function
     ReadOnly Property RuptureType As Enumeraciones.TipoRuptura Implements IGeometry.RuptureType
@@ -370,8 +370,8 @@ Public Class GeometrySSG
         ' Accepts K1 and K2 separated by spaces or commas, matching the "K1,K2" line from
         ' WriteToDatFile. Fewer than two values raises an index error.
         values = sr.ReadLine.Split(SiteParms, StringSplitOptions.RemoveEmptyEntries)
-        ht.Add("K1", CDbl(values(0)))
-        ht.Add("K2", CDbl(values(1)))
+        ht.Add("K1", Double.Parse(values(0), System.Globalization.CultureInfo.InvariantCulture))
+        ht.Add("K2", Double.Parse(values(1), System.Globalization.CultureInfo.InvariantCulture))
 
 
         LoadData(ht, datFilePath)
