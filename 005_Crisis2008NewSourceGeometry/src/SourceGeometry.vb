@@ -154,6 +154,7 @@ Imports System.Math
 
                 fnum = FreeFile()
                 FileOpen(fnum, mvarSSGFile, OpenMode.Input, OpenAccess.Read, OpenShare.Default)
+                Try
                 ' The first line is a header and is discarded. The plane count follows, then
                 ' six numbers per plane.
                 instr = LineInput(fnum)
@@ -175,7 +176,9 @@ Imports System.Math
                     mvarPlano(ineq).Iguala(vector.GetUnitVectorsFromNormal)
                 Next
 
+                Finally
                 FileClose(fnum)
+                End Try
             End If
             Return mvarPlano(index)
         End Get
@@ -482,23 +485,23 @@ Imports System.Math
                     V2.z = xy(3, ixy3(3, i))
                 Case 2
                     V0.x = xy(1, ixy3(1, i))
-                    V0.z = -xy(2, ixy3(1, i))
+                    V0.z = xy(2, ixy3(1, i))
                     V0.y = xy(3, ixy3(1, i))
                     V1.x = xy(1, ixy3(2, i))
-                    V1.z = -xy(2, ixy3(2, i))
+                    V1.z = xy(2, ixy3(2, i))
                     V1.y = xy(3, ixy3(2, i))
                     V2.x = xy(1, ixy3(3, i))
-                    V2.z = -xy(2, ixy3(3, i))
+                    V2.z = xy(2, ixy3(3, i))
                     V2.y = xy(3, ixy3(3, i))
                 Case 3
                     V0.y = xy(1, ixy3(1, i))
-                    V0.z = -xy(2, ixy3(1, i))
+                    V0.z = xy(2, ixy3(1, i))
                     V0.x = xy(3, ixy3(1, i))
                     V1.y = xy(1, ixy3(2, i))
-                    V1.z = -xy(2, ixy3(2, i))
+                    V1.z = xy(2, ixy3(2, i))
                     V1.x = xy(3, ixy3(2, i))
                     V2.y = xy(1, ixy3(3, i))
-                    V2.z = -xy(2, ixy3(3, i))
+                    V2.z = xy(2, ixy3(3, i))
                     V2.x = xy(3, ixy3(3, i))
             End Select
             mvarTriA(i) = Crisis.Geometry.Triangulo.LlenaConVertices(V0, V1, V2)
@@ -754,7 +757,7 @@ sal:
                 Dim SplintersList As String = ""
                 If (Copia.Vertices.IsComplex(SplintersList)) Then
                     Errores.Add("In plane XZ: " & SplintersList)
-                    Orden(1, 2) = False
+                    Orden(2, 2) = False
                 Else
                     Deldivide(NP, Ixy, Xy, Ncol, Ixy3)
                     Orden(2, 2) = True
@@ -787,7 +790,7 @@ sal:
                 Dim SplintersList As String = ""
                 If (Copia.Vertices.IsComplex(SplintersList)) Then
                     Errores.Add("In plane YZ: " & SplintersList)
-                    Orden(1, 2) = False
+                    Orden(3, 2) = False
                 Else
                     Deldivide(NP, Ixy, Xy, Ncol, Ixy3)
                     Orden(3, 2) = True
