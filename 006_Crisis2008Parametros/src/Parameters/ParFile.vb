@@ -133,10 +133,10 @@ Namespace Parameters
         ''' <summary>Checks whether the newly given value is equal to the one inside modPar</summary>
         ''' <param name="newValue">The value to check</param><returns>true/false </returns>
         Function ValueIsEqualTo(ByVal newValue As Object) As Boolean Implements Interfases.IParameter.ValueIsEqualTo
-            ' Compares raw text with the stored text: a blank newValue is valid when blanks are
-            ' allowed, but "" does not equal the stored "Empty" marker, so the result is False.
+            ' Compares raw text with the stored text; a blank newValue, valid when blanks are
+            ' allowed, also matches the stored "Empty" marker.
             If isValidValue(newValue, False) Then
-                Return (CStr(newValue) = mvarValue)
+                Return (CStr(newValue) = mvarValue) Or (CStr(newValue).Trim = "" And mvarValue = "Empty")
             End If
             Return False
         End Function
@@ -331,10 +331,10 @@ Namespace Parameters
                 ' Catch.
                 myDate = CDate(value)
 
-                ' Both limits are inclusive. An out-of-range date returns False without throwing
-                ' even when exceptionOnError is True; only a failed conversion throws.
-                If myDate < mvarLowerLimit Then Return False
-                If myDate > mvarUpperLimit Then Return False
+                ' Both limits are inclusive. An out-of-range date is handled by the Catch like a
+                ' failed conversion.
+                If myDate < mvarLowerLimit Then Throw New Exception("Date " & myDate.ToString & " is below the lower limit")
+                If myDate > mvarUpperLimit Then Throw New Exception("Date " & myDate.ToString & " is above the upper limit")
 
                 Return True
             Catch ex As Exception
@@ -377,8 +377,8 @@ Namespace Parameters
                 Return Nothing
             End Get
             Set(ByVal newValue As Object)
-                ' An out-of-range date returns False here instead of throwing, so the setter then
-                ' leaves the old value in place with no error.
+                ' An out-of-range date throws here, so the old value stays in place and the caller
+                ' sees the error.
                 If isValidValue(newValue, True) Then
                     mvarValue = CDate(newValue)
                     mvarBeenSet = True
