@@ -185,6 +185,7 @@ Namespace Parameters
                         ' Conversion comes first, so unparsable text throws here; the separator
                         ' check below applies only to strings.
                         Dim auxInteger As Integer = CInt(value)
+                        If CDbl(value) <> auxInteger Then Throw New Exception(value.ToString & " is not a properly formatted integer value. Please do not use decimal separator")
                         If TypeOf value Is String Then
                             Dim dsep As String = Various.OurDecimalSeparator
                             Dim valstr As String = CStr(value).Trim
@@ -288,7 +289,7 @@ Namespace Parameters
         ''' <summary>Checks whether the newly given value is equal to the one inside modPar</summary>
         ''' <param name="newValue">The value to check</param><returns>true/false </returns>
         Function ValueIsEqualTo(ByVal newValue As Object) As Boolean Implements Interfases.IParameter.ValueIsEqualTo
-            If isValidValue(newValue, False) Then
+            If mvarBeenSet AndAlso isValidValue(newValue, False) Then
                 Select Case mvarParType
                     Case Interfases.TipoParametro.TDouble
                         ' Compares converted values, so for a TInteger a stored "3" equals a new
