@@ -149,7 +149,7 @@ Public Class ClaseProyectoCapra
         For Indext As Integer = 1 To NumTemporalidades
             TienenTemp(Indext) = False
             For Indexa As Integer = 1 To NumAmenazas
-                If mvarTemporalidades(Indexa).Item(Indext) Then
+                If TempoTemp(Indexa, Indext) Then
                     TienenTemp(Indext) = True
                     Exit For
                 End If
@@ -534,6 +534,7 @@ Public Class ClaseProyectoCapra
                     Try
                         ' Loading the bitmap only proves the file is readable.
                         Dim D As New System.Drawing.Bitmap(RasterFileNames(I))
+                        D.Dispose()
                         AddRaster(RasterFileNames(I))
                     Catch excep As Exception
                         AddErrorUU("Imposible leer archivo " & RasterFileNames(I), Errores)
@@ -1612,7 +1613,7 @@ Public Class ClaseProyectoCapra
     ''' <summary>
     ''' Escenario 0 means all scenarios. Each active exposure file gets an &lt;exposure&gt;_Riesgo
     ''' or _Escenario N file with the exposure shapes, and all results are combined at the end.
-    ''' Returns the messages gathered on loading and validation. A time group that fails validation
+    ''' Returns the messages gathered on loading, validation and metadata writing. A time group that fails validation
     ''' leaves its risk fields at zero.
     ''' </summary>
     Public Function ComputeRisk(ByVal TamMin As Double,
@@ -1723,7 +1724,7 @@ Public Class ClaseProyectoCapra
                 PrintLine(IFileLog, "Escribo archivo de riesgo " & CStr(I), TAB(50), DateAndTime.Timer)
 
                 mvarTipoAnalisis = IIf(Escenario = 0, "Probabilista", "Escenario " & Escenario).ToString()
-                WriteRiskMetadata()
+                TodasPerdidasAcumuladas.AddRange(WriteRiskMetadata())
 
             End If
             RaiseEvent TerminoProcesarExposicion(CDbl(I) / CDbl(NumArchivosExpo()) * 100)
