@@ -24,8 +24,8 @@ Public Class MetadatosCPR
         Dim citDate() As CI_Date = {New CI_Date()}
         With citDate(0)
             .ddate = New gco_Date
-            ' The short date text follows the current culture's pattern.
-            .ddate.Date = Date.Now.ToShortDateString
+            ' The date text uses the yyyy-MM-dd pattern regardless of the current culture.
+            .ddate.Date = Date.Now.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture)
             .dateType = {New gmd_Code()}
             .dateType(0).Value = "creation"
             .dateType(0).codeListValue = "creation"
@@ -264,13 +264,13 @@ Public Class MetadatosCPR
                         ' be longitude.
                         With .extent(0).geographicElement(0)
                             .eastBoundLongitude = New gco_Decimal
-                            .eastBoundLongitude.Decimal = robjShape.Bounds.Xmax.ToString
+                            .eastBoundLongitude.Decimal = robjShape.Bounds.Xmax.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             .westBoundLongitude = New gco_Decimal
-                            .westBoundLongitude.Decimal = robjShape.Bounds.Xmin.ToString
+                            .westBoundLongitude.Decimal = robjShape.Bounds.Xmin.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             .northBoundLatitude = New gco_Decimal
-                            .northBoundLatitude.Decimal = robjShape.Bounds.Ymax.ToString
+                            .northBoundLatitude.Decimal = robjShape.Bounds.Ymax.ToString(System.Globalization.CultureInfo.InvariantCulture)
                             .southBoundLatitude = New gco_Decimal
-                            .southBoundLatitude.Decimal = robjShape.Bounds.Ymin.ToString
+                            .southBoundLatitude.Decimal = robjShape.Bounds.Ymin.ToString(System.Globalization.CultureInfo.InvariantCulture)
                         End With
 
                         ' palabras clave
@@ -289,7 +289,7 @@ Public Class MetadatosCPR
                     Dim contacto As New MD_Contact
                     contacto.CI_ResponsibleParty = citResponsibleParty
                     Dim fechaMetadato As New gco_Date
-                    fechaMetadato.Date = Date.Now.ToShortDateString()
+                    fechaMetadato.Date = Date.Now.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture)
 
                     .Items(0) = contacto
                     .Items(1) = fechaMetadato
@@ -297,10 +297,10 @@ Public Class MetadatosCPR
                     .Items(3) = robjIdentificacion
                 End With
 
+                ' The output path is the map's path with its extension replaced, e.g. riesgo.shp
+                ' becomes riesgo.xml in the same folder.
+                writeXML(IO.Path.ChangeExtension(robjShape.FileName, "xml"))
             End If
-            ' The output path is the map's path with its extension replaced, e.g. riesgo.shp
-            ' becomes riesgo.xml in the same folder.
-            writeXML(IO.Path.ChangeExtension(robjShape.FileName, "xml"))
 
         Next
     End Sub
