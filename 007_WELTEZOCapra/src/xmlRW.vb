@@ -41,8 +41,11 @@ Public Class xmlRW
         Try
             If System.IO.File.Exists(archivo) Then
                 reader = New Xml.XmlTextReader(archivo)
-                readBranch(reader, 0, "")
-                reader.Close()
+                Try
+                    readBranch(reader, 0, "")
+                Finally
+                    reader.Close()
+                End Try
             Else
                 ' A missing file is reported through the return value; success returns an empty
                 ' string.
@@ -55,6 +58,13 @@ Public Class xmlRW
     End Function
 
     Public Sub readBranch(ByVal reader As System.Xml.XmlTextReader, ByVal parent As Integer, ByVal parentName As String)
+        readBranch(reader, parent, parentName, False)
+    End Sub
+
+    ''' <summary>
+    ''' With onNode True the first pass handles the node the reader is already on.
+    ''' </summary>
+    Private Sub readBranch(ByVal reader As System.Xml.XmlTextReader, ByVal parent As Integer, ByVal parentName As String, ByVal onNode As Boolean)
         ' ''/// readXMLBranch
         '' /// This function reads the branch of the xml file attached to the parent parameter
         Dim nodeName As String = ""
@@ -62,10 +72,24 @@ Public Class xmlRW
         ' Recurses once per container. The inner call stops at the matching end tag, and the outer
         ' loop carries on after it. With parentName "" the top-level call reads to the end of the
         ' file.
-        While reader.Read()
+        While onNode OrElse reader.Read()
+            onNode = False
 
 
             If reader.NodeType = Xml.XmlNodeType.Element Then
+                If isElement Then
+                    ' The pending element holds this one, or closed itself just before it.
+                    Dim P As New dato
+                    P.hasChilds = Not isEmptyEl
+                    P.key = nodeName
+                    P.parent = parent
+                    map.Add(map.Count + 1, P)
+                    If Not isEmptyEl Then
+                        isElement = False
+                        readBranch(reader, P.GetHashCode, P.key, True)
+                        Continue While
+                    End If
+                End If
                 isElement = True
                 isEmptyEl = reader.IsEmptyElement
                 nodeName = reader.Name
@@ -93,6 +117,14 @@ Public Class xmlRW
                 End If
 
             ElseIf reader.NodeType = Xml.XmlNodeType.EndElement Then
+                If isElement Then
+                    ' The pending element closed with no text: <e></e>, or <e/> just before this end tag.
+                    Dim E As New dato
+                    E.key = nodeName
+                    E.parent = parent
+                    map.Add(map.Count + 1, E)
+                    isElement = False
+                End If
                 If reader.Name.Equals(parentName) Then Exit While
             End If
         End While
@@ -118,17 +150,26 @@ Public Class xmlRW
             Dim Codificacion As System.Text.Encoding = System.Text.Encoding.UTF8
             Dim startIndex As Integer = 0
             Dim writer As XmlTextWriter = New Xml.XmlTextWriter(archivo, Codificacion)
-            writer.Formatting = Xml.Formatting.Indented
-            writer.WriteStartDocument()
-            ' Each pass adds the number of entries written, and the loop ends once that reaches
-            ' map.Count.
-            While startIndex < map.Count
-                startIndex = startIndex + WriteXMLBranch(writer, 0)
-            End While
+            Try
+                writer.Formatting = Xml.Formatting.Indented
+                writer.WriteStartDocument()
+                ' Each pass adds the number of entries written, and the loop ends once that reaches
+                ' map.Count or a pass writes nothing. Leaves marked by an earlier writeXML or getTxt are
+                ' written again.
+                For Each Elemento As DictionaryEntry In map
+                    CType(Elemento.Value, dato).alreadyWrite = False
+                Next
+                While startIndex < map.Count
+                    Dim written As Integer = WriteXMLBranch(writer, 0)
+                    If written = 0 Then Exit While
+                    startIndex = startIndex + written
+                End While
 
-            writer.WriteEndDocument()
-            writer.Flush()
-            writer.Close()
+                writer.WriteEndDocument()
+                writer.Flush()
+            Finally
+                writer.Close()
+            End Try
         Catch ex As Exception
             Throw ex
         End Try
@@ -149,8 +190,8 @@ Public Class xmlRW
                     ContWrite += WriteXMLBranch(writer, dt.GetHashCode)
                     writer.WriteEndElement()
                 Else
-                    ' alreadyWrite is shared with getTxt and is never cleared. Once either method
-                    ' has marked a leaf, later calls of either skip it.
+                    ' alreadyWrite is shared with getTxt; writeXML clears it before writing, so within
+                    ' one write each leaf is written once.
                     If Not dt.alreadyWrite Then
                         dt.alreadyWrite = True
                         Me.WriteCHildXML(writer, dt.key, dt.valor)
@@ -180,13 +221,19 @@ Public Class xmlRW
                 Else
                     If Not dt.alreadyWrite Then
                         dt.alreadyWrite = True
-                        str += "xml.addKE(" & Chr(34) & dt.key & Chr(34) & "," & Chr(34) & dt.valor & Chr(34) & "," & parentName & ")" & vbNewLine
+                        str += "xml.addKE(" & Chr(34) & dt.key & Chr(34) & "," & Chr(34) & EscapeVbString(dt.valor) & Chr(34) & "," & parentName & ")" & vbNewLine
                     End If
 
                 End If
             End If
         Next
         Return str
+    End Function
+
+    Private Function EscapeVbString(ByVal texto As String) As String
+        texto = Replace(texto, Chr(34), Chr(34) & Chr(34))
+        texto = Replace(texto, vbCr, Chr(34) & " & vbCr & " & Chr(34))
+        Return Replace(texto, vbLf, Chr(34) & " & vbLf & " & Chr(34))
     End Function
     ''' <summary>
     ''' WriteString escapes markup characters in info.
