@@ -288,6 +288,7 @@ End Structure
         Coordenadas.IgualaCon(P.Coordenadas)
         EfectosSitioSismo.Iguala(P.EfectosSitioSismo)
         EfectosSitioHidro.Iguala(P.EfectosSitioHidro)
+        ZonaMicroSismo = P.ZonaMicroSismo
         ZonaAgrupacionSismo = P.ZonaAgrupacionSismo
         ZonaAgrupacionHidro = P.ZonaAgrupacionHidro
 
