@@ -183,6 +183,10 @@ Public Class DGarcia05Modificada
         Coef_5(14) = 0.0008
         Coef_5(15) = 0.001
         Coef_5(NumPeriodo) = 0.001
+
+        For I As Integer = 1 To NumPeriodo
+            Coef_5(I) = Math.Min(Coef_5(I), 0.006)
+        Next
     End Sub
 
     Public Sub New()
