@@ -599,6 +599,7 @@ Imports ClipperLib
         ' FileShare.None keeps the file from being opened elsewhere while it is read.
         Dim Fi As New System.IO.FileStream(Archivo, FileMode.Open, FileAccess.Read, FileShare.None)
         Dim Flector As New System.IO.BinaryReader(Fi)
+        Try
         Dim np, LongPoligono As Integer
         Dim p() As Integer
         Dim xmax, ymax, xmin, ymin As Single
@@ -651,6 +652,10 @@ Imports ClipperLib
         Flector.Close()
         Fi.Dispose()
         Return (Nver)
+        Finally
+            Flector.Close()
+            Fi.Dispose()
+        End Try
 
 
     End Function
@@ -670,9 +675,11 @@ Imports ClipperLib
         Dim I, NP As Integer
         ' Only the count is read here. Each LeeUnPoligono2D call reopens the file and rereads
         ' the offset table, so there is one open per polygon.
-        NP = Flector.ReadInt32
-        Fi.Close()
-        Flector.Close()
+        Try
+            NP = Flector.ReadInt32
+        Finally
+            Flector.Close()
+        End Try
         ' Slot 0 stays Nothing, and polygons are at 1..NP.
         Dim Polis(NP) As Poligono
         For I = 1 To NP
@@ -791,6 +798,7 @@ Imports ClipperLib
         FileOpen(CeldaArchivo, Archivo, OpenMode.Input)
         Dim I, J As Integer
         Dim NV As Integer
+        Try
         I = 0
         Do While Not EOF(CeldaArchivo)
             I = I + 1
@@ -819,6 +827,10 @@ Imports ClipperLib
                 Polis(I).mvarVertice(J) = New PointType(x, y, 0)
             Next J
         Loop
+        Catch
+            FileClose(CeldaArchivo)
+            Throw
+        End Try
         Dim CeldasArchivos(0) As Integer
         CeldasArchivos(0) = CeldaArchivo
         FileClose(CeldasArchivos)
@@ -928,6 +940,7 @@ Imports ClipperLib
         polpath = New Drawing2D.GraphicsPath()
         polpath.AddPolygon(PuntosDotNet)
         zona = New Region(polpath)
+        polpath.Dispose()
         Return zona
     End Function
 
