@@ -193,7 +193,12 @@ Public Class AMEParametrico2012
         mvarFs = New FileStream(Archivo, FileMode.Open, FileAccess.Read)
         Dim BR As New BinaryReader(mvarFs)
 
-        Me.ReadHead(BR)
+        Try
+            Me.ReadHead(BR)
+        Catch
+            mvarFs.Close()
+            Throw
+        End Try
         mvarExtra.Read(BR, mvarNumIntensities)
 
         mvarEscPar = New EscenarioParametrico2012(mvarExtra)
@@ -222,6 +227,7 @@ Public Class AMEParametrico2012
         Next
 
         ' With zero scenarios this does nothing, because 1 is out of range.
+        mvarCurrentScenarioNumber = 0
         ReadScenario(1)
         mvarRandomType = TipoDistribucion.Lognormal
 
