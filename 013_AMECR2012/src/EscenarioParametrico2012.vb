@@ -113,6 +113,8 @@ Public Class EscenarioParametrico2012
             canal = Poligono.InsideArrayOfPolygons(Position, mvarPolate, False)
             ' Points outside every polygon take mvarImo(0).
             If canal <= 0 Then ATE = mvarImo(0) Else ATE = mvarImo(canal)
+            ' Imo=0 lo asignamos al modelo uno por compatibilidad
+            If ATE = 0 Then ATE = 1
 
             Dim T_OAM As Double = Atenua.mvarPeriodo(numIntensity)
             ' Values in mvarImo are 1-based model numbers while mvarAtMod is a 0-based list, so
@@ -215,7 +217,7 @@ Public Class EscenarioParametrico2012
                 ' The intensity at the grid centre becomes the upper end of the colour scale used
                 ' by DrawBitMap.
                 Dim Zhi As Double = GetIntensity(fuente, j, k)
-                Dim test As New PointType(gh.Xlo, gh.Xhi, 0)
+                Dim test As New PointType(gh.Xlo, gh.Ylo, 0)
                 Dim Zlo As Double = GetIntensity(test, j, k)
                 mvarCabeza(j, k).SetZhi(Zhi)
                 mvarCabeza(j, k).SetZlo(Zlo)
