@@ -386,6 +386,13 @@ Imports System.Math
             ' There is one block per period, indexed from 1. Index 0 of every per-period array
             ' stays unused, as do row and column 0 of each intensity table.
             Do
+                ' Blank lines before a period line are skipped, and only blank text left at the
+                ' end of the file ends the read.
+                Arg = LineInput(F1)
+                Do While Arg.Trim = "" AndAlso Not EOF(F1)
+                    Arg = LineInput(F1)
+                Loop
+                If Arg.Trim = "" Then Exit Do
                 k = k + 1
                 ReDim Preserve mvarAcel(k)
                 ReDim mvarAcel(k).Value(mvarNMag, mvarNr)
@@ -394,7 +401,6 @@ Imports System.Math
                 ReDim Preserve mvarPeriodo(k)
                 ReDim Preserve mvarCoefH(k)
                 ReDim Preserve mvarWAmax(k)
-                Arg = LineInput(F1)
                 mj = Descifra(Arg, strs)
                 mvarPeriodo(k) = Val(strs(1))
                 ' A value of zero or less here means per-magnitude sigmas follow the intensity
@@ -414,11 +420,11 @@ Imports System.Math
                 For j = 1 To mvarNMag
                     For i = 1 To mvarNr
                         Input(F1, mvarAcel(k).Value(j, i))
-                        ' Intensities are stored as natural logs. A zero passes this test and
-                        ' becomes negative infinity.
-                        If mvarAcel(k).Value(j, i) < 0 Then
+                        ' Intensities are stored as natural logs. A zero or negative value is
+                        ' flagged and replaced by the log of a tiny value.
+                        If mvarAcel(k).Value(j, i) <= 0 Then
                             Result.Add("Null acceleration value found for element " & k & "," & j & "," & i & "in file " & Arch)
-                            mvarAcel(k).Value(j, i) = 1.0E-20
+                            mvarAcel(k).Value(j, i) = Log(1.0E-20)
                         Else
 
                             mvarAcel(k).Value(j, i) = Log(mvarAcel(k).Value(j, i))
