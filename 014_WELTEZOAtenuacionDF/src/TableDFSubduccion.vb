@@ -287,6 +287,14 @@ Public Class TableDFSubduccion
                 'leo periodo, sigma y wAmax
                 Dim regresult As Integer
 
+                ' Blank lines before a period line are skipped, and only blank text left at the
+                ' end of the file ends the read.
+                scadena = LineInput(fnum)
+                Do While scadena.Trim = "" AndAlso Not EOF(fnum)
+                    scadena = LineInput(fnum)
+                Loop
+                If scadena.Trim = "" Then Exit Do
+
                 ' Period indices start at 1, and slot 0 of every per-period array is unused.
                 ' Each block grows the arrays by one.
                 i = i + 1
@@ -301,9 +309,8 @@ Public Class TableDFSubduccion
                 ReDim Preserve mvarCoefH(i)
                 ReDim Preserve mvarWAmax(i)
 
-                ' Blocks repeat until end of file, so any text after the last block is read as
-                ' another period line.
-                scadena = LineInput(fnum)
+                ' Blocks repeat until end of file, so any non-blank text after the last block is
+                ' read as another period line.
                 ' The period line holds the period, the sigma, an optional acceleration limit
                 ' and an optional depth coefficient. Missing optional values become 0.
                 regresult = Descifra(scadena, nval)
@@ -334,11 +341,11 @@ Public Class TableDFSubduccion
                     For J = 1 To mvarNr
                         'lee la intensidad
                         Input(fnum, xmax)
-                        ' A negative value is reported, and a placeholder is stored where its
-                        ' logarithm would go.
-                        If xmax < 0 Then
+                        ' A zero or negative value is reported, and the logarithm of a tiny
+                        ' placeholder is stored where its logarithm would go.
+                        If xmax <= 0 Then
                             msg.Add("Null acceleration value found for element " + CStr(i) + "," + CStr(IndI) + "," + CStr(J) + "in file " + fileattenuation)
-                            mvarAcel(i).Value(IndI, J) = 1.0E-20
+                            mvarAcel(i).Value(IndI, J) = Log(1.0E-20)
                         Else
                             mvarAcel(i).Value(IndI, J) = Log(xmax)
                         End If
