@@ -32,6 +32,7 @@ Public Module Text
         If A = "" Then Return ""
         Dim NOMDIR = Path.GetDirectoryName(A)
         Dim NOM = Path.GetFileNameWithoutExtension(A)
+        If String.IsNullOrEmpty(NOMDIR) Then Return NOM
         Return NOMDIR & "\" & NOM
     End Function
 
@@ -132,8 +133,8 @@ Public Module Text
 
     Public Function TextCentered(ByVal text As String, ByVal Size As Integer) As String
         ' The odd leftover space goes right: Size 7, length 2 gives 2 left, 3 right.
-        Dim spa1 As Integer = (Size - text.Trim.Length) \ 2
-        Dim spa2 As Integer = Size - text.Trim.Length - spa1
+        Dim spa1 As Integer = Math.Max(0, (Size - text.Trim.Length) \ 2)
+        Dim spa2 As Integer = Math.Max(0, Size - text.Trim.Length - spa1)
         Return Space(spa1) & text.Trim & Space(spa2)
     End Function
 End Module
