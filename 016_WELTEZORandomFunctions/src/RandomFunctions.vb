@@ -234,12 +234,32 @@ Imports System.Math
         If Not Truncada Then
             Return UntruncatedInverseCDF(prob)
         Else
-            ' The truncated CDF is exactly 0 at Xmin and 1 at Xmax, so those bounds start the
+            ' The truncated CDF is exactly 0 at Xmin and 1 at Xmax, so finite bounds start the
             ' bracket. The loop ends only when the CDF is within 1e-5 of prob.
             xmin = mvarXmin
             fxmin = 0.0#
             xmax = mvarXmax
             fxmax = 1.0#
+            ' An infinite bound is replaced by a finite point found by stepping outward from
+            ' Central with growing steps.
+            Dim paso As Double = mvarDispersion
+            If Double.IsNegativeInfinity(xmin) Then
+                xmin = Math.Min(mvarCentral, xmax)
+                Do
+                    xmin -= paso
+                    paso *= 2.0#
+                    fxmin = ProbNoEx(xmin)
+                Loop While fxmin > prob
+            End If
+            paso = mvarDispersion
+            If Double.IsPositiveInfinity(xmax) Then
+                xmax = Math.Max(mvarCentral, xmin)
+                Do
+                    xmax += paso
+                    paso *= 2.0#
+                    fxmax = ProbNoEx(xmax)
+                Loop While fxmax < prob
+            End If
             treshold = 0.00001
             xi = 0
             Do
@@ -670,7 +690,6 @@ Imports System.Math
             Sigma += P(k).Dispersion * P(k).Dispersion * P(k).Peso
             M2 += P(k).Central ^ 2 * P(k).Peso
         Next k
-        M2 = M1 ^ 2
         Sigma = Math.Sqrt(Sigma + Math.Abs(M2 - M1 ^ 2))
         Return New VariableAleatoria(P(1).Tipo, M1, Sigma)
     End Function
