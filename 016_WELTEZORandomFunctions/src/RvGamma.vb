@@ -30,6 +30,7 @@ Public Class RvGamma : Inherits BaseRandom : Implements IRandom
         ' of the bounds is normalised afterwards.
         Xmin = Math.Max(Xmin, 0)
         Xmax = Math.Max(Xmax, 0)
+        If Xmax = Xmin Then Throw New InvalidCastException("Xmax y Xmin tienen que ser diferentes")
 
         '1-Asignación de variables
         mvarA = a : mvarR = r
