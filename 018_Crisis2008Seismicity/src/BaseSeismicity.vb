@@ -56,11 +56,11 @@ Imports Crisis2008.Parametros.Interfases
         'En le fichero a medio camino reinaran los por defecto de los ficheros a medio camino
         For Each newParameter In newParameters
             If mvarParameters.ContainsKey(Trim(newParameter.Key.ToString)) Then
-                Dim parClass As IParameterClass = CType(mvarParameters(newParameter.Key), IParameter).getParameterClass
+                Dim parClass As IParameterClass = CType(mvarParameters(Trim(newParameter.Key.ToString)), IParameter).getParameterClass
                 If parClass.isFile Then newParameter.Value = Crisis2008.Text.Text.getAbsoluteFileName(newParameter.Value.ToString.Trim, datFilePath, defaultFileDirectoies)
                 Try
                     parClass.isValidValue(newParameter.Value, True)
-                    auxParameters.Add(newParameter.Key, newParameter.Value)
+                    auxParameters.Add(Trim(newParameter.Key.ToString), newParameter.Value)
                 Catch ex As Exception
                     excList.Add(ex.Message)
                 End Try
