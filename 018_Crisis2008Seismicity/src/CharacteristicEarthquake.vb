@@ -1,6 +1,7 @@
 Imports Crisis2008.Parametros.Parameters
 Imports Crisis2008.Parametros.Interfases
 Imports System.Drawing
+Imports System.Globalization
 
 ''' <summary>
 ''' Poisson Process for large earthquakes magnitudes (Mag > m0)
@@ -153,7 +154,9 @@ Imports System.Drawing
         Dim lambdacurva As New WELTEZO.MiniGraph.Curva(2, Color.Red)
         lambdacurva.SetValues(xvalues, yvalues, 0)
         graph.AddCurva(lambdacurva)
-        graph.DibujaEnBM(width, height, New Font(FontFamily.GenericSansSerif, 8), True, True, False, True)
+        Using fnt As New Font(FontFamily.GenericSansSerif, 8)
+            graph.DibujaEnBM(width, height, fnt, True, True, False, True)
+        End Using
 
         Return graph.BM
     End Function
@@ -263,8 +266,9 @@ Imports System.Drawing
     Function GetParametersForDatFile() As String Implements Crisis2008.Seismicity.IInnerSeismicity.GetParametersForDatFile
         Dim StrParameters As String
         ' Field order must match LoadFromDatFile.
-        StrParameters = mvarEMt & "," & mvarT0 & "," & mvarD & "," & mvarF & "," _
-         & mvarSMt & "," & mvarM0 & "," & mvarMu
+        Dim ic As CultureInfo = CultureInfo.InvariantCulture
+        StrParameters = mvarEMt.ToString(ic) & "," & mvarT0.ToString(ic) & "," & mvarD.ToString(ic) & "," & mvarF.ToString(ic) & "," _
+         & mvarSMt.ToString(ic) & "," & mvarM0.ToString(ic) & "," & mvarMu.ToString(ic)
         Return StrParameters
     End Function
 
@@ -276,6 +280,8 @@ Imports System.Drawing
         ' Tokens may be separated by spaces, commas or both. Fewer than seven tokens fails here,
         ' outside the Try, and end of file gives a null line.
         Dim values() As String = sr.ReadLine.Split(separators, StringSplitOptions.RemoveEmptyEntries)
+        ' The file always has "." decimals (GetParametersForDatFile); as in Descifra they are turned into the culture's.
+        If Crisis2008.Text.Text.OurDecimalSeparator() = "," Then values = Array.ConvertAll(values, Function(v) v.Replace(".", ","))
         Dim dict As New Hashtable
 
         dict.Add("EMT", values(0))
