@@ -107,7 +107,7 @@ Public Class GeneralizedNP
 
         'read header information
         Dim br As IO.BinaryReader
-        Dim fs As IO.FileStream
+        Dim fs As IO.FileStream = Nothing
         Try
             fs = New System.IO.FileStream(FileName, IO.FileMode.Open, IO.FileAccess.Read)
             br = New System.IO.BinaryReader(fs)
@@ -138,6 +138,7 @@ Public Class GeneralizedNP
             Return ""
 
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             Return ex.Message
         End Try
 
@@ -240,7 +241,9 @@ Public Class GeneralizedNP
 
         Next
 
-        Mgraph.DibujaEnBM(width, height, New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, 8.0!), True, True, False, False)
+        Using fnt As New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, 8.0!)
+            Mgraph.DibujaEnBM(width, height, fnt, True, True, False, False)
+        End Using
 
         Return Mgraph.BM
     End Function
@@ -317,6 +320,7 @@ Public Class GeneralizedNP
 
         Dim lec As New List(Of MagProbs)
 
+        Try
         For imag As Integer = 1 To Me.NumBins
 
             Dim MP As New MagProbs
@@ -345,8 +349,10 @@ Public Class GeneralizedNP
 
         Next
 
+        Finally
         fs.Close()
         br.Close()
+        End Try
 
         Return lec
 
@@ -358,7 +364,10 @@ Public Class GeneralizedNP
     Public Function GetMomentRate(ByVal Tf() As Double) As Double() Implements ISeismicity.GetMomentRate
 
         ' Refreshes the counts from the file before the per-source reads that depend on them.
-        Me.ReadHeader()
+        Dim headerError As String = Me.ReadHeader()
+        If headerError <> "" Then
+            Throw New System.InvalidOperationException(headerError)
+        End If
 
         Dim ReturnValue(mvarNTf) As Double
 
