@@ -176,7 +176,7 @@ Public Class GriddedSeismicity
                 Dim EB As Double = CDbl(Me.mvarMallaEB.GetZ(i, j))
                 Dim MU As Double = CDbl(Me.mvarMallaMU.GetZ(i, j))
                 ' Cells with no positive L0 or beta contribute no moment.
-                If EB > 0.0 And L0 > 0.0 Then
+                If EB > 0.0 And L0 > 0.0 And MU > M0 Then
                     Dim N0 As Double
                     ' Dividing by the difference of exponentials normalises the truncated
                     ' exponential density so that its integral from M0 to MU equals L0.
@@ -205,7 +205,7 @@ Public Class GriddedSeismicity
         Return RetVal
     End Function
     Public Function GetParametersForDatFile() As String Implements ISeismicity.GetParametersForDatFile
-        Return GridL0 & ", " & GridEB & ", " & GridMU & ", " & M0.ToString
+        Return GridL0 & ", " & GridEB & ", " & GridMU & ", " & M0.ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
     Public Sub LoadFromDatFile(ByVal sr As System.IO.StreamReader, ByVal DatFilePath As String) Implements ISeismicity.LoadFromDatFile
         Dim sep(0) As Char
@@ -221,7 +221,7 @@ Public Class GriddedSeismicity
         ' folder; any other count is read as "L0, EB, MU, M0", which is the form
         ' GetParametersForDatFile writes.
         If linesep.Length = 2 Then
-            xM0 = CDbl(linesep(1))
+            xM0 = Double.Parse(linesep(1), System.Globalization.CultureInfo.InvariantCulture)
             Dim line As String = linesep(0).Replace(ControlChars.Quote, " ").Trim
             L0Path = line & "\L0.grd"
             EBPath = line & "\EB.grd"
@@ -230,7 +230,7 @@ Public Class GriddedSeismicity
             L0Path = linesep(0).Replace(ControlChars.Quote, " ").Trim
             EBPath = linesep(1).Replace(ControlChars.Quote, " ").Trim
             MUPath = linesep(2).Replace(ControlChars.Quote, " ").Trim
-            xM0 = CDbl(linesep(3))
+            xM0 = Double.Parse(linesep(3), System.Globalization.CultureInfo.InvariantCulture)
         End If
         Dim hsh As New Hashtable()
         hsh.Add("L0Path", L0Path)
