@@ -371,11 +371,11 @@ Public Class Hypocenter
     ''' <summary>
     ''' The segment is centred on the midpoint of E1-E2 and is RuptureLength long along that edge.
     ''' Edge 20 and length 10 give RatioLado 0.25, so the segment runs from 0.25 to 0.75 of the
-    ''' edge. With CalculaJB its ends take the site's z.
+    ''' edge. With CalculaJB its ends take the site's z relative to the centroid.
     ''' </summary>
     Private Function RrupLine(ByVal SitioKn As PointType, ByVal RuptureLength As Double, ByVal CalculaJB As Boolean) As Double
         Dim e12, L1, L2 As PointType
-        Dim Epicentral As Double = GetEpicentralDistance(SitioKn)
+        Dim Epicentral As Double = If(CalculaJB, GetEpicentralDistance(SitioKn), GetFocalDistance(SitioKn))
         If Epicentral <= 0.0 Then
             'La traza vertical del hipocentro no toca la superficie terrestre y por tanto RJB/Rrup=0 como criterio conservador.
             Return (0.01) 'Hipocentro sobre el sitio,  explícito por razones legibles
@@ -392,10 +392,10 @@ Public Class Hypocenter
         Dim Inf As Double = 0.5 - RatioLado
         L1 = e12 * Sup + mvarE1
         L2 = e12 * Inf + mvarE1
-        If CalculaJB Then
-            L1.z = SitioKn.z : L2.z = SitioKn.z
-        End If
         Dim W As PointType = SitioKn - mvarCentroideKN
+        If CalculaJB Then
+            L1.z = W.z : L2.z = W.z
+        End If
         Dim mnpto0 As New PointType()
         Return W.MinDistToSegment(New Segmento(L1, L2), mnpto0)
     End Function
