@@ -91,7 +91,9 @@ Public Class ModifiedGR
         mg.AddCurva(c)
 
         'draw the graph
-        mg.DibujaEnBM(width, height, New Font(FontFamily.GenericSansSerif, 8), True, True, False, True)
+        Using f As New Font(FontFamily.GenericSansSerif, 8)
+            mg.DibujaEnBM(width, height, f, True, True, False, True)
+        End Using
         Return mg.BM
 
     End Function
@@ -176,14 +178,15 @@ Public Class ModifiedGR
 
     Public Function GetParametersForDatFile() As String Implements ISeismicity.GetParametersForDatFile
         Dim cadena As String
-        ' This order must match the six-field branch of LoadFromDatFile. The numbers use the
-        ' current culture, as the reader does.
-        cadena = mvarLambda0 & "," & _
-             mvarEbeta & "," & _
-             mvarCbeta & "," & _
-             mvarEmu & "," & _
-             mvarDmu & "," & _
-             mvarM0
+        ' This order must match the six-field branch of LoadFromDatFile. The numbers use "."
+        ' (invariant); the reader (Descifra) turns it into the culture's separator.
+        Dim ic As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+        cadena = mvarLambda0.ToString(ic) & "," & _
+             mvarEbeta.ToString(ic) & "," & _
+             mvarCbeta.ToString(ic) & "," & _
+             mvarEmu.ToString(ic) & "," & _
+             mvarDmu.ToString(ic) & "," & _
+             mvarM0.ToString(ic)
         Return cadena
     End Function
 
@@ -245,7 +248,11 @@ Public Class ModifiedGR
 
     Public ReadOnly Property MaximumMagnitude() As Double Implements ISeismicity.MaximumMagnitude
         Get
-            Return mvarMu(NumMu).Value
+            Dim m As Double = mvarMu(1).Value
+            For i As Integer = 2 To NumMu
+                m = Math.Max(m, mvarMu(i).Value)
+            Next
+            Return m
         End Get
     End Property
 
@@ -455,6 +462,9 @@ Public Class ModifiedGR
 
         'if Ebeta = 0 then just one value required
         If (mvarEbeta = 0) Then
+            ReDim mvarBeta(1)
+            mvarBeta(1).Value = mvarEbeta
+            mvarBeta(1).Weight = 1
             Exit Sub
         End If
 
@@ -738,6 +748,8 @@ Positivos:
             ' mum], falls in [M1, M2]. Over adjacent bins from M0 to mum these terms telescope
             ' to 1.
             delta = Math.Exp(-Bj.Value * M1) - Math.Exp(-Bj.Value * M2)
+            ' Beta = 0 (EB = 0): the limit of delta / P0 is the uniform share (M2 - M1) / (mum - M0).
+            If Bj.Value = 0 Then delta = M2 - M1 : P0 = mum - mvarM0
             suma += delta / P0 * Bj.Weight
         Next
 
