@@ -22,8 +22,8 @@ Public Class Seismicity
 
     Public Sub IgualaCon(ByVal old As Seismicity)
         mvarType = old.mvarType
-        GutRicht = old.GutRicht
-        Caract = old.Caract
+        GutRicht.Iguala(old.GutRicht)
+        Caract.Iguala(old.Caract)
         General = old.General
 
         ' Concentrations are rebuilt only for Gutenberg-Richter sources.
