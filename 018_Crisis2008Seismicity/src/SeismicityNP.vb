@@ -127,8 +127,8 @@ Public Structure SeismicityNP
         End If
 
         Try
-            Dim file1 As New IO.FileStream(mvarFile, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim lector As New IO.BinaryReader(file1)
+            Using file1 As New IO.FileStream(mvarFile, IO.FileMode.Open, IO.FileAccess.Read)
+            Using lector As New IO.BinaryReader(file1)
 
             ' The header is four Int32 counts in this order, followed by Nbins magnitudes and
             ' NTf time frames as doubles.
@@ -150,6 +150,8 @@ Public Structure SeismicityNP
 
             file1.Close()
             lector.Close()
+            End Using
+            End Using
 
             Return ""
         Catch ex As Exception
@@ -163,8 +165,8 @@ Public Structure SeismicityNP
     ''' </summary>
     Public Function NonPoissonProb(ByVal numSrc As Integer, ByVal numBin As Integer, ByRef AllZero As Boolean) As Double(,)
 
-        Dim file1 As New IO.FileStream(mvarFile, IO.FileMode.Open, IO.FileAccess.Read)
-        Dim lector As New IO.BinaryReader(file1)
+        Using file1 As New IO.FileStream(mvarFile, IO.FileMode.Open, IO.FileAccess.Read)
+        Using lector As New IO.BinaryReader(file1)
 
         ' Row and column 0 are not read from the file; scenarios and time frames use indices
         ' from 1.
@@ -196,6 +198,8 @@ Public Structure SeismicityNP
         lector.Close()
 
         Return prob
+        End Using
+        End Using
 
     End Function
 
