@@ -53,7 +53,7 @@ Public Class AMEFactory
         Else
             ' Fallback for files whose first line is the class name in plain text.
             Dim varAME As New IO.StreamReader(filename, False)
-            nombreClase = varAME.ReadLine
+            nombreClase = If(varAME.ReadLine, "")
             varAME.Close()
 
             If clasesValidas.Contains(nombreClase) Then
