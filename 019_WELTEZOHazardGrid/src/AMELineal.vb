@@ -155,8 +155,8 @@ Public Class AMELineal
                 mvarFs.Position = 0
                 Dim bw As New BinaryWriter(mvarFs)
                 WriteHead(bw)
-                mvarFs.Close()
             End If
+            mvarFs.Close()
         End If
         mvarFileName = ""
         ' The per-scenario arrays are reset to a single empty slot.
@@ -182,7 +182,12 @@ Public Class AMELineal
         mvarFileName = Archivo
         mvarFs = New FileStream(Archivo, FileMode.Open, FileAccess.Read)
         Dim br As New BinaryReader(mvarFs)
-        ReadHead(br)
+        Try
+            ReadHead(br)
+        Catch
+            mvarFs.Close()
+            Throw
+        End Try
 
         ' First scenario is stored as a LIndexSenario indexed 1...(numScenarios+1)
         ReDim mvarPointers(0 To mvarNumScenarios + 1)
@@ -210,6 +215,7 @@ Public Class AMELineal
         Next
 
         'El primer escenario siempre se carga en Current
+        mvarCurrentScenarioNumber = 0
         ReadScenario(1)
         OpenRead = True
 
