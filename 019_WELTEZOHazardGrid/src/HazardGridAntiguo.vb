@@ -684,6 +684,7 @@ Public Class HazardGridAntiguo
         ' The stream stays open for the life of the object, and every scenario change seeks in
         ' it.
         mvarFs = New FileStream(Archivo, FileMode.Open, FileAccess.Read)
+        Try
         Dim WorkReader As New BinaryReader(mvarFs)
 
 
@@ -817,6 +818,10 @@ Public Class HazardGridAntiguo
 
         'Dando valores por defecto al escenario que hay en memoria
         ReadScenario(NumScenario:=1)
+        Catch
+            mvarFs.Close()
+            Throw
+        End Try
 
         OpenRead = True
 
@@ -855,8 +860,8 @@ Public Class HazardGridAntiguo
         MetaDatos.SouthBound = Math.Min(newBounds.Ymax, newBounds.Ymin)
         MetaDatos.NorthBound = Math.Max(newBounds.Ymax, newBounds.Ymin)
 
-        ' The metadata is written at offset 0, the start of the file.
-        mvarFs.Position = 0
+        ' The metadata is written at the end of the file, after the grids.
+        mvarFs.Position = mvarFs.Length
         Dim MyWriter As New BinaryWriter(mvarFs)
         MetaDatos.escribirBinario(MyWriter)
         ' Closing the BinaryWriter also closes mvarFs, so nothing can be written after this
@@ -1182,6 +1187,7 @@ Public Class HazardGridAntiguo
 
         saAME = New HazardGridAntiguo
         saAME.OpenRead(NombreArchivoTemporal)
+        Try
 
         ReDim MRLin(n)
 
@@ -1207,6 +1213,9 @@ Public Class HazardGridAntiguo
                 MRLin(i) = Nothing
             End If
         Next i
+        Finally
+            saAME.Close()
+        End Try
         ComputeHazardMapsLineal = MRLin
     End Function
 
