@@ -72,6 +72,9 @@ Public Class SismoParametrico
         mvarTipoFuente = newTipo
         mvarK1 = newK1
         mvarK2 = newK2
+        ' No polygons yet: slot 0 of the polygon array stays Nothing and mvarImo(0) holds the default model index.
+        ReDim mvarPolate(0 To 0)
+        ReDim mvarImo(0 To 0)
     End Sub
 
     Public Sub Close()
