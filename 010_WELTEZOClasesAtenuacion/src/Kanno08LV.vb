@@ -505,8 +505,8 @@ Public Class Kanno08LV
         q(36) = 1.54
         q(37) = 1.5
         q(38) = 1.46
-        ' s1 and s2 become the Dispersion of the lognormal result. They are picked by the same
-        ' depth test as the median coefficients.
+        ' s1 and s2, in base-10 log units, become the Dispersion of the lognormal result in
+        ' natural-log units. They are picked by the same depth test as the median coefficients.
         s1(1) = 0.37
         s1(2) = 0.37
         s1(3) = 0.38
@@ -639,7 +639,7 @@ Public Class Kanno08LV
         Sa = New VariableAleatoria(TipoDistribucion.LogNormal)
 
         Sa.Central = VLIN
-        Sa.Dispersion = LogSa
+        Sa.Dispersion = LogSa * Math.Log(10.0)
 
         ' The correction is read from the curve by period rather than by index, because the
         ' curve and the coefficient tables use different period grids.
