@@ -190,6 +190,7 @@ Namespace Parameters
                 ' Conversion runs first: text that CInt cannot parse throws into the Catch, and
                 ' the separator check below applies only to strings.
                 Dim aux As Integer = CInt(value)
+                If CDbl(value) <> aux Then Throw New Exception(value.ToString & " is not a properly formatted integer value. Please do not use decimal separator")
                 If TypeOf value Is String Then
                     Dim dsep As String = Various.OurDecimalSeparator
                     Dim valstr As String = CStr(value).Trim
