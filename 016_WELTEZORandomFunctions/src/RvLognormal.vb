@@ -29,6 +29,7 @@ Public Class RvLognormal : Inherits BaseRandom : Implements IRandom
         ' is never taken.
         Xmin = Math.Max(Xmin, 0)
         Xmax = Math.Max(Xmax, 0)
+        If Xmax = Xmin Then Throw New InvalidCastException("Xmax y Xmin tienen que ser diferentes")
         '1-Asignación de variables
         mvarMedian = Mediana : mvarSln = Sln
         '2.- Calculo de parámetros de truncamiento
