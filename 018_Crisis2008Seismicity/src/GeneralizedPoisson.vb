@@ -97,7 +97,9 @@ Public Class GeneralizedPoisson
             End If
         Next
 
-        mivarGRF.DibujaEnBM(width, height, New Font(FontFamily.GenericSansSerif, 8), True, True, False, False)
+        Using fnt As New Font(FontFamily.GenericSansSerif, 8)
+            mivarGRF.DibujaEnBM(width, height, fnt, True, True, False, False)
+        End Using
         Return mivarGRF.BM
     End Function
     Public Sub LoadParametersFromShape(ByVal kini As Integer, _
