@@ -49,4 +49,25 @@ Public Class AttenuationTests
         Assert.Equal(antes, AttenuationModelFactory.Count)
         File.Delete(f)
     End Sub
+
+    <Fact>
+    Public Sub TableEndingInABlankLineLoadsAndAZeroIsReported()
+        Dim f As String = Path.GetTempFileName()
+        File.WriteAllLines(f, {"# : DESCRIPTION : test table", "4 8 3", "1 100 3", "0 0.5",
+                               "20", "2", "0.2", "200", "5", "0.5", "2000", "50", "5", ""})
+        Dim tabla As New AttenuationTable
+        Assert.Empty(tabla.SetParameters(New Hashtable From {{"Attenuation Table", f}}))
+        Assert.Empty(tabla.Validate())
+        File.WriteAllLines(f, {"# : DESCRIPTION : test table", "4 8 3", "1 100 3", "0 0.5",
+                               "20", "0", "0.2", "200", "5", "0.5", "2000", "50", "5"})
+        tabla = New AttenuationTable
+        Assert.Empty(tabla.SetParameters(New Hashtable From {{"Attenuation Table", f}}))
+        Assert.Single(tabla.Validate())
+        File.Delete(f)
+    End Sub
+
+    <Fact>
+    Public Sub GeneralWithoutItsFileGivesAMessage()
+        Assert.Contains("Generalized attenuation file Empty does not exist", New General().Validate().Cast(Of String))
+    End Sub
 End Class

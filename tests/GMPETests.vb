@@ -51,4 +51,32 @@ Public Class GMPETests
         Assert.Equal(0.0, sa.ProbEx(2 * libre.Central), 12)
         Assert.Equal(1 - 0.5 / libre.ProbNoEx(2 * libre.Central), sa.ProbEx(libre.Central), 6)
     End Sub
+
+    <Fact>
+    Public Sub SEA99TruncatedAtSigmasAboveTheMedian()
+        ' A negative sigma truncation n caps the lognormal at median * e^(|n| sigma).
+        Dim modelo As New Crisis2008.NewAttenuation.AttenuationClasses.SEA99
+        Dim libre = Mediana(modelo, 6, 10, 20, 0.1)
+        Assert.Empty(modelo.SetParameters(New Hashtable From {{"Sigma truncation", -3}}))
+        Assert.Equal(libre.Central * Math.Exp(3 * libre.Dispersion), Mediana(modelo, 6, 10, 20, 0.1).Xmax, 9)
+    End Sub
+
+    <Fact>
+    Public Sub AtkinsonBooreUnderAndOverTheSource()
+        ' AB03 in-slab, M 7 at 60 km right under the site: R = sqrt(depth^2 + delta^2).
+        Dim ab03 As New Crisis2008.ExtraGMPE.AtkinsonBoore03
+        Assert.Empty(ab03.SetParameters(New Hashtable From {{"Fault type", 1}}))
+        Dim rr As Double = Math.Sqrt(60 ^ 2 + (0.00724 * 10 ^ (0.507 * 7)) ^ 2)
+        Assert.Equal(10 ^ (-0.04713 + 0.6909 * 7 + 0.0113 * 60 - 0.00202 * rr - 10 ^ (0.301 - 0.07) * Math.Log10(rr)), Mediana(ab03, 7, 60, 0, 0).Central, 6)
+        ' AB06 hard rock: beyond 140 km the sixth period decays with c6 = -2.97; at Rjb 0 the logs take 1 km.
+        Dim ab06 As New Crisis2008.ExtraGMPE.AtkinsonBoore06
+        Assert.Equal(10 ^ (0.911 + 0.98 * 6 - 0.0621 * 36 + (-2.36 + 0.126 * 6) * Math.Log10(70) + (-2.97 + 0.191 * 6) * Math.Log10(200 / 140) - 0.000579 * 200), Mediana(ab06, 6, 10, 200, 0.063).Central, 9)
+        Assert.Equal(Mediana(ab06, 6, 10, 1, 0.063).Central * 10 ^ 0.000579, Mediana(ab06, 6, 10, 0, 0.063).Central, 6)
+    End Sub
+
+    <Fact>
+    Public Sub Kanno08DispersionInNaturalLog()
+        ' The table's sigma 0.37 is in log10 units.
+        Assert.Equal(0.37 * Math.Log(10), Mediana(New Crisis2008.ExtraGMPE.Kanno08, 7, 10, 50, 0).Dispersion, 9)
+    End Sub
 End Class

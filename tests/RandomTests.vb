@@ -13,4 +13,12 @@ Public Class RandomTests
         Assert.Equal(0.0, t.ProbabilidadExcedencia(2), 12)
         Assert.Equal(2 * 0.1586553, 1 - t.ProbabilidadExcedencia(2 * Math.Exp(-0.5)), 0.0000004)
     End Sub
+
+    <Fact>
+    Public Sub TruncatedWithAnOpenBoundInvertsItsCDF()
+        Dim v As New VariableAleatoria(TipoDistribucion.Normal, 0, 1, 1, True, Double.NegativeInfinity, 1)
+        Dim t = System.Threading.Tasks.Task.Run(Function() v.InverseCDF(0.5))
+        Assert.True(t.Wait(5000))
+        Assert.Equal(0.5, v.ProbNoEx(t.Result), 4)
+    End Sub
 End Class

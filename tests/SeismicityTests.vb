@@ -84,4 +84,14 @@ Public Class SeismicityTests
         names.Sort()
         Assert.Equal(expected, names.ToArray)
     End Sub
+
+    <Fact>
+    Public Sub ModifiedGRWithNoBetaSpreadsTheRateEvenly()
+        Dim gr As ISeismicity = New ModifiedGR()
+        gr.SetParameters("", Pars("M0", 4.5, "L0", 2.5, "EB", 1.8, "CB", 0.0, "EMU", 7.5, "DMU", 0.0))
+        gr.SetParameters("", Pars("EB", 0.0))
+        For Each b As MagProbs In gr.GetMagnitudesAndProbabilities(3, Nothing)
+            Assert.Equal(2.5 / 3, b.Probabilities.PoissonRate, 9)
+        Next
+    End Sub
 End Class

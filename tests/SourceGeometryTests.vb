@@ -73,4 +73,16 @@ Public Class SourceGeometryTests
         nombres.Sort(StringComparer.Ordinal)
         Assert.Equal({"Area", "Grid", "Line", "SSG"}, nombres.ToArray)
     End Sub
+
+    <Fact>
+    Public Sub LineRuptureDistancesAreMeasuredFromTheRupturedStretch()
+        ' A 10 km rupture centred on a 10 km segment 20 km deep: Rrup straight above is the depth;
+        ' 25 km past the segment's end in plan, Joyner-Boore is 25 km.
+        Dim foco As New Hypocenter
+        foco.FillHypoGeometry(New Segmento(New PointType(95, 0, 20), New PointType(105, 0, 20)).SacaVectoresUnitarios, New PointType(100, 0, 20), 1, TipoRuptura.Line, 0)
+        foco.SetRuptureSize(10)
+        Assert.Equal(20.0, foco.GetDistance(New PointType(100, 0, 0), TipoDistancia.Rrup), 9)
+        Assert.Equal(25.0, foco.GetDistance(New PointType(130, 0, 0), TipoDistancia.JyB), 9)
+        Assert.Equal(Math.Sqrt(25 ^ 2 + 20 ^ 2), foco.GetDistance(New PointType(130, 0, 0), TipoDistancia.Rrup), 9)
+    End Sub
 End Class
