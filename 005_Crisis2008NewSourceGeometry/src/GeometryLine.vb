@@ -393,18 +393,19 @@ Imports System.Drawing
 
     Public Function WriteToDatFile() As ArrayList Implements IGeometry.WriteToDatFile
         Dim output As New ArrayList
+        Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
 
         ' The layout is the vertex count, one "x,y,z" line per vertex, BreaksAlways, then "K1,K2".
         ' LoadFrom2012DatFile reads the same sequence, so change both together.
         output.Add(Me.Vertex.Nver)
         For i = 1 To Me.Vertex.Nver
-            output.Add("  " & Me.Vertex.Vertice(i).x & "," & Me.Vertex.Vertice(i).y & "," & Me.Vertex.Vertice(i).z)
+            output.Add("  " & Me.Vertex.Vertice(i).x.ToString(ic) & "," & Me.Vertex.Vertice(i).y.ToString(ic) & "," & Me.Vertex.Vertice(i).z.ToString(ic))
         Next
 
         output.Add(BreaksAlways.ToString)
         ' LoadFrom2012DatFile splits this line on commas and spaces, so each value must format
         ' without either character.
-        output.Add((K1).ToString & "," & (K2).ToString)
+        output.Add((K1).ToString(ic) & "," & (K2).ToString(ic))
 
         Return output
     End Function
@@ -435,6 +436,7 @@ Imports System.Drawing
         Dim CharSeparators(1) As Char
         Dim stringVector() As String
         Dim pt As PointType
+        Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
 
         'Leyendo el archivo de intensidad
         CharSeparators(0) = " "
@@ -446,9 +448,9 @@ Imports System.Drawing
         For i = 1 To Nvertex
             pt = New PointType
             stringVector = CType(sr.ReadLine(), String).Split(CharSeparators, StringSplitOptions.RemoveEmptyEntries)
-            pt.x = CType(stringVector(0), Double)
-            pt.y = CType(stringVector(1), Double)
-            pt.z = CType(stringVector(2), Double)
+            pt.x = Double.Parse(stringVector(0), ic)
+            pt.y = Double.Parse(stringVector(1), ic)
+            pt.z = Double.Parse(stringVector(2), ic)
             Vertex.AddVertex(pt)
         Next
 
@@ -475,6 +477,7 @@ Imports System.Drawing
         Dim Vertex As New Poligono(0)
         Dim CharSeparators(1) As Char
         Dim stringVector() As String
+        Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
 
         'Leyendo el archivo de intensidad
         CharSeparators(0) = " "
@@ -485,9 +488,9 @@ Imports System.Drawing
         For i = 1 To Nvertex
             Dim pt As New PointType
             stringVector = sr.ReadLine.Split(CharSeparators, StringSplitOptions.RemoveEmptyEntries)
-            pt.x = CType(stringVector(0), Double)
-            pt.y = CType(stringVector(1), Double)
-            pt.z = CType(stringVector(2), Double)
+            pt.x = Double.Parse(stringVector(0), ic)
+            pt.y = Double.Parse(stringVector(1), ic)
+            pt.z = Double.Parse(stringVector(2), ic)
             Vertex.AddVertex(pt)
         Next
         Vertex.NombrePol = "Vertex polyline"
@@ -496,8 +499,8 @@ Imports System.Drawing
         'LEER LAS VARIABLES 5 Y 6
         Dim BreaksAlways As Boolean = CBool(sr.ReadLine())
         stringVector = sr.ReadLine.Split(CharSeparators, StringSplitOptions.RemoveEmptyEntries)
-        Dim K1 As Double = CType(stringVector(0), Double)
-        Dim K2 As Double = CType(stringVector(1), Double)
+        Dim K1 As Double = Double.Parse(stringVector(0), ic)
+        Dim K2 As Double = Double.Parse(stringVector(1), ic)
 
         ht = New Hashtable()
         ht.Add("Vertex", Vertex)
