@@ -341,16 +341,17 @@ Imports WELTEZO.FileTypes
     Public Function WriteToDatFile() As ArrayList Implements IGeometry.WriteToDatFile
         'Se utiliza en CrisisGIS para guardar el archivo dat
         Dim OutPut As New System.Collections.ArrayList
+        Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
         ' The layout is the one read by LoadFrom2012DatFile: a count, then "x,y,z" lines,
         ' TreatAsFault, BreaksAlways and "K1,K2". The reader splits on spaces and commas, so no
         ' number may contain either.
         OutPut.Add(Vertex.Nver)
         For n As Integer = 1 To Vertex.Nver
-            OutPut.Add("  " & Vertex.Vertice(n).x & "," & Vertex.Vertice(n).y & "," & Vertex.Vertice(n).z)
+            OutPut.Add("  " & Vertex.Vertice(n).x.ToString(ic) & "," & Vertex.Vertice(n).y.ToString(ic) & "," & Vertex.Vertice(n).z.ToString(ic))
         Next
         OutPut.Add(TreatAsFault.ToString)
         OutPut.Add(BreaksAlways.ToString)
-        OutPut.Add(K1.ToString & "," & K2.ToString)
+        OutPut.Add(K1.ToString(ic) & "," & K2.ToString(ic))
         Return OutPut
     End Function
 
@@ -364,6 +365,7 @@ Imports WELTEZO.FileTypes
 
         Dim splitters() As Char = {" "c, ","c}
         Dim wH As New Hashtable
+        Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
 
         Dim NVer As Integer = sr.ReadLine
         Dim wPoly As New Poligono(0)
@@ -375,9 +377,9 @@ Imports WELTEZO.FileTypes
             ' read.
             wSplitRecord = sr.ReadLine.Split(splitters, StringSplitOptions.RemoveEmptyEntries)
 
-            wPoint.x = CDbl(wSplitRecord(0))
-            wPoint.y = CDbl(wSplitRecord(1))
-            wPoint.z = CDbl(wSplitRecord(2))
+            wPoint.x = Double.Parse(wSplitRecord(0), ic)
+            wPoint.y = Double.Parse(wSplitRecord(1), ic)
+            wPoint.z = Double.Parse(wSplitRecord(2), ic)
 
             wPoly.AddVertex(wPoint)
         Next
@@ -397,6 +399,7 @@ Imports WELTEZO.FileTypes
     Public Sub LoadFrom2012DatFile(ByVal sr As System.IO.StreamReader, datPath As String) Implements IGeometry.LoadFrom2012DatFile
         Dim splitters() As Char = {" "c, ","c}
         Dim wH As New Hashtable
+        Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
 
         Dim NVer As Integer = sr.ReadLine
         Dim wPoly As New Poligono(0)
@@ -406,9 +409,9 @@ Imports WELTEZO.FileTypes
             Dim wSplitRecord As String()
             wSplitRecord = sr.ReadLine.Split(splitters, StringSplitOptions.RemoveEmptyEntries)
 
-            wPoint.x = CDbl(wSplitRecord(0))
-            wPoint.y = CDbl(wSplitRecord(1))
-            wPoint.z = CDbl(wSplitRecord(2))
+            wPoint.x = Double.Parse(wSplitRecord(0), ic)
+            wPoint.y = Double.Parse(wSplitRecord(1), ic)
+            wPoint.z = Double.Parse(wSplitRecord(2), ic)
 
             wPoly.AddVertex(wPoint)
         Next
@@ -429,8 +432,8 @@ Imports WELTEZO.FileTypes
 
         Dim wKRecord() As String
         wKRecord = sr.ReadLine.Split(splitters, StringSplitOptions.RemoveEmptyEntries)
-        wH.Add("K1", CDbl(wKRecord(0)))
-        wH.Add("K2", CDbl(wKRecord(1)))
+        wH.Add("K1", Double.Parse(wKRecord(0), ic))
+        wH.Add("K2", Double.Parse(wKRecord(1), ic))
 
         LoadData(wH, datPath)
     End Sub
