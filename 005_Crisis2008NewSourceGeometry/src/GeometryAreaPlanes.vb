@@ -344,19 +344,20 @@ Imports System.IO
   ''' </summary>
   Public Function WriteToDatFile() As System.Collections.ArrayList Implements IGeometry.WriteToDatFile
     Dim myStrings As ArrayList = New ArrayList
+    Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
     myStrings.Add(Vertex.Nver)
     For i = 1 To Vertex.Nver
       myStrings.Add(
-         "  " & Vertex.Vertice(i).x &
-         "," & Vertex.Vertice(i).y &
-         "," & Vertex.Vertice(i).z
+         "  " & Vertex.Vertice(i).x.ToString(ic) &
+         "," & Vertex.Vertice(i).y.ToString(ic) &
+         "," & Vertex.Vertice(i).z.ToString(ic)
          )
     Next
 
-    myStrings.Add(K1.ToString & "," & K2.ToString)
+    myStrings.Add(K1.ToString(ic) & "," & K2.ToString(ic))
     Dim myVt As PointType = NormalVector
     ' The unit normal is written, so a reload keeps the direction but not the original length.
-    myStrings.Add(myVt.x.ToString & "," & myVt.y.ToString & "," & myVt.z.ToString)
+    myStrings.Add(myVt.x.ToString(ic) & "," & myVt.y.ToString(ic) & "," & myVt.z.ToString(ic))
     Return myStrings
   End Function
 
@@ -376,6 +377,7 @@ Imports System.IO
   Public Sub LoadFrom2012DatFile(sr As IO.StreamReader, ByVal datPath As String) Implements IGeometry.LoadFrom2012DatFile
     Dim separators() As Char = {" "c, ","c}
     Dim myCol As Hashtable = New Hashtable
+    Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
     '
     '    List of parameters
     '
@@ -386,9 +388,9 @@ Imports System.IO
     For i = 1 To Nv
       Dim point As PointType = New PointType
       Dim saux() = sr.ReadLine.Split(separators, StringSplitOptions.RemoveEmptyEntries)
-      point.x = saux(0)
-      point.y = saux(1)
-      point.z = saux(2)
+      point.x = Double.Parse(saux(0), ic)
+      point.y = Double.Parse(saux(1), ic)
+      point.z = Double.Parse(saux(2), ic)
       myPol.AddVertex(point)
     Next
     myPol.NombrePol = "Vertex polygon"
@@ -397,12 +399,12 @@ Imports System.IO
     '--------------------------------------------------------------------------
     'Read K1 and K2
     Dim L() = sr.ReadLine.Split(separators, StringSplitOptions.RemoveEmptyEntries)
-    myCol.Add("K1", CDbl(L(0)))
-    myCol.Add("K2", CDbl(L(1)))
+    myCol.Add("K1", Double.Parse(L(0), ic))
+    myCol.Add("K2", Double.Parse(L(1), ic))
     L = sr.ReadLine.Split(separators, StringSplitOptions.RemoveEmptyEntries)
-    myCol.Add("Nx", CDbl(L(0)))
-    myCol.Add("Ny", CDbl(L(1)))
-    myCol.Add("Nz", CDbl(L(2)))
+    myCol.Add("Nx", Double.Parse(L(0), ic))
+    myCol.Add("Ny", Double.Parse(L(1), ic))
+    myCol.Add("Nz", Double.Parse(L(2), ic))
     LoadData(myCol, datPath)
   End Sub
 
