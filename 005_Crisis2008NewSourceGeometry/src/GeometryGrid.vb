@@ -708,6 +708,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <remarks></remarks>
  Public Function WriteToDatFile() As ArrayList Implements IGeometry.WriteToDatFile
    Dim l As New ArrayList
+   Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
    ' Line order must match LoadFrom2012DatFile: header, map file, angle paths, depth, then K1 and
    ' K2.
    l.Add(Me.GrdHeaderToString)
@@ -719,8 +720,8 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
    ' The reader splits on commas and trims. It takes three entries as explicit paths and a single
    ' entry as a folder name.
    l.Add(Me.AnglePathX + " , " + Me.AnglePathY + " , " + Me.AnglePathZ)
-   l.Add(Me.Depth.ToString)
-   l.Add(Me.K1.ToString + "," + Me.K2.ToString)
+   l.Add(Me.Depth.ToString(ic))
+   l.Add(Me.K1.ToString(ic) + "," + Me.K2.ToString(ic))
 
    Return l
  End Function
@@ -746,8 +747,9 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 
  Private Function GrdHeaderToString() As String
    Dim gh As GridHeader = MyGridHeader
+   Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
        ' Field order Xlo, Xhi, Ylo, Yhi, Nx, Ny matches the first line parsed by both loaders.
-       Dim s As String = gh.Xlo & "," & gh.Xhi & "," & gh.Ylo & "," & gh.Yhi & "," & gh.Nx & "," & gh.Ny
+       Dim s As String = gh.Xlo.ToString(ic) & "," & gh.Xhi.ToString(ic) & "," & gh.Ylo.ToString(ic) & "," & gh.Yhi.ToString(ic) & "," & gh.Nx & "," & gh.Ny
        Return s
  End Function
 
@@ -756,10 +758,11 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
      Dim gh As GridHeader = Nothing
      Dim sep As Char() = New Char() {","c}
      Dim arr() As String = s.Split(sep)
-           Dim Xlo As Double = CType(arr(0), Double)
-           Dim Xhi As Double = CType(arr(1), Double)
-           Dim Ylo As Double = CType(arr(2), Double)
-           Dim Yhi As Double = CType(arr(3), Double)
+     Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
+           Dim Xlo As Double = Double.Parse(arr(0), ic)
+           Dim Xhi As Double = Double.Parse(arr(1), ic)
+           Dim Ylo As Double = Double.Parse(arr(2), ic)
+           Dim Yhi As Double = Double.Parse(arr(3), ic)
            Dim Nx As Short = CType(arr(4), Short)
            Dim Ny As Short = CType(arr(5), Short)
            gh = New GridHeader(Nx, Ny, Xlo, Xhi, Ylo, Yhi, 0.0, 0.0)
@@ -815,21 +818,22 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 
    Dim K1, K2 As Double
    Dim splitStr As String
+   Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
 
    Dim lH2 As New Hashtable
    Dim chars3() As Char = New Char() {","c, " "c}
    splitStr = line0
    Dim arr() As String = splitStr.Split(chars3, StringSplitOptions.RemoveEmptyEntries)
 
-   Dim Xmin As Double = CType(arr(0), Double)
-   Dim Xmax As Double = CType(arr(1), Double)
-   Dim Ymin As Double = CType(arr(2), Double)
-   Dim Ymax As Double = CType(arr(3), Double)
+   Dim Xmin As Double = Double.Parse(arr(0), ic)
+   Dim Xmax As Double = Double.Parse(arr(1), ic)
+   Dim Ymin As Double = Double.Parse(arr(2), ic)
+   Dim Ymax As Double = Double.Parse(arr(3), ic)
    Dim Nx As Short = CType(arr(4), Short)
    Dim Ny As Short = CType(arr(5), Short)
    Dim arr3() As String = lne4.Split(Chars, StringSplitOptions.RemoveEmptyEntries)
-   K1 = CType(arr3(0), Double)
-   K2 = CType(arr3(1), Double)
+   K1 = Double.Parse(arr3(0), ic)
+   K2 = Double.Parse(arr3(1), ic)
 
    lH2.Add("Xmin", Xmin)
    lH2.Add("Xmax", Xmax)
@@ -859,8 +863,8 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
      lH2.Add("AnglePathZ", arr4(2).Trim())
    End If
 
-   ' Depth is passed on as the raw line text.
-   lH2.Add("Depth", lne3)
+   ' Depth is parsed here: as raw text the parameter would read it in the machine's culture.
+   lH2.Add("Depth", Double.Parse(lne3, System.Globalization.NumberStyles.Float, ic))
    lH2.Add("K1", K1)
    lH2.Add("K2", K2)
 
@@ -878,13 +882,14 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
    line3 = sr.ReadLine().Trim()
 
    Dim splitStr As String
+   Dim ic As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
    splitStr = line0
    Dim arr() As String = splitStr.Split(Chars, StringSplitOptions.RemoveEmptyEntries)
 
-   Dim Xmin As Double = CType(arr(0), Double)
-   Dim Xmax As Double = CType(arr(1), Double)
-   Dim Ymin As Double = CType(arr(2), Double)
-   Dim Ymax As Double = CType(arr(3), Double)
+   Dim Xmin As Double = Double.Parse(arr(0), ic)
+   Dim Xmax As Double = Double.Parse(arr(1), ic)
+   Dim Ymin As Double = Double.Parse(arr(2), ic)
+   Dim Ymax As Double = Double.Parse(arr(3), ic)
    Dim Nx As Short = CType(arr(4), Short)
    Dim Ny As Short = CType(arr(5), Short)
 
@@ -909,7 +914,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
      lH2.Add("AnglePathZ", "Empty")
    End If
 
-   lH2.Add("Depth", line3)
+   lH2.Add("Depth", Double.Parse(line3, System.Globalization.NumberStyles.Float, ic))
    lH2.Add("K1", K1)
    lH2.Add("K2", k2)
 
