@@ -273,4 +273,18 @@ Public Class InputGeometryTests
             Assert.Contains(Drawing.Color.Blue.ToArgb, From x In Enumerable.Range(0, bm.Width), y In Enumerable.Range(0, bm.Height) Select bm.GetPixel(x, y).ToArgb)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RuptureRelationDialogClosedWithoutSelectKeepsK1AndK2()
+        Using f As New frmGeom
+            f.Show()
+            f.Combonom.SelectedIndex = 1
+            f.GL_K1.Text = "1.5" : f.GL_K2.Text = "0.5"
+            Using r As New Respuestas(DialogResult.Cancel)
+                f.btnLineChoose.PerformClick()
+                Assert.Single(r.Titulos)
+            End Using
+            Assert.Equal({"1.5", "0.5"}, {f.GL_K1.Text, f.GL_K2.Text})
+        End Using
+    End Sub
 End Class

@@ -276,4 +276,38 @@ Public Class InputScreensTests
             Assert.Equal(0, HM.NumSiteEffectsGrids)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SpectralOrdinateEditedBeforeTheCountChangesIsKept()
+        Using f As New Frminte
+            f.Show()
+            f.txtT.Text = "0.3" : f.TxtAO.Text = "3" : f.TxtAU.Text = "3000"
+            f.txtNT.Text = "2"
+        End Using
+        Assert.Equal({0.3, 3, 3000}, {HM.Ospec(1).T, HM.Ospec(1).Amin, HM.Ospec(1).Amax})
+    End Sub
+
+    <Fact>
+    Public Sub PresentClassNotAllowedForTheGeometryIsReturnedByItsName()
+        Using d As New frmClaseSismicidad
+            Assert.True(d.Inicializar("Gridded Seismicity", HM.Reg(1), HM.AttMod))
+            Respuestas.Durante(Sub() d.ShowDialog(), New Action(Of Form)(Sub(x) CType(x, frmClaseSismicidad).btnExit.PerformClick()))
+            Assert.Equal("Gridded Seismicity", d.selectedClass)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GlobalParameterWithTrailingTextIsRefusedAndTimeFramesStillRecalculate()
+        Using f As New frmParGlob
+            f.Show()
+            f.TxtRMAX.Text = "300x"
+            Using r As New Respuestas(DialogResult.OK)
+                f.cmdExit.PerformClick()
+                Assert.Equal({"Invalid values"}, r.Titulos)
+            End Using
+            Assert.Equal(500.0, HM.MaximumIntegrationDistance)
+            f.gridTF.Item(0, 0).Value = 200.0
+            Assert.Equal("PE in 200 years", f.gridRP.Columns(1).HeaderText)
+        End Using
+    End Sub
 End Class
