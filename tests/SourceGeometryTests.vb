@@ -85,4 +85,27 @@ Public Class SourceGeometryTests
         Assert.Equal(25.0, foco.GetDistance(New PointType(130, 0, 0), TipoDistancia.JyB), 9)
         Assert.Equal(Math.Sqrt(25 ^ 2 + 20 ^ 2), foco.GetDistance(New PointType(130, 0, 0), TipoDistancia.Rrup), 9)
     End Sub
+
+    <Fact>
+    Public Sub DataFileLinesReadBackUnderACommaDecimalCulture()
+        Dim ssg As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(ssg, {"hdr", "1", "-98.0,16.8,15,0,0,1"})
+        Dim cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Try
+            Dim l As IGeometry = Fuente(New GeometryLine, New PointType(-99.5, 19.25, 10), New PointType(-98, 19, 10.5))
+            Dim s As IGeometry = New GeometrySSG
+            s.LoadFrom2012DatFile(New IO.StreamReader(New IO.MemoryStream(Text.Encoding.ASCII.GetBytes(ssg & vbCrLf & "0.5,1.5"))), "")
+            Assert.Equal(0.5, CDbl(CType(s, BaseGeometry).getParameter("K1")))
+            For Each g As IGeometry In {l, s}
+                Dim lineas = String.Join(vbCrLf, g.WriteToDatFile().Cast(Of Object))
+                Dim leida As IGeometry = CType(Activator.CreateInstance(g.GetType), IGeometry)
+                leida.LoadFrom2012DatFile(New IO.StreamReader(New IO.MemoryStream(Text.Encoding.ASCII.GetBytes(lineas))), "")
+                Assert.Equal(lineas, String.Join(vbCrLf, leida.WriteToDatFile().Cast(Of Object)))
+            Next
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+            IO.File.Delete(ssg)
+        End Try
+    End Sub
 End Class
