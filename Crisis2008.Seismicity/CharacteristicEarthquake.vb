@@ -78,7 +78,7 @@ Imports System.Globalization
             NormalMZ.Dispersion = normalSMT.Dispersion
 
             ' The same formula is in GetMomentRate, so a change here must be made there too.
-            MR = k * 1.1220184543019652E+16 * Math.Exp((central ^ 2 - normalSMT.Central ^ 2) / 2 / normalSMT.Dispersion ^ 2) * (NormalMZ.ProbNoEx(mvarMu) - NormalMZ.ProbNoEx(mvarM0))
+            MR = k * SeismicityFactory.CteC * Math.Exp((central ^ 2 - normalSMT.Central ^ 2) / 2 / normalSMT.Dispersion ^ 2) * (NormalMZ.ProbNoEx(mvarMu) - NormalMZ.ProbNoEx(mvarM0))
             Return MR
         End Get
     End Property
@@ -248,7 +248,7 @@ Imports System.Globalization
         NormalMZ.Central = central
         NormalMZ.Dispersion = normalSMT.Dispersion
 
-        MR = k * 1.1220184543019652E+16 * Math.Exp((central ^ 2 - normalSMT.Central ^ 2) / 2 / normalSMT.Dispersion ^ 2) * (NormalMZ.ProbNoEx(mvarMu) - NormalMZ.ProbNoEx(mvarM0))
+        MR = k * SeismicityFactory.CteC * Math.Exp((central ^ 2 - normalSMT.Central ^ 2) / 2 / normalSMT.Dispersion ^ 2) * (NormalMZ.ProbNoEx(mvarMu) - NormalMZ.ProbNoEx(mvarM0))
 
 
         ' MomRate has the same upper bound as Tf, and every index from 1 gets the same rate. Index

@@ -376,7 +376,7 @@ Public Class GeneralizedNP
             md = Me.GetMagnitudesAndProbabilities(0, source)
 
             For Each mp As MagProbs In md
-                Dim rate As Double = 1.1220184543019652E+16 * Math.Exp(SeismicityFactory.CteD * mp.Magnitude)
+                Dim rate As Double = SeismicityFactory.CteC * Math.Exp(SeismicityFactory.CteD * mp.Magnitude)
                 If mp.Probabilities.AllZero = False Then
 
                     For isre As Integer = 1 To mvarNs

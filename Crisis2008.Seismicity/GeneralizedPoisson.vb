@@ -154,7 +154,7 @@ Public Class GeneralizedPoisson
             'Calculamos las tasas anuales de momento equivalentes...
             'de cada una de las fuentes
             For j As Integer = 1 To Me.NumMagBins
-                M0Rate = M0Rate + mvarPoissonRates(k, j) * 1.1220184543019652E+16 * Math.Exp(SeismicityFactory.CteD * mvarMagnitudes(j))
+                M0Rate = M0Rate + mvarPoissonRates(k, j) * SeismicityFactory.CteC * Math.Exp(SeismicityFactory.CteD * mvarMagnitudes(j))
             Next
         Next
         ' Only the size of Tf is used; entries 1..UBound(Tf) get the same total and element 0

@@ -180,7 +180,7 @@ Public Class GriddedSeismicity
                     Dim N0 As Double
                     ' Dividing by the difference of exponentials normalises the truncated
                     ' exponential density so that its integral from M0 to MU equals L0.
-                    N0 = 1.1220184543019652E+16 * L0 * EB / (Math.Exp(-EB * M0) - Math.Exp(-EB * MU))
+                    N0 = SeismicityFactory.CteC * L0 * EB / (Math.Exp(-EB * M0) - Math.Exp(-EB * MU))
                     Dim M0Local As Double = 0.0
                     ' The closed-form integral of exp((CteD - beta) m) divides by beta - CteD;
                     ' when the two are equal the integrand is constant and the integral is N0

@@ -153,7 +153,7 @@ Public Class ModifiedGR
 
         '1.1220184543019652e+16 aproximadamente son 7 Mt en kg.m^2
         'Es el factor de normalización
-        ML = 1.1220184543019652E+16 * mvarLambda0 * mvarEbeta / (Math.Exp(-mvarEbeta * mvarM0) - Math.Exp(-mvarEbeta * mvarEmu))
+        ML = SeismicityFactory.CteC * mvarLambda0 * mvarEbeta / (Math.Exp(-mvarEbeta * mvarM0) - Math.Exp(-mvarEbeta * mvarEmu))
         '*************************************************************
 
         If mvarEbeta <> SeismicityFactory.CteD Then
