@@ -379,9 +379,9 @@ Public Class TP05
 
 
     Dim Mw As Double = hypocenter.Magnitud
-    ' Despite its name, Rjb holds the rupture distance, which matches the DistanceType this model
+    ' Rrup holds the rupture distance, which matches the DistanceType this model
     ' reports.
-    Dim Rjb As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rrup)
+    Dim Rrup As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rrup)
     Dim Ln_SA As Double
 
 
@@ -391,21 +391,21 @@ Public Class TP05
 
     ' R can never reach zero because the squared magnitude term is always positive. This keeps
     ' Math.Log(R) in F3 defined even when the site sits on the rupture.
-    Dim R As Double = Math.Sqrt(Math.Pow(Rjb, 2) + Math.Pow(C_5(I) * Math.Exp(C_6(I) * Mw + C_7(I) * Math.Pow((8.5 - Mw), 2.5)), 2))
+    Dim R As Double = Math.Sqrt(Math.Pow(Rrup, 2) + Math.Pow(C_5(I) * Math.Exp(C_6(I) * Mw + C_7(I) * Math.Pow((8.5 - Mw), 2.5)), 2))
 
     ' Math.Pow with a negative base and the fractional exponent 2.5 returns NaN, so Mw must stay
     ' below 8.5. The declared MaximumValidMagnitude of 8.2 keeps it there.
     F1 = C_1(I) + C_2(I) * Mw + C_3(I) * Math.Pow((8.5 - Mw), 2.5)
 
-    ' The three branches join without a jump, because Log(Rjb/70) is 0 at 70 km and Log(Rjb/130)
-    ' is 0 at 130 km. Example for I = 1 and Rjb = 100: F2 = 1.41*ln(100/70) + 0.00946*ln(104.5),
+    ' The three branches join without a jump, because Log(Rrup/70) is 0 at 70 km and Log(Rrup/130)
+    ' is 0 at 130 km. Example for I = 1 and Rrup = 100: F2 = 1.41*ln(100/70) + 0.00946*ln(104.5),
     ' which is about 0.503 + 0.044 = 0.547.
-    If Rjb <= 70 Then
-      F2 = C_9(I) * Math.Log(Rjb + 4.5)
-    ElseIf Rjb > 70 And Rjb <= 130 Then
-      F2 = C_10(I) * Math.Log(Rjb / 70) + C_9(I) * Math.Log(Rjb + 4.5)
-    ElseIf Rjb > 130 Then
-      F2 = C_11(I) * Math.Log(Rjb / 130) + C_10(I) * Math.Log(Rjb / 70) + C_9(I) * Math.Log(Rjb + 4.5)
+    If Rrup <= 70 Then
+      F2 = C_9(I) * Math.Log(Rrup + 4.5)
+    ElseIf Rrup > 70 And Rrup <= 130 Then
+      F2 = C_10(I) * Math.Log(Rrup / 70) + C_9(I) * Math.Log(Rrup + 4.5)
+    ElseIf Rrup > 130 Then
+      F2 = C_11(I) * Math.Log(Rrup / 130) + C_10(I) * Math.Log(Rrup / 70) + C_9(I) * Math.Log(Rrup + 4.5)
     End If
 
     F3 = (C_4(I) + C_13(I) * Mw) * Math.Log(R) + (C_8(I) + C_12(I) * Mw) * R
