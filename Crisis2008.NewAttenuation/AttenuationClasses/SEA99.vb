@@ -888,15 +888,15 @@ Namespace AttenuationClasses
             ' For row 1, 50 more units of depth add 0.4, a factor of about 2.5.
             prof = hypocenter.GetProf(Site)
 
-            Dim Distancia_Hipo As Double
-            ' Despite its name, this holds the Rrup distance, matching DistanceType.
-            Distancia_Hipo = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rrup)
+            Dim Distancia_Rrup As Double
+            ' This holds the Rrup distance, matching DistanceType.
+            Distancia_Rrup = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.Rrup)
             ' The saturation term grows with magnitude. At magnitude 5 it is 0.0075 × 10^2.535 ≈
             ' 2.57; at magnitude 7 it is 0.0075 × 10^3.549 ≈ 26.6.
             h = 0.0075 * 10 ^ (0.507 * mag)
             ' R is never smaller than h, so Log10(R) is defined even at zero distance. Example:
             ' distance 100 with h 26.6 gives R ≈ 103.5.
-            R = Math.Sqrt(Math.Pow(Distancia_Hipo, 2.0) + Math.Pow(h, 2.0))
+            R = Math.Sqrt(Math.Pow(Distancia_Rrup, 2.0) + Math.Pow(h, 2.0))
 
 
             Dim Accel As New VariableAleatoria(TipoDistribucion.Lognormal)
