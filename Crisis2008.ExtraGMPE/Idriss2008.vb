@@ -21,7 +21,7 @@ Public Class Idriss2008
         Dim mecanismoFalla As String
         Dim IVS70 As Integer
         Dim Tn As Double
-        Dim rhyp As Double
+        Dim rrup As Double
         Dim fN As Double
         Dim mu As Double
         Dim sigma As Double
@@ -36,7 +36,7 @@ Public Class Idriss2008
 
         ' This must stay the same distance type that DistanceType reports. Distance zero is
         ' allowed, because the +10 keeps the logarithm finite at Log(10).
-        rhyp = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
+        rrup = hypocenter.GetDistance(Site, TipoDistancia.Rrup)
         Select Case mecanismoFalla
             Case ("1")
                 fN = 1.0
@@ -47,9 +47,9 @@ Public Class Idriss2008
         ' An M of exactly 6.75 uses the Mp set. Above it, the Mg set is used, and only the a and b
         ' coefficients differ between the two sets.
         If M <= 6.75 Then
-            lnY = a1Mp(I) + a2Mp(I) * M - (b1Mp(I) + b2Mp(I) * M) * Math.Log(rhyp + 10.0) + gMp(I) * rhyp + phiMp(I) * fN
+            lnY = a1Mp(I) + a2Mp(I) * M - (b1Mp(I) + b2Mp(I) * M) * Math.Log(rrup + 10.0) + gMp(I) * rrup + phiMp(I) * fN
         Else
-            lnY = a1Mg(I) + a2Mg(I) * M - (b1Mg(I) + b2Mg(I) * M) * Math.Log(rhyp + 10.0) + gMg(I) * rhyp + phiMg(I) * fN
+            lnY = a1Mg(I) + a2Mg(I) * M - (b1Mg(I) + b2Mg(I) * M) * Math.Log(rrup + 10.0) + gMg(I) * rrup + phiMg(I) * fN
         End If
 
         ' The site term is floored at 0.05 s, so periods 0.01 to 0.04 all get the same site
