@@ -584,7 +584,7 @@ Namespace AttenuationClasses
             Dim mu As Double
             Dim M_w As Double = hypocenter.Magnitud
             ' Distance is requested as Rjb to match DistanceType; the two must change together.
-            Dim R_rup As Double = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JyB)
+            Dim R_jb As Double = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.JyB)
 
             ' The damping parameter stores keys 0–3 (5%, 10%, 20%, 30%), while the coefficient
             ' tables use columns 1–4, hence the +1.
@@ -647,7 +647,7 @@ Namespace AttenuationClasses
 
             ' The sum is in base 10. Magnitude enters linearly. Log10 needs a positive distance:
             ' an Rjb of 0 makes that term infinite, and the result follows it.
-            log = a_1(NumPeriodo, tdamping) + a_2(NumPeriodo, tdamping) * M_w + F_M + G + a_3(NumPeriodo, tdamping) * System.Math.Log10(R_rup)
+            log = a_1(NumPeriodo, tdamping) + a_2(NumPeriodo, tdamping) * M_w + F_M + G + a_3(NumPeriodo, tdamping) * System.Math.Log10(R_jb)
 
             If NumPeriodo > 1 Then
                 ' Each row except the first is scaled by ω² = (2π/T)², with 6.283185308 as 2π. For
