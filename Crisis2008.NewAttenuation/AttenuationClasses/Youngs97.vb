@@ -26,8 +26,8 @@ Namespace AttenuationClasses
 	''' the keys used to read them back, so the two must stay identical.
 	''' </summary>
 	Private Shared mvarNombresParametros(0 To 2) As String
-	Private Shared Coef_1(12), Coef_2(12), Coef_3(12), Coef_4(12), Coef_5(12) As Double
-	Private Shared Coef_B1(12), Coef_B2(12), Coef_B3(12), Coef_B4(12), Coef_B5(12) As Double
+	Private Shared Coef_1(NumPeriodo), Coef_2(NumPeriodo), Coef_3(NumPeriodo), Coef_4(NumPeriodo), Coef_5(NumPeriodo) As Double
+	Private Shared Coef_B1(NumPeriodo), Coef_B2(NumPeriodo), Coef_B3(NumPeriodo), Coef_B4(NumPeriodo), Coef_B5(NumPeriodo) As Double
 
 	''' <summary>
 	''' Rows 1 to 12 of both tables align with mvarPeriodo indices 1 to 12.
@@ -226,7 +226,7 @@ Namespace AttenuationClasses
 
 		' Index 1 is PGA, stored as period zero; the remaining periods must stay ascending and
 		' aligned with the coefficient rows.
-		ReDim mvarPeriodo(0 To 12)
+		ReDim mvarPeriodo(0 To NumPeriodo)
 
 		mvarPeriodo(1) = 0 'For PGA
 		mvarPeriodo(2) = 0.075
@@ -373,29 +373,29 @@ Namespace AttenuationClasses
 
 		Dim acel As New VariableAleatoria(TipoDistribucion.LogNormal)
 
-		Dim LnACEL, Z, H, R, Rrup As Double
+		Dim LnACEL, M, H, R, RHypo As Double
 
-		' Z holds the magnitude, and Rrup is filled with hypocentral distance.
-		Z = hypocenter.Magnitud
-		Rrup = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Focal)
+		' M holds the magnitude, and RHypo is filled with hypocentral distance.
+		M = hypocenter.Magnitud
+		RHypo = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Focal)
 		H = hypocenter.GetProf(Site)
 
 		Select Case paramSoilType
 			Case 0
 				' Magnitude-dependent distance offset. At M7 it adds 1.7818 * e^3.878, about 86
-				' km, to Rrup.
-				R = Rrup + 1.7818 * Exp(0.554 * Z)
+				' km, to RHypo.
+				R = RHypo + 1.7818 * Exp(0.554 * M)
 				' Natural log of acceleration in g. Depth H adds 0.00607 per unit, and intraslab
 				' events add 0.3846.
-				LnACEL = 0.2418 + 1.414 * Z + Coef_1(I) + Coef_2(I) * (10 - Z) ^ 3 + Coef_3(I) * Log(R) + 0.00607 * H + 0.3846 * paramZt
+				LnACEL = 0.2418 + 1.414 * M + Coef_1(I) + Coef_2(I) * (10 - M) ^ 3 + Coef_3(I) * Log(R) + 0.00607 * H + 0.3846 * paramZt
 				' With Min, the dispersion stops falling above M8. For example, PGA on rock gives
 				' 0.75 at M7 and 0.65 at M8 or larger.
-				acel.Dispersion = Coef_4(I) + Coef_5(I) * Min(Z, 8) ' From Bommer et al. (2003), with M8.4 in the original paper
+				acel.Dispersion = Coef_4(I) + Coef_5(I) * Min(M, 8) ' From Bommer et al. (2003), with M8.4 in the original paper
 			Case 1
 				' At M7 the soil offset is 1.097 * e^4.319, about 82 km.
-				R = Rrup + 1.097 * Exp(0.617 * Z)
-				LnACEL = -0.6687 + 1.438 * Z + Coef_B1(I) + Coef_B2(I) * (10 - Z) ^ 3 + Coef_B3(I) * Log(R) + 0.00648 * H + 0.3643 * paramZt
-				acel.Dispersion = Coef_B4(I) + Coef_B5(I) * Min(Z, 8) ' From Bommer et al. (2003), with M8.4 in the original paper
+				R = RHypo + 1.097 * Exp(0.617 * M)
+				LnACEL = -0.6687 + 1.438 * M + Coef_B1(I) + Coef_B2(I) * (10 - M) ^ 3 + Coef_B3(I) * Log(R) + 0.00648 * H + 0.3643 * paramZt
+				acel.Dispersion = Coef_B4(I) + Coef_B5(I) * Min(M, 8) ' From Bommer et al. (2003), with M8.4 in the original paper
 		End Select
 
 		' Exp undoes the natural log, and 981 converts g to cm/s/s to match OriginalUnits.
