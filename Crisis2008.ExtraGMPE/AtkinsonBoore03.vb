@@ -600,15 +600,15 @@ Public Class AtkinsonBoore03
         Dim R1, b, c As Double
         Dim MW_ As Double, R, PSa_ As Double
         Dim imodFault_, imodSlab_ As Integer
-        Dim G, g_G As Double
+        Dim depth, g_G As Double
 
         Dim PSa As Double
 
         MW_ = hypocenter.Magnitud
         R = hypocenter.GetDistance(Site, DistanceType)
-        ' Here G holds the depth, not a frequency, and it gets the same 100 cap as h_.
-        G = hypocenter.GetProf(Site)
-        R = Math.Sqrt(R ^ 2 + G ^ 2)
+        ' The depth gets the same 100 cap as h_.
+        depth = hypocenter.GetProf(Site)
+        R = Math.Sqrt(R ^ 2 + depth ^ 2)
 
         imodFault_ = 0
         imodSlab_ = 0
@@ -654,8 +654,8 @@ Public Class AtkinsonBoore03
             End Select
         End If
 
-        If G > 100 Then
-            G = 100
+        If depth > 100 Then
+            depth = 100
         End If
 
         ' Rupture radius
@@ -671,7 +671,7 @@ Public Class AtkinsonBoore03
         '***************
 
         b = c_1(1, imodSlab_) + c_2(1, imodFault_) * MW_
-        c = c_3(1, imodFault_) * G + c_4(1, imodFault_) * rr - g_G * Math.Log10(rr)
+        c = c_3(1, imodFault_) * depth + c_4(1, imodFault_) * rr - g_G * Math.Log10(rr)
 
         PSa_ = b + c
 
