@@ -584,13 +584,13 @@ Public Class Kanno08
     End Property
 
     Public Overrides Function getAccelerationIndexedPeriod(ByVal I As Integer, ByVal Site As PointType, ByVal hypocenter As Hypocenter) As VariableAleatoria
-        Dim b, M, L As Double
+        Dim depth, M, L As Double
         ' Vs30 is read on every call, so a changed parameter value applies from the next call.
         Dim Vs30 As Double = CDbl(Me.Parameter("Vs30").Value)
         M = hypocenter.Magnitud
         L = hypocenter.GetDistance(Site, TipoDistancia.Focal)
         ' This depth alone picks the shallow or the deep equation and dispersion.
-        b = hypocenter.GetProf(Site)
+        depth = hypocenter.GetProf(Site)
         Dim medianIntensit As Double = 0.0
         Dim residual As Double = 0.0
         Dim Intensity As VariableAleatoria
@@ -601,7 +601,7 @@ Public Class Kanno08
         Dim C7 As Double = 0.5
 
         ' A depth of exactly 30 uses the shallow coefficients.
-        If b <= 30.0 Then
+        If depth <= 30.0 Then
             ' The d1 term keeps the log argument above zero for the shallow form even when L is 0.
             ' Worked example for I = 1, M = 7, L = 100, Vs30 = 900: 0.56*7 - 0.0031*100 -
             ' log10(117.39) + 0.26 = 3.92 - 0.31 - 2.0696 + 0.26 = 1.8004.
