@@ -20,7 +20,7 @@ Namespace AttenuationClasses
 
         ' Para prever la aceleración espectral horizontal para terremotos intraplaca de subducción a las que pertenecen los intermedios de México.
 
-        Private Shared Coef_1(16), Coef_2(16), Coef_3(16), Coef_4(16), Coef_5(16), Coef_Sigma(16) As Double
+        Private Shared Coef_1(NumPeriodo), Coef_2(NumPeriodo), Coef_3(NumPeriodo), Coef_4(NumPeriodo), Coef_5(NumPeriodo), Coef_Sigma(NumPeriodo) As Double
         ''' <summary>
         ''' Coefficient arrays and mvarPeriodo use indices 1 to 16; index 0 is never filled.
         ''' </summary>
@@ -147,7 +147,7 @@ Namespace AttenuationClasses
             ' This cap is what makes the model modified. Rows 1 to 6 hold 0.007 or 0.008 and drop
             ' to 0.006; the other rows are already at or below it. At 100 km depth, the depth term
             ' becomes 0.6 in log10 instead of 0.8, a factor of about 1.6 lower.
-            For i As Integer = 1 To 16
+            For i As Integer = 1 To NumPeriodo
                 Coef_5(i) = Min(Coef_5(i), 6 / 1000)
             Next
 
@@ -160,7 +160,7 @@ Namespace AttenuationClasses
         Public Sub New()
             MyBase.New()
             mvarUserName = "Empty name"
-            ReDim mvarPeriodo(0 To 16)
+            ReDim mvarPeriodo(0 To NumPeriodo)
 
             mvarPeriodo(1) = 0
             mvarPeriodo(2) = 0.04
@@ -308,7 +308,7 @@ Namespace AttenuationClasses
 
             Dim Acel As VariableAleatoria
 
-            Dim Lnc, MC, Int_Term, Prof, Dist, distl As Double
+            Dim Log10Acel, MC, Int_Term, Prof, Dist, distl As Double
 
             MC = hypocenter.Magnitud
             Prof = 0
@@ -323,12 +323,12 @@ Namespace AttenuationClasses
 
             Acel = New VariableAleatoria(TipoDistribucion.LogNormal)
 
-            ' Despite its name, Lnc is a base-10 logarithm. Coef_4 is 1 in every row, giving 1/R
+            ' Log10Acel is a base-10 logarithm. Coef_4 is 1 in every row, giving 1/R
             ' geometric spreading; Coef_3 adds linear decay with distance and Coef_5 adds growth
             ' with depth.
-            Lnc = Coef_1(I) + Coef_2(I) * MC + Coef_3(I) * distl - Coef_4(I) * Log10(distl) + Coef_5(I) * Prof
-            ' Converts back from log10, so Lnc = 2 gives a median of 100 cm/s/s.
-            Acel.Central = Pow(10, Lnc)
+            Log10Acel = Coef_1(I) + Coef_2(I) * MC + Coef_3(I) * distl - Coef_4(I) * Log10(distl) + Coef_5(I) * Prof
+            ' Converts back from log10, so Log10Acel = 2 gives a median of 100 cm/s/s.
+            Acel.Central = Pow(10, Log10Acel)
             Acel.Dispersion = Coef_Sigma(I)
             Acel.Tipo = TipoDistribucion.LogNormal
 
