@@ -286,7 +286,7 @@ Public Class Garcia05LV
         Dim c2 As Double
 
         'Comment: the distance measure used by this attenuation model is hypocentral distance.
-        Dim lnPGA As Double
+        Dim log10Sa As Double
 
         Mag = hypocenter.Magnitud
 
@@ -310,9 +310,9 @@ Public Class Garcia05LV
         ' The sum is a base-10 logarithm, raised with 10^ below. At period index 1 with Mag 7,
         ' Dist 100 and depth 60: -0.2 + 4.13 - 0.4035 - 2.0148 + 0.48 ≈ 1.992, about 98 cm/s/s
         ' before the correction. Depth raises the median through Coef_5.
-        lnPGA = Coef_1(I) + Coef_2(I) * Mag + Coef_3(I) * Rhypo - Coef_4(I) * Math.Log10(Rhypo) + Coef_5(I) * Prof
+        log10Sa = Coef_1(I) + Coef_2(I) * Mag + Coef_3(I) * Rhypo - Coef_4(I) * Math.Log10(Rhypo) + Coef_5(I) * Prof
 
-        'lnpg is in cm/s2
+        'log10Sa is in cm/s2
 
         c2 = CDbl(Parameter("Eta").Value)
 
@@ -334,14 +334,14 @@ Public Class Garcia05LV
             Else
                 ' The correction is applied in log10 units, as 10^(Cm·Dist). In the example,
                 ' -0.007183405 × 100 ≈ -0.718, so 1.992 drops to 1.273, about 18.8 cm/s/s.
-                lnPGA = lnPGA + Cm(I) * Dist
+                log10Sa = log10Sa + Cm(I) * Dist
             End If
 
         Else
-            lnPGA = lnPGA + Cm(I) * Dist
+            log10Sa = log10Sa + Cm(I) * Dist
         End If
 
-        Sa.Central = (Math.Pow(10, lnPGA))
+        Sa.Central = (Math.Pow(10, log10Sa))
         ' The dispersion is per period and does not change with the correction.
         Sa.Dispersion = Coef_Sigma(I)
 
