@@ -591,7 +591,7 @@ Public Class Kanno08LV
         Dim LogSa As Double
         Dim VLIN As Double
         Dim Mag As Double
-        Dim lnCm As Double
+        Dim log10Cm As Double
         Dim Dist As Double
         Dim PROF As Double
         Dim Ve As Double
@@ -633,8 +633,8 @@ Public Class Kanno08LV
         End If
         ' Continuing the example with Vs30 = 900: 2.196 - 0.275 ≈ 1.922, so VLIN ≈ 83.5
         ' cm/sec2.
-        lnCm = p(I) * Math.Log10(Vs30) + q(I)
-        Log10PGA = lnCm + Log10PGA
+        log10Cm = p(I) * Math.Log10(Vs30) + q(I)
+        Log10PGA = log10Cm + Log10PGA
         VLIN = Math.Pow(10, Log10PGA)
         Sa = New VariableAleatoria(TipoDistribucion.LogNormal)
 
