@@ -281,16 +281,16 @@ Public Class DGarcia05Modificada
 
 
     Public Overrides Function getAccelerationIndexedPeriod(ByVal I As Integer, ByVal Site As Crisis.Geometry.PointType, ByVal hypocenter As Hypocenter) As VariableAleatoria
-        Dim epsilon As Double
-        Dim C5H As Double
+        Dim log10Sa As Double
+        Dim depth As Double
         Dim hDUR As Double
         Dim d As Double
 
         Dim Mw As Double = hypocenter.Magnitud
-        C5H = 0
+        depth = 0
 
         '---- Calculo de las proyecciones
-        C5H = hypocenter.GetProf(Site)
+        depth = hypocenter.GetProf(Site)
         ' Hypocentral distance, matching DistanceType; Coef_3*d adds anelastic decay that grows
         ' linearly with distance.
         Dim r As Double = hypocenter.GetDistance(Site, Crisis2008.Enumeraciones.Enumeraciones.TipoDistancia.Focal)
@@ -307,11 +307,11 @@ Public Class DGarcia05Modificada
         ' Log10 of the median spectral acceleration in cm/s/s: Coef_1 + Coef_2*Mw + Coef_3*d -
         ' Coef_4*log10(d) + Coef_5*depth. Coef_4 is 1.0 at every period, so geometric spreading is
         ' always 1/d.
-        epsilon = Coef_1(I) + Coef_2(I) * Mw + Coef_3(I) * d - Coef_4(I) * Math.Log10(d) + Coef_5(I) * C5H
+        log10Sa = Coef_1(I) + Coef_2(I) * Mw + Coef_3(I) * d - Coef_4(I) * Math.Log10(d) + Coef_5(I) * depth
 
         ' The median is returned in linear units, while Dispersion carries the per-period scatter
         ' for the lognormal variable.
-        rnd.Central = 10 ^ epsilon
+        rnd.Central = 10 ^ log10Sa
         rnd.Dispersion = Coef_Sigma(I)
         Return rnd
     End Function
