@@ -1109,15 +1109,15 @@ Public Class McVerry2006
     Dim Sigma As Double = 0
     Dim TauValue As Double = 0
     Dim SigMagPga As Double = 0
-    Dim Pga, LnPga, MedianPgaBase, MedianLnPgaBase, MedianPgaBaseHard, MedianLnPgaBaseHard, SigtotM6Pga As Double
+    Dim Pga, LnPga, MedianPgaBase, MedianPgaSite, MedianPgaBaseHard, MedianPgaSiteHard, SigtotM6Pga As Double
     Dim VarPga As VariableAleatoria
     MedianPgaBase = 0.0
     Pga = 0.0
-    MedianLnPgaBase = 0.0
+    MedianPgaSite = 0.0
     LnPga = 0.0
     MedianPgaBaseHard = 0.0
     SigtotM6Pga = 0.0
-    MedianLnPgaBaseHard = 0.0
+    MedianPgaSiteHard = 0.0
     R0 = 0.0
 
     FaultMechanism = Parameter("Fault Mechanism").Value.ToString()
@@ -1205,15 +1205,15 @@ Public Class McVerry2006
         MedianPgaBase = Exp(MedianPgaBase)
 
         ' The site adjustment is added in log space and then returned to g, so after the Exp
-        ' this variable holds a linear value despite its name. The HardSoil term uses Log(rock
+        ' this variable holds a linear value. The HardSoil term uses Log(rock
         ' value + 0.03), which stays finite as the rock value tends to zero: Log(0.03) ≈ −3.51.
         ' C30 is negative at short periods, so stronger rock shaking gets less amplification
         ' there.
-        MedianLnPgaBaseHard = Log(MedianPgaBaseHard) + C29max(I) * RockSoil + (C30max(I) * Log(MedianPgaBaseHard + 0.03) + C43max(I)) * HardSoil
-        MedianLnPgaBaseHard = Exp(MedianLnPgaBaseHard)
+        MedianPgaSiteHard = Log(MedianPgaBaseHard) + C29max(I) * RockSoil + (C30max(I) * Log(MedianPgaBaseHard + 0.03) + C43max(I)) * HardSoil
+        MedianPgaSiteHard = Exp(MedianPgaSiteHard)
 
-        MedianLnPgaBase = Log(MedianPgaBase) + C29max(1) * RockSoil + (C30max(1) * Log(MedianPgaBaseHard + 0.03) + C43max(1)) * HardSoil
-        MedianLnPgaBase = Exp(MedianLnPgaBase)
+        MedianPgaSite = Log(MedianPgaBase) + C29max(1) * RockSoil + (C30max(1) * Log(MedianPgaBaseHard + 0.03) + C43max(1)) * HardSoil
+        MedianPgaSite = Exp(MedianPgaSite)
 
         'Valor Pga
         Pga = C11maxPGA + (C12maxPGA + (C15maxPGA - C17maxPGA) * C19maxPGA) * (M - 6.0) + C13maxPGA * (10.0 - M) ^ 3 + C17maxPGA * Log(Rrup + C18maxPGA * Exp(C19maxPGA * M)) + C20maxPGA * depth + C24maxPGA * NS + C46maxPGA * WaveLengthVolcanic * (1 - RV)
@@ -1232,7 +1232,7 @@ Public Class McVerry2006
         ' and multiplies by the site-adjusted PGA from the scalar PGA set. For example, 0.50 g /
         ' 0.25 g × 0.30 g gives 0.60 g. At I = 1 the first two factors cancel, so the
         ' period-zero result comes from the scalar PGA coefficients, not from column 1.
-        R0 = ((MedianLnPgaBaseHard * LnPga) / MedianLnPgaBase)
+        R0 = ((MedianPgaSiteHard * LnPga) / MedianPgaSite)
         R0Normalized = R0
         '---------------------------------- Sigma-tau
         TauValue = Taumax(I)
@@ -1264,11 +1264,11 @@ Public Class McVerry2006
         MedianPgaBase = C11(1) + (C12(1) + (C15(1) - C17(1)) * C19(1)) * (M - 6) + C13(1) * (10 - M) ^ 3 + C17(1) * Log(Rrup + C18(1) * Exp(C19(1) * M)) + C20(1) * depth + C24(1) * NS + C46(1) * WaveLengthVolcanic * (1.0 - RV)
         MedianPgaBase = Exp(MedianPgaBase)
 
-        MedianLnPgaBaseHard = Log(MedianPgaBaseHard) + C29(I) * RockSoil + (C30(I) * Log(MedianPgaBaseHard + 0.03) + C43(I)) * HardSoil
-        MedianLnPgaBaseHard = Exp(MedianLnPgaBaseHard)
+        MedianPgaSiteHard = Log(MedianPgaBaseHard) + C29(I) * RockSoil + (C30(I) * Log(MedianPgaBaseHard + 0.03) + C43(I)) * HardSoil
+        MedianPgaSiteHard = Exp(MedianPgaSiteHard)
 
-        MedianLnPgaBase = Log(MedianPgaBase) + C29(1) * RockSoil + (C30(1) * Log(MedianPgaBaseHard + 0.03) + C43(1)) * HardSoil
-        MedianLnPgaBase = Exp(MedianLnPgaBase)
+        MedianPgaSite = Log(MedianPgaBase) + C29(1) * RockSoil + (C30(1) * Log(MedianPgaBaseHard + 0.03) + C43(1)) * HardSoil
+        MedianPgaSite = Exp(MedianPgaSite)
 
         'Valor Pga
         Pga = C11PGA + (C12PGA + (C15PGA - C17PGA) * C19PGA) * (M - 6.0) + C13PGA * (10.0 - M) ^ 3 + C17PGA * Log(Rrup + C18PGA * Exp(C19PGA * M)) + C20PGA * depth + C24PGA * NS + C46PGA * WaveLengthVolcanic * (1 - RV)
@@ -1280,7 +1280,7 @@ Public Class McVerry2006
         LnPga = Exp(LnPga)
 
 
-        R0 = ((MedianLnPgaBaseHard * LnPga) / MedianLnPgaBase)
+        R0 = ((MedianPgaSiteHard * LnPga) / MedianPgaSite)
 
         R0Normalized = R0
 
@@ -1318,11 +1318,11 @@ Public Class McVerry2006
         MedianPgaBase = C1max(1) + C4max(1) * (M - 6) + C3max(1) * (8.5 - M) ^ 2 + C5max(1) * Rrup + (C8max(1) + C6max(1) * (M - 6)) * Log(Sqrt(Rrup ^ 2 + C10max(1) ^ 2)) + C46max(1) * WaveLengthVolcanic + C32max(1) * RS + C33max(1) * SS
         MedianPgaBase = Exp(MedianPgaBase)
 
-        MedianLnPgaBaseHard = Log(MedianPgaBaseHard) + C29max(I) * RockSoil + (C30max(I) * Log(MedianPgaBaseHard + 0.03) + C43max(I)) * HardSoil
-        MedianLnPgaBaseHard = Exp(MedianLnPgaBaseHard)
+        MedianPgaSiteHard = Log(MedianPgaBaseHard) + C29max(I) * RockSoil + (C30max(I) * Log(MedianPgaBaseHard + 0.03) + C43max(I)) * HardSoil
+        MedianPgaSiteHard = Exp(MedianPgaSiteHard)
 
-        MedianLnPgaBase = Log(MedianPgaBase) + C29max(1) * RockSoil + (C30max(1) * Log(MedianPgaBaseHard + 0.03) + C43max(1)) * HardSoil
-        MedianLnPgaBase = Exp(MedianLnPgaBase)
+        MedianPgaSite = Log(MedianPgaBase) + C29max(1) * RockSoil + (C30max(1) * Log(MedianPgaBaseHard + 0.03) + C43max(1)) * HardSoil
+        MedianPgaSite = Exp(MedianPgaSite)
 
         'Valor Pga
         Pga = C1maxPGA + C4maxPGA * (M - 6) + C3maxPGA * (8.5 - M) ^ 2 + C5maxPGA * Rrup + (C8maxPGA + C6maxPGA * (M - 6)) * Log(Sqrt(Rrup ^ 2 + C10maxPGA ^ 2)) + C46maxPGA * WaveLengthVolcanic + C32maxPGA * RS + C33maxPGA * SS
@@ -1331,7 +1331,7 @@ Public Class McVerry2006
         LnPga = Log(Pga) + C29maxPGA * RockSoil + (C30maxPGA * Log(Pga + 0.03) + C43maxPGA) * HardSoil
         LnPga = Exp(LnPga)
 
-        R0 = ((MedianLnPgaBaseHard * LnPga) / MedianLnPgaBase)
+        R0 = ((MedianPgaSiteHard * LnPga) / MedianPgaSite)
         R0Normalized = R0
         '---------------------------------- Sigma-tau
         TauValue = Taumax(I)
@@ -1354,11 +1354,11 @@ Public Class McVerry2006
         MedianPgaBase = C1(1) + C4(1) * (M - 6) + C3(1) * (8.5 - M) ^ 2 + C5(1) * Rrup + (C8(1) + C6(1) * (M - 6)) * Log(Sqrt(Rrup ^ 2 + C10(1) ^ 2)) + C46(1) * WaveLengthVolcanic + C32(1) * RS + C33(1) * SS
         MedianPgaBase = Exp(MedianPgaBase)
 
-        MedianLnPgaBaseHard = Log(MedianPgaBaseHard) + C29(I) * RockSoil + (C30(I) * Log(MedianPgaBaseHard + 0.03) + C43(I)) * HardSoil
-        MedianLnPgaBaseHard = Exp(MedianLnPgaBaseHard)
+        MedianPgaSiteHard = Log(MedianPgaBaseHard) + C29(I) * RockSoil + (C30(I) * Log(MedianPgaBaseHard + 0.03) + C43(I)) * HardSoil
+        MedianPgaSiteHard = Exp(MedianPgaSiteHard)
 
-        MedianLnPgaBase = Log(MedianPgaBase) + C29(1) * RockSoil + (C30(1) * Log(MedianPgaBaseHard + 0.03) + C43(1)) * HardSoil
-        MedianLnPgaBase = Exp(MedianLnPgaBase)
+        MedianPgaSite = Log(MedianPgaBase) + C29(1) * RockSoil + (C30(1) * Log(MedianPgaBaseHard + 0.03) + C43(1)) * HardSoil
+        MedianPgaSite = Exp(MedianPgaSite)
 
         'Valor Pga
         Pga = C1PGA + C4PGA * (M - 6) + C3PGA * (8.5 - M) ^ 2 + C5PGA * Rrup + (C8PGA + C6PGA * (M - 6)) * Log(Sqrt(Rrup ^ 2 + C10PGA ^ 2)) + C46PGA * WaveLengthVolcanic + C32PGA * RS + C33PGA * SS
@@ -1367,7 +1367,7 @@ Public Class McVerry2006
         LnPga = Log(Pga) + C29PGA * RockSoil + (C30PGA * Log(Pga + 0.03) + C43PGA) * HardSoil
         LnPga = Exp(LnPga)
 
-        R0 = ((MedianLnPgaBaseHard * LnPga) / MedianLnPgaBase)
+        R0 = ((MedianPgaSiteHard * LnPga) / MedianPgaSite)
         R0Normalized = R0
 
         'Calculamos el sigma-tau
