@@ -492,7 +492,7 @@ Public Class AtkinsonBoore2008
         Dim R As Double = hypocenter.GetDistance(Site, Enumeraciones.TipoDistancia.Rrup)
         Dim RV As Double
         Dim FSW0 As Double, FSW1 As Double, FSW As Double, FSR1 As Double, FSR As Double
-        Dim SIGMA As Double, VS30 As Double, SIGMA20 As Double, R0 As Double, M0 As Double, VSNEW As Double, VSPSA As Double
+        Dim PgaLow As Double, VS30 As Double, V1 As Double, DistanceFactor As Double, R0 As Double, M0 As Double, VSNEW As Double, VSPSA As Double
 
         Dim RND As New WELTEZO.RandomFunctions.VariableAleatoria(TipoDistribucion.LogNormal)
 
@@ -551,25 +551,25 @@ Public Class AtkinsonBoore2008
         End Select
 
 
-        ' The chosen velocity is copied into vsaux here because VS30 is reused below as the
-        ' 180 m/s bound. After that point the class value is no longer available.
-        Dim vsaux As Double
+        ' The chosen velocity is copied into siteVs30 here. The class value in VS30 is not used
+        ' after this point.
+        Dim siteVs30 As Double
         If paramsiteclass = 5 Then
-            vsaux = paramVs30
+            siteVs30 = paramVs30
         Else
-            vsaux = VS30
+            siteVs30 = VS30
         End If
 
         ' Adds the fictitious depth h(I), so the log in FDIST stays finite when R is 0. For
         ' example, R = 10 and h(1) = 1.35 give RV = Sqrt(101.8225) = 10.09.
         RV = Math.Pow(R ^ 2 + h(I) ^ 2, 0.5)
-        ' SIGMA, a1 and a2 are PSAR thresholds in g for the nonlinear soil term. VS30, VSPSA
+        ' PgaLow, a1 and a2 are PSAR thresholds in g for the nonlinear soil term. V1, VSPSA
         ' and VSNEW are the velocity breakpoints 180, 360 and 760 m/s. M0 and R0 are the
         ' reference magnitude and distance of FDIST.
-        SIGMA = 0.06
+        PgaLow = 0.06
         a1 = 0.03
         a2 = 0.09
-        VS30 = 180
+        V1 = 180
         VSPSA = 360
         VSNEW = 760
         M0 = 4.5
@@ -604,18 +604,18 @@ Public Class AtkinsonBoore2008
 
         ' FSW0 is b1 at or below 180 m/s, then interpolated in log velocity to b2 at 360 m/s,
         ' then down to 0 at 760 m/s, and 0 above. The branches agree at each breakpoint. For
-        ' example, vsaux = 490 with I = 1 gives -0.14 * Log(490 / 760) / Log(360 / 760) =
+        ' example, siteVs30 = 490 with I = 1 gives -0.14 * Log(490 / 760) / Log(360 / 760) =
         ' -0.082.
-        If vsaux <= VS30 Then
+        If siteVs30 <= V1 Then
             FSW0 = b1(I) 'point of inflection for period I
         Else
-            If (vsaux > VS30 And vsaux <= VSPSA) Then
-                FSW0 = (b1(I) - b2(I)) * Math.Log(vsaux / VSPSA) / Math.Log(VS30 / VSPSA) + b2(I)
+            If (siteVs30 > V1 And siteVs30 <= VSPSA) Then
+                FSW0 = (b1(I) - b2(I)) * Math.Log(siteVs30 / VSPSA) / Math.Log(V1 / VSPSA) + b2(I)
             Else
-                If (vsaux > VSPSA And vsaux <= VSNEW) Then
-                    FSW0 = b2(I) * Math.Log(vsaux / VSNEW) / Math.Log(VSPSA / VSNEW)
+                If (siteVs30 > VSPSA And siteVs30 <= VSNEW) Then
+                    FSW0 = b2(I) * Math.Log(siteVs30 / VSNEW) / Math.Log(VSPSA / VSNEW)
                 Else
-                    If (VSNEW <= vsaux) Then
+                    If (VSNEW <= siteVs30) Then
                         FSW0 = 0
                     End If
                 End If
@@ -623,26 +623,26 @@ Public Class AtkinsonBoore2008
         End If
 
 
-        ' Linear site term. It is 0 at vsaux = 760 and grows as vsaux falls, since blin is
-        ' negative. For example, vsaux = 490 with I = 1 gives -0.36 * Log(490 / 760) = 0.158.
-        FSW1 = blin(I) * Math.Log(vsaux / VSNEW)
+        ' Linear site term. It is 0 at siteVs30 = 760 and grows as siteVs30 falls, since blin is
+        ' negative. For example, siteVs30 = 490 with I = 1 gives -0.36 * Log(490 / 760) = 0.158.
+        FSW1 = blin(I) * Math.Log(siteVs30 / VSNEW)
 
 
         ' c and f depend only on FSW0 and the constants, so they are computed before PSAR is
         ' classified. They satisfy c * d^2 + f * d^3 = 0, so the cubic terms vanish at both
-        ' ends of the a1 to a2 band. When FSW0 is 0 (vsaux of 760 or more), c, f and FSW are
+        ' ends of the a1 to a2 band. When FSW0 is 0 (siteVs30 of 760 or more), c, f and FSW are
         ' all 0 and LOGYC reduces to FSW1.
         d = Math.Log(a2 / a1)
-        e = FSW0 * Math.Log(a2 / SIGMA)
+        e = FSW0 * Math.Log(a2 / PgaLow)
         c = (2 * e - FSW0 * d) / (d ^ 2)
         f = (FSW0 * d - (2 * e)) / (d ^ 3)
         ' Three bands on the rock PGA in g: at or below 0.03, between 0.03 and 0.09, and above
         ' 0.09.
         If PSAR <= a1 Then
-            FSW = FSW0 * Math.Log(SIGMA / 0.1) 'suggest SIGMAR = 0.1
+            FSW = FSW0 * Math.Log(PgaLow / 0.1) 'suggest SIGMAR = 0.1
         Else
             If PSAR <= a2 And PSAR > a1 Then
-                FSW = FSW0 * Math.Log(SIGMA / 0.1) + c * (Math.Log(PSAR / a1) ^ 2) + f * (Math.Log(PSAR / a1) ^ 3)
+                FSW = FSW0 * Math.Log(PgaLow / 0.1) + c * (Math.Log(PSAR / a1) ^ 2) + f * (Math.Log(PSAR / a1) ^ 3)
             Else
                 If PSAR > a2 Then
                     FSW = FSW0 * Math.Log(PSAR / 0.1)
@@ -654,12 +654,12 @@ Public Class AtkinsonBoore2008
         '
         ' end of nonlinear soil response
         '
-        SIGMA20 = Math.Exp(C0F(I) + C1F(I) * R + C2F(I) * R ^ 2)
+        DistanceFactor = Math.Exp(C0F(I) + C1F(I) * R + C2F(I) * R ^ 2)
 
         PSAR = Math.Exp(FMAG + FDIST + LOGYC) * 981
 
-        ' The median is scaled by the distance-dependent factor SIGMA20.
-        RND.Central = SIGMA20 * PSAR
+        ' The median is scaled by the distance-dependent factor DistanceFactor.
+        RND.Central = DistanceFactor * PSAR
         ' The dispersion comes from stf(I) alone and does not change with magnitude, distance
         ' or site.
         RND.Dispersion = stf(I)
