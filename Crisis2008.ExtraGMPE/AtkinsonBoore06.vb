@@ -799,7 +799,7 @@ Public Class AtkinsonBoore06
         Dim Z1 As Double, Z3 As Double, Z4 As Double
         Dim mw As Double = hypocenter.Magnitud
         Dim Rjb As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.JyB)
-        Dim Rh1 As Double, Rh2 As Double, Rh3 As Double, Vhyp As Double, Vsb As Double, Vo As Double, Rhyp As Double
+        Dim Rh1 As Double, Rh2 As Double, Rh3 As Double, Vref As Double, Vsb As Double, Vo As Double, Rhyp As Double
         Dim ArXLnA As New VariableAleatoria(TipoDistribucion.LogNormal)
         Dim perioddep As Double
         Dim Vs30 As Double
@@ -836,21 +836,21 @@ Public Class AtkinsonBoore06
         Z4 = Max(Log(Rjb / Rh3, 10), 0.0)
         Vsb = 180.0
         Vo = 300.0
-        Vhyp = 760.0
+        Vref = 760.0
 
-        ' Piecewise slope of the site term in Vs30, using Vsb = 180, Vo = 300 and Vhyp = 760.
-        ' Above Vhyp it is 0, so Vs30 = 1880 (codes 0 and 1) gives perioddep = 0.
+        ' Piecewise slope of the site term in Vs30, using Vsb = 180, Vo = 300 and Vref = 760.
+        ' Above Vref it is 0, so Vs30 = 1880 (codes 0 and 1) gives perioddep = 0.
         If Vs30 <= Vsb Then
             perioddep = b1(I)
         ElseIf Vs30 > Vsb And Vs30 <= Vo Then
             ' For Vs30 = 255, the ratio Log(255 / 300) / Log(180 / 300) = -0.1625 / -0.5108 =
             ' 0.318, so perioddep = 0.318 * (b1 - b2) + b2.
             perioddep = (b1(I) - b2(I)) * Log((Vs30 / Vo)) / Log((Vsb / Vo)) + b2(I)
-        ElseIf Vs30 > Vo And Vs30 <= Vhyp Then
+        ElseIf Vs30 > Vo And Vs30 <= Vref Then
             ' For Vs30 = 525, the ratio Log(525 / 760) / Log(300 / 760) = -0.370 / -0.930 =
             ' 0.398. With I = 1, b2 = -0.144 and perioddep = 0.398 * -0.144 = -0.057.
-            perioddep = b2(I) * Log(Vs30 / Vhyp) / Log(Vo / Vhyp)
-        ElseIf Vs30 > Vhyp Then
+            perioddep = b2(I) * Log(Vs30 / Vref) / Log(Vo / Vref)
+        ElseIf Vs30 > Vref Then
             perioddep = 0.0
         End If
 
@@ -878,9 +878,9 @@ Public Class AtkinsonBoore06
             If (Rhyp <= 60) Then
                 ' For code 1 (Vs30 = 1880) and I = 1: F2 = log10(exp(-0.361 * ln(2.474) + 0)) =
                 ' -0.327 / 2.303 = -0.142.
-                F2 = Log10(Exp(blin(I) * Log(Vs30 / Vhyp) + perioddep * Log((0.6))))
+                F2 = Log10(Exp(blin(I) * Log(Vs30 / Vref) + perioddep * Log((0.6))))
             Else
-                F2 = Log10(Exp(blin(I) * Log(Vs30 / Vhyp) + perioddep * Log((Rhyp / 100))))
+                F2 = Log10(Exp(blin(I) * Log(Vs30 / Vref) + perioddep * Log((Rhyp / 100))))
             End If
         End If
 
