@@ -512,7 +512,7 @@ Public Class Arroyoetal09
         'Coefficients for acceleration expressed o cm/s^/s^2
 
         Dim central, Raiz As Double
-        Dim M, r, c, c_1, E_1_1, SA As Double
+        Dim M, r, c, E1_r, E_1_1, SA As Double
         Dim valor As New VariableAleatoria(TipoDistribucion.Lognormal)
 
         M = hypocenter.Magnitud
@@ -523,12 +523,12 @@ Public Class Arroyoetal09
         c = 1.4447000000000002E-05 * Math.Pow(Math.Exp(3.45387 * M), (2 / 3))
         ' R is always greater than r, because c is positive for any finite M.
         Raiz = Math.Pow((Math.Pow(r, 2) + c), 0.5)
-        ' c_1 holds an E1 value, not a coefficient. E1 decreases, so c_1 > E_1_1 and the log
+        ' E1_r holds E1 at r. E1 decreases, so E1_r > E_1_1 and the log
         ' argument stays positive. If r is zero, the argument here is zero, and Math.Log(0)
         ' makes E1 infinite.
-        c_1 = E1(a_4(I) * r)
+        E1_r = E1(a_4(I) * r)
         E_1_1 = E1(a_4(I) * Raiz)
-        central = a_1(I) + (a_2(I) * M) + (a_3(I) * Math.Log((c_1 - E_1_1) / c))
+        central = a_1(I) + (a_2(I) * M) + (a_3(I) * Math.Log((E1_r - E_1_1) / c))
         SA = Math.Exp(central)
         valor.Central = SA
         ' v_t is the dispersion of ln SA, in the same natural log units as central.
