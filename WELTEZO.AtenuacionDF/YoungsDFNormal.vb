@@ -25,8 +25,8 @@ Imports System.Drawing
     ''' period needs a row in each coefficient array and in mvarPeriodo.
     ''' </summary>
     Private Shared mvarNombresParametros(2) As String
-    Private Shared Coef_1(12), Coef_2(12), Coef_3(12), Coef_4(12), Coef_5(12) As Double
-    Private Shared Coef_B1(12), Coef_B2(12), Coef_B3(12), Coef_B4(12), Coef_B5(12) As Double
+    Private Shared Coef_1(NumPeriodo), Coef_2(NumPeriodo), Coef_3(NumPeriodo), Coef_4(NumPeriodo), Coef_5(NumPeriodo) As Double
+    Private Shared Coef_B1(NumPeriodo), Coef_B2(NumPeriodo), Coef_B3(NumPeriodo), Coef_B4(NumPeriodo), Coef_B5(NumPeriodo) As Double
     Private Const NumPeriodo As Integer = 12
     ''' <summary>
     ''' These instance fields are overwritten on every getAccelerationIndexedPeriod call and keep
@@ -304,7 +304,7 @@ Imports System.Drawing
         mvarParameters.Add(par22.Name, par22)
         mvarParameters.Add(par21.Name, par21)
 
-        ReDim mvarPeriodo(12)
+        ReDim mvarPeriodo(NumPeriodo)
         mvarPeriodo(1) = 0.0
         mvarPeriodo(2) = 0.075
         mvarPeriodo(3) = 0.1
