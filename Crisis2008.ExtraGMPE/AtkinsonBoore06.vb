@@ -799,7 +799,7 @@ Public Class AtkinsonBoore06
         Dim Z1 As Double, Z3 As Double, Z4 As Double
         Dim mw As Double = hypocenter.Magnitud
         Dim Rjb As Double = hypocenter.GetDistance(Site, Enumeraciones.Enumeraciones.TipoDistancia.JyB)
-        Dim Rh1 As Double, Rh2 As Double, Rh3 As Double, Vref As Double, Vsb As Double, Vo As Double, Rhyp As Double
+        Dim Rh1 As Double, Rh2 As Double, Rh3 As Double, Vref As Double, Vsb As Double, Vo As Double, pgaBC As Double
         Dim ArXLnA As New VariableAleatoria(TipoDistribucion.LogNormal)
         Dim perioddep As Double
         Dim Vs30 As Double
@@ -863,9 +863,9 @@ Public Class AtkinsonBoore06
         End If
 
         If (paramsoiltype = 0) Then
-            Rhyp = 0.0
+            pgaBC = 0.0
         Else
-            Rhyp = 10 ^ (c1(1, 1) + c2(1, 1) * mw + c3(1, 1) * mw ^ 2 + (c4(1, 1) + c5(1, 1) * mw) * Z3 + (c6(1, 1) + c7(1, 1) * mw) * Z4 + (c8(1, 1) + c9(1, 1) * mw) * Z1 + c10(1, 1) * Rjb)
+            pgaBC = 10 ^ (c1(1, 1) + c2(1, 1) * mw + c3(1, 1) * mw ^ 2 + (c4(1, 1) + c5(1, 1) * mw) * Z3 + (c6(1, 1) + c7(1, 1) * mw) * Z4 + (c8(1, 1) + c9(1, 1) * mw) * Z1 + c10(1, 1) * Rjb)
         End If
 
         ' Hard rock gets no site term. For the other codes, F2 = log10(exp(blin * ln(Vs30 / 760) +
@@ -873,14 +873,14 @@ Public Class AtkinsonBoore06
         If (paramsoiltype = 0) Then
             F2 = 0.0
         Else
-            ' When Rhyp is 60 or less, the second factor is fixed at ln(0.6) = -0.511. Above
-            ' 60 it becomes ln(Rhyp / 100), which is positive once Rhyp exceeds 100.
-            If (Rhyp <= 60) Then
+            ' When pgaBC is 60 or less, the second factor is fixed at ln(0.6) = -0.511. Above
+            ' 60 it becomes ln(pgaBC / 100), which is positive once pgaBC exceeds 100.
+            If (pgaBC <= 60) Then
                 ' For code 1 (Vs30 = 1880) and I = 1: F2 = log10(exp(-0.361 * ln(2.474) + 0)) =
                 ' -0.327 / 2.303 = -0.142.
                 F2 = Log10(Exp(blin(I) * Log(Vs30 / Vref) + perioddep * Log((0.6))))
             Else
-                F2 = Log10(Exp(blin(I) * Log(Vs30 / Vref) + perioddep * Log((Rhyp / 100))))
+                F2 = Log10(Exp(blin(I) * Log(Vs30 / Vref) + perioddep * Log((pgaBC / 100))))
             End If
         End If
 
