@@ -327,15 +327,15 @@ Public Class Hypocenter
     'o si por el contrario podemos buscar distancia a su plano directamente.
     'Para sitios que tengan otro punto de vista hay que buscar el punto mas cercano de la elipse envolvente. entonces ya lo podemos mirar.
     Private Function RrupArea(ByVal SitioKn As PointType, ByVal RuptureRadius As Double) As Double
-        ' Despite its name, this holds the focal distance, and a coincident site returns 0.0
+        ' DistFocal holds the focal distance, and a coincident site returns 0.0
         ' rather than 0.01.
-        Dim Epicentral As Double = GetFocalDistance(SitioKn)
-        If Epicentral <= 0.0 Then
+        Dim DistFocal As Double = GetFocalDistance(SitioKn)
+        If DistFocal <= 0.0 Then
             'La traza vertical del hipocentro no toca la superficie terrestre y por tanto RJB/Rrup=0 como criterio conservador.
             Return (0.0) 'Hipocentro sobre el sitio,  expl?cito por razones legibles
         End If
-        If RuptureRadius / Epicentral < 0.025 Then
-            Return (Epicentral)
+        If RuptureRadius / DistFocal < 0.025 Then
+            Return (DistFocal)
         End If
 
         Dim Sitio As New PointType(SitioKn - mvarCentroideKN)
@@ -375,14 +375,14 @@ Public Class Hypocenter
     ''' </summary>
     Private Function RrupLine(ByVal SitioKn As PointType, ByVal RuptureLength As Double, ByVal CalculaJB As Boolean) As Double
         Dim e12, L1, L2 As PointType
-        Dim Epicentral As Double = If(CalculaJB, GetEpicentralDistance(SitioKn), GetFocalDistance(SitioKn))
-        If Epicentral <= 0.0 Then
+        Dim Distancia As Double = If(CalculaJB, GetEpicentralDistance(SitioKn), GetFocalDistance(SitioKn))
+        If Distancia <= 0.0 Then
             'La traza vertical del hipocentro no toca la superficie terrestre y por tanto RJB/Rrup=0 como criterio conservador.
             Return (0.01) 'Hipocentro sobre el sitio,  explícito por razones legibles
         End If
         ' The same point-source shortcut as in RJBArea.
-        If RuptureLength / Epicentral < 0.025 Then
-            Return (Epicentral)
+        If RuptureLength / Distancia < 0.025 Then
+            Return (Distancia)
         End If
 
         e12 = mvarE2 - mvarE1
