@@ -132,7 +132,7 @@ Public Class FuncionesDibujo
     End Function
 
     Public Shared Function GetDrawingLimits(H As HazardModel, width As Integer, height As Integer, options As MapDrawingSettings) As BoundingBox
-        Dim deltaLat, deltaLong As Double
+        Dim deltaX, deltaY As Double
         Dim ratio As Double = width / height
         Dim delta_ratio As Double = 1 / ratio
 
@@ -175,15 +175,14 @@ Public Class FuncionesDibujo
         long0 = (bounds.Xmax + bounds.Xmin) / 2
         lat0 = (bounds.Ymax + bounds.Ymin) / 2
         ' Pad the joined extent by 5% around its centre. Example: X from -100 to -90 gives a
-        ' width of 10.5, from -100.25 to -89.75. deltaLat holds the X span and deltaLong the Y
-        ' span.
-        deltaLat = 1.05 * Math.Abs(bounds.Xmax - bounds.Xmin)
-        deltaLong = 1.05 * Math.Abs(bounds.Ymax - bounds.Ymin)
+        ' width of 10.5, from -100.25 to -89.75.
+        deltaX = 1.05 * Math.Abs(bounds.Xmax - bounds.Xmin)
+        deltaY = 1.05 * Math.Abs(bounds.Ymax - bounds.Ymin)
 
-        bounds.Xmax = long0 + deltaLat / 2
-        bounds.Ymax = lat0 + deltaLong / 2
-        bounds.Xmin = long0 - deltaLat / 2
-        bounds.Ymin = lat0 - deltaLong / 2
+        bounds.Xmax = long0 + deltaX / 2
+        bounds.Ymax = lat0 + deltaY / 2
+        bounds.Xmin = long0 - deltaX / 2
+        bounds.Ymin = lat0 - deltaY / 2
 
         ' A single point or a line gives zero extent on an axis; widen it to ±1 unit so the
         ' picture scale is not zero.
@@ -198,21 +197,21 @@ Public Class FuncionesDibujo
         ' Only plane 1 is widened to the picture's aspect ratio; other planes keep the padded
         ' extent as is.
         If options.plane = 1 Then
-            deltaLong = Math.Abs(bounds.Ymax - bounds.Ymin)
-            deltaLat = Math.Abs(bounds.Xmax - bounds.Xmin)
+            deltaY = Math.Abs(bounds.Ymax - bounds.Ymin)
+            deltaX = Math.Abs(bounds.Xmax - bounds.Xmin)
             ' Box narrower than the picture: widen X to ratio*Y span. Example: a 10x10 box in
             ' an 800x400 picture becomes 20 wide. Otherwise the Y span is raised to X
             ' span/ratio.
-            If deltaLat / deltaLong < ratio Then 'Enlarge Width
-                Dim width2 As Double = ratio * deltaLong
+            If deltaX / deltaY < ratio Then 'Enlarge Width
+                Dim width2 As Double = ratio * deltaY
                 Dim deltaWidth As Double
-                deltaWidth = Math.Abs(width2 - deltaLat)
+                deltaWidth = Math.Abs(width2 - deltaX)
                 bounds.Xmin -= deltaWidth / 2
                 bounds.Xmax += deltaWidth / 2
             Else
-                Dim height2 As Double = delta_ratio * deltaLat
+                Dim height2 As Double = delta_ratio * deltaX
                 Dim deltaheight As Double
-                deltaheight = Math.Abs(height2 - deltaLong)
+                deltaheight = Math.Abs(height2 - deltaY)
                 bounds.Ymin -= deltaheight / 2
                 bounds.Ymax += deltaheight / 2
             End If
