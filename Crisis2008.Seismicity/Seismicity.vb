@@ -952,20 +952,20 @@ End Class
             AgregaError(outstring, OutErrors)
         End If
 
-        Dim Emt As Double
+        Dim magEsperada As Double
         If Me.mvarT0 <> 0.0# Then
-            ' This local Emt holds the expected magnitude, the same value as the EMag property,
+            ' magEsperada holds the expected magnitude, the same value as the EMag property,
             ' not mvarEMt.
-            Emt = Me.mvarD + Me.mvarF * Math.Log(Me.mvarT0)
+            magEsperada = Me.mvarD + Me.mvarF * Math.Log(Me.mvarT0)
         Else
-            Emt = Me.mvarD
+            magEsperada = Me.mvarD
         End If
 
         Dim Mc As Double
 
         ' Mc is the larger of the expected magnitude and M0, and it must not exceed Mu.
-        If Emt > Me.mvarM0 Then
-            Mc = Emt
+        If magEsperada > Me.mvarM0 Then
+            Mc = magEsperada
         Else
             Mc = Me.mvarM0
         End If
