@@ -144,12 +144,12 @@ Partial Public Class HazardModel
         res.Add(tensor)
         res.Add(linea2)
         ' The slip rate divides the moment rate by SSize·10^10 and then by this 10^11 modulus,
-        ' then multiplies by 10. For example, SSize = 100 and a moment rate of 1E+25 give totsr =
+        ' then multiplies by 10. For example, SSize = 100 and a moment rate of 1E+25 give areaCm2 =
         ' 1E+12 and 1E+25 / 1E+12 / 1E+11 · 10 = 1000.
-        Dim GPa As Double = 10 ^ 11
+        Dim ShearModulus As Double = 10 ^ 11
         Dim linea As String
         Dim EffSRate As Double
-        Dim SSize, momentRate(), totsr As Double
+        Dim SSize, momentRate(), areaCm2 As Double
 
 
         For i As Integer = 1 To NumRegions("", False)
@@ -165,8 +165,8 @@ Partial Public Class HazardModel
                 ' A source with no usable size (SSize <= 0) gets "N/A" in the slip-rate column, so
                 ' a zero or negative size never reaches the division.
                 If SSize > 0 Then
-                    totsr = SSize * 10 ^ 10
-                    EffSRate = momentRate(j) / totsr / GPa * 10
+                    areaCm2 = SSize * 10 ^ 10
+                    EffSRate = momentRate(j) / areaCm2 / ShearModulus * 10
                     linea = linea + Format(momentRate(j), "scientific") + " " + Format(EffSRate, "scientific") + " "
                 Else
                     linea += Format(momentRate(j), "scientific") + "    N/A   "
