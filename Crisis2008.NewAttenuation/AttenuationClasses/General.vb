@@ -156,7 +156,7 @@ Namespace AttenuationClasses
                 Dim bb As BoundingBox = BoundingBox.Null
                 Dim myGrn(mvarNumSources) As ModGRN
 
-                Dim ls As Double = 10.0 ^ 20, ll As Double = -10.0 ^ 20
+                Dim zLo As Double = 10.0 ^ 20, zHi As Double = -10.0 ^ 20
 
                 For s As Integer = 1 To myGam.mvarNumSources
                     myGrn(s) = myGam.GetGrid(s, m, Periodo, num)
@@ -164,8 +164,8 @@ Namespace AttenuationClasses
                         errors.Add("Grid for source " & s & " could not be drawn. Error produced by method GetGrid")
                     Else
                         bb.JoinWith(myGrn(s).MyGridHeader.ToBoundingBox)
-                        ls = Math.Min(ls, myGrn(s).Zlo)
-                        ll = Math.Max(ll, myGrn(s).Zhi)
+                        zLo = Math.Min(zLo, myGrn(s).Zlo)
+                        zHi = Math.Max(zHi, myGrn(s).Zhi)
                     End If
                 Next
 
@@ -181,8 +181,8 @@ Namespace AttenuationClasses
                     For s As Integer = 1 To myGam.mvarNumSources
                         ' Every grid gets the overall low and high values across all sources, so
                         ' the same colour means the same intensity on every source.
-                        myGrn(s).SetZlo(ls)
-                        myGrn(s).SetZhi(ll)
+                        myGrn(s).SetZlo(zLo)
+                        myGrn(s).SetZhi(zHi)
                         .DibujaGRN(myGrn(s), ColorStructure.DefaultStructure(255), 120)
                     Next
                     If fileBaseName <> "" Then .BM.Save(fileBaseName & "-ATN.bmp", Drawing.Imaging.ImageFormat.Bmp)
