@@ -472,7 +472,7 @@ Friend Class frmBas
     ''' line. A model with no readable period range gets "N/A" instead of stopping the listing.
     ''' </summary>
     Private Sub WriteClassInfo()
-        Dim GBS As Integer = FreeFile()
+        Dim numArchivo As Integer = FreeFile()
         Dim myHT As Hashtable, entry As DictionaryEntry
         Dim att As IInnerAttenuationModel, attouter As IOuterAttenuationModel, attmain As IAttenuationModel
         Dim LP As ArrayList
@@ -487,7 +487,7 @@ Friend Class frmBas
 
         Try
             myHT = AttenuationModelFactory.clasesIncluidas
-            FileOpen(GBS, My.Application.Info.DirectoryPath + "\ATClasses.txt", OpenMode.Output)
+            FileOpen(numArchivo, My.Application.Info.DirectoryPath + "\ATClasses.txt", OpenMode.Output)
 
             For Each entry In myHT
                 attmain = AttenuationModelFactory.getAttenuationModel(entry.Key.ToString)
@@ -504,42 +504,42 @@ Friend Class frmBas
                     cadena = "N/A"
                 End Try
                 LP = attouter.getParameters
-                PrintLine(GBS, "Class name" & vbTab & att.ToString)
-                PrintLine(GBS, "Distance metric" & vbTab & att.DistanceType.ToString)
-                PrintLine(GBS, "Valid distance range" & vbTab & att.MinimumValidDistance & " to " & att.MaximumValidDistance & " Km")
-                PrintLine(GBS, "Valid magnitude range" & vbTab & att.MinimumValidMagnitude & " to " & att.MaximumValidMagnitude)
-                PrintLine(GBS, "Valid period range" & vbTab & cadena)
-                PrintLine(GBS, "Original units" & vbTab & att.OriginalUnits.ToString)
-                PrintLine(GBS, "Intensity dimension" & vbTab & att.PhysicalDimension.ToString)
-                PrintLine(GBS, "Residual distribution" & vbTab & att.ResidualDistribution.ToString)
-                PrintLine(GBS, "Short name" & vbTab & att.ShortName)
-                PrintLine(GBS, "Brief description" & vbTab & att.BriefDescription)
-                PrintLine(GBS, "Number of parameters" & vbTab & LP.Count)
+                PrintLine(numArchivo, "Class name" & vbTab & att.ToString)
+                PrintLine(numArchivo, "Distance metric" & vbTab & att.DistanceType.ToString)
+                PrintLine(numArchivo, "Valid distance range" & vbTab & att.MinimumValidDistance & " to " & att.MaximumValidDistance & " Km")
+                PrintLine(numArchivo, "Valid magnitude range" & vbTab & att.MinimumValidMagnitude & " to " & att.MaximumValidMagnitude)
+                PrintLine(numArchivo, "Valid period range" & vbTab & cadena)
+                PrintLine(numArchivo, "Original units" & vbTab & att.OriginalUnits.ToString)
+                PrintLine(numArchivo, "Intensity dimension" & vbTab & att.PhysicalDimension.ToString)
+                PrintLine(numArchivo, "Residual distribution" & vbTab & att.ResidualDistribution.ToString)
+                PrintLine(numArchivo, "Short name" & vbTab & att.ShortName)
+                PrintLine(numArchivo, "Brief description" & vbTab & att.BriefDescription)
+                PrintLine(numArchivo, "Number of parameters" & vbTab & LP.Count)
                 For Each obj In LP
                     par = CType(obj, Crisis2008.Parametros.Interfases.IParameter)
-                    PrintLine(GBS, "Parameter name" & vbTab & par.Name)
+                    PrintLine(numArchivo, "Parameter name" & vbTab & par.Name)
                     cla = par.getParameterClass
-                    If cla.isBoolean Then PrintLine(GBS, "Possible values" & vbTab & "True or False")
-                    If cla.isPrimitive Then PrintLine(GBS, "Possible values" & vbTab & cla.getLowerLimit.ToString & " to " & cla.getUpperLimit.ToString)
-                    If cla.isFile Then PrintLine(GBS, "Possible values" & vbTab & "A valid file name")
+                    If cla.isBoolean Then PrintLine(numArchivo, "Possible values" & vbTab & "True or False")
+                    If cla.isPrimitive Then PrintLine(numArchivo, "Possible values" & vbTab & cla.getLowerLimit.ToString & " to " & cla.getUpperLimit.ToString)
+                    If cla.isFile Then PrintLine(numArchivo, "Possible values" & vbTab & "A valid file name")
                     If cla.isEnumerated Then
-                        Print(GBS, "Possible values" & vbTab)
+                        Print(numArchivo, "Possible values" & vbTab)
                         ht0 = cla.getOptions
                         ' Hashtable order is unspecified, so options may appear in a different
                         ' order from run to run.
                         For Each entr In ht0
-                            Print(GBS, entr.Value.ToString & "; ")
+                            Print(numArchivo, entr.Value.ToString & "; ")
                         Next
 
-                        PrintLine(GBS, "")
+                        PrintLine(numArchivo, "")
                     End If
                 Next
-                PrintLine(GBS, "." & vbTab & ".")
+                PrintLine(numArchivo, "." & vbTab & ".")
             Next
 
         Catch ex As Exception
         Finally
-            FileClose(GBS)
+            FileClose(numArchivo)
         End Try
 
     End Sub
@@ -550,7 +550,7 @@ Friend Class frmBas
     ''' every start.
     ''' </summary>
     Private Sub WriteAttenuationCurves()
-        Dim GBS As Integer = FreeFile()
+        Dim numArchivo As Integer = FreeFile()
         Dim Cont As Integer = 0
         Dim myHT As Hashtable, entry As DictionaryEntry
         Dim att As IInnerAttenuationModel
@@ -566,7 +566,7 @@ Friend Class frmBas
         Dim LP As ArrayList
         Dim Pars(,) As Crisis2008.Parametros.Interfases.IParameter
         Dim obj As Object
-        Dim l01 As Integer
+        Dim numValores As Integer
         Dim par As Crisis2008.Parametros.Interfases.IParameter
         Dim cla As Crisis2008.Parametros.Interfases.IParameterClass
         Dim Enu As Crisis2008.Parametros.Parameters.ParEnumerated
@@ -596,7 +596,7 @@ Friend Class frmBas
         Cont = 0
 
         Try
-            FileOpen(GBS, My.Application.Info.DirectoryPath + "\ATTest.txt", OpenMode.Output)
+            FileOpen(numArchivo, My.Application.Info.DirectoryPath + "\ATTest.txt", OpenMode.Output)
             For Each entry In Crisis2008.NewAttenuation.AttenuationInterfaces.AttenuationModelFactory.clasesIncluidas
 
                 attmain = AttenuationModelFactory.getAttenuationModel(entry.Key.ToString)
@@ -618,22 +618,22 @@ Friend Class frmBas
                     LP = CType(attmain, Crisis2008.NewAttenuation.AttenuationInterfaces.IOuterAttenuationModel).getParameters
                     NumColumns = 0
                     For Each obj In LP
-                        l01 = 0
+                        numValores = 0
                         par = CType(obj, Crisis2008.Parametros.Interfases.IParameter)
                         ' This filter must match the one in the second pass. Contp sizes the
                         ' arrays, and NumRows fills them row by row.
                         If par.Name <> "Units coefficient" And par.Name <> "Sigma truncation" Then
                             Contp = Contp + 1
                             cla = par.getParameterClass
-                            If cla.isBoolean Then l01 = 2
+                            If cla.isBoolean Then numValores = 2
                             If cla.isEnumerated Then
                                 Enu = CType(par, Crisis2008.Parametros.Parameters.ParEnumerated)
-                                l01 = Enu.getOptions.Count
+                                numValores = Enu.getOptions.Count
                             End If
                             ' A primitive parameter takes one slot holding its current value, so
                             ' real-valued parameters are never varied.
-                            If cla.isPrimitive Then l01 = 1
-                            If l01 >= NumColumns Then NumColumns = l01
+                            If cla.isPrimitive Then numValores = 1
+                            If numValores >= NumColumns Then NumColumns = numValores
                         End If
                     Next
                     ' ReDim bounds are inclusive, so each dimension gets one spare row and column
@@ -700,32 +700,32 @@ Friend Class frmBas
                         If Exito1 Then
                             CType(attmain, IOuterAttenuationModel).SetParameters(ht1)
                             Cont = Cont + 1
-                            PrintLine(GBS, "Class name:     " + CType(attmain, IInnerAttenuationModel).ShortName)
-                            PrintLine(GBS, "Original units: " + CType(attmain, IInnerAttenuationModel).OriginalUnits)
-                            PrintLine(GBS, "Combination:    " + Cont.ToString)
-                            PrintLine(GBS, "Parameters: ")
+                            PrintLine(numArchivo, "Class name:     " + CType(attmain, IInnerAttenuationModel).ShortName)
+                            PrintLine(numArchivo, "Original units: " + CType(attmain, IInnerAttenuationModel).OriginalUnits)
+                            PrintLine(numArchivo, "Combination:    " + Cont.ToString)
+                            PrintLine(numArchivo, "Parameters: ")
                             For Each entryPar In CType(attmain, IOuterAttenuationModel).getParameterHashTable
                                 cadena = ""
                                 If ht2.ContainsKey(entryPar.Key) Then cadena = ht2.Item(entryPar.Key).ToString
-                                PrintLine(GBS, "  Name: " + entryPar.Key.ToString + ", Value=" + cadena + " (" + entryPar.Value.ToString + ")")
+                                PrintLine(numArchivo, "  Name: " + entryPar.Key.ToString + ", Value=" + cadena + " (" + entryPar.Value.ToString + ")")
                             Next
-                            PrintLine(GBS, " ")
+                            PrintLine(numArchivo, " ")
                             numpuntos = 20
                             limites = {5.0, 6.0, 7.0}
                             ' The loop starts at index 1, so only magnitudes 6.0 and 7.0 are
                             ' written.
                             For NumNBases = 1 To UBound(limites)
                                 pcurve = CType(attmain, IOuterAttenuationModel).GetProbAttenuationCurve(CType(attmain, IOuterAttenuationModel).MinValidPeriod, limites(NumNBases), 10.0, numpuntos)
-                                PrintLine(GBS, "Magnitude= " + limites(NumNBases).ToString)
+                                PrintLine(numArchivo, "Magnitude= " + limites(NumNBases).ToString)
                                 ' Reads pcurve elements 1 to numpuntos, so the returned array must
                                 ' reach index numpuntos.
                                 For ik1 = 1 To numpuntos
-                                    Print(GBS, Format(pcurve(ik1).A.Central, "0.000E+00") + "  ")
-                                    Print(GBS, Format(pcurve(ik1).A.Dispersion, "0.000E+00") + "  ")
-                                    PrintLine(GBS, "  ")
+                                    Print(numArchivo, Format(pcurve(ik1).A.Central, "0.000E+00") + "  ")
+                                    Print(numArchivo, Format(pcurve(ik1).A.Dispersion, "0.000E+00") + "  ")
+                                    PrintLine(numArchivo, "  ")
                                 Next
                             Next
-                            PrintLine(GBS, "  ")
+                            PrintLine(numArchivo, "  ")
                         End If
                     Next
                 End If
@@ -733,7 +733,7 @@ Friend Class frmBas
 
         Catch ep1 As Exception
         Finally
-            FileClose(GBS)
+            FileClose(numArchivo)
         End Try
 
     End Sub
