@@ -76,7 +76,7 @@ Public Class frmEventSet
         Dim sw As New IO.StreamWriter(dialSave.FileName)
         For Each foc As Hypocenter In Focos
             Dim numRFoc As Integer = foc.RegionOrigen
-            Dim lClck As PointType = foc.CentroKn.DesKiloNormaliza(HM.Reg(numRFoc).KNPoint)
+            Dim focoGeo As PointType = foc.CentroKn.DesKiloNormaliza(HM.Reg(numRFoc).KNPoint)
             Dim numRAtt As Integer = HM.Reg(numRFoc).GetAttenuationModel(Sitio, HM.AttMod)
             Dim sitL As PointType = Sitio.KiloNormaliza(HM.Reg(numRFoc).KNPoint)
             Dim distH As Double = foc.GetDistance(sitL, CType(HM.AttMod(numRAtt), AttenuationInterfaces.IInnerAttenuationModel).DistanceType)
@@ -84,8 +84,8 @@ Public Class frmEventSet
             Dim vAst As VariableAleatoria = CType(HM.AttMod(numRAtt), AttenuationInterfaces.IInnerAttenuationModel).getAcceleration(HM.Periods(1), sitL, Sitio, foc)
             ' Ratio of depth to distance, e.g. z = -20 and distH = 40 give 0.5. A zero distance
             ' gives Infinity or NaN, not an error.
-            Dim epRelativo As Double = Math.Abs(lClck.z / distH)
-            Dim str As String = lClck.x & "," & lClck.y & "," & lClck.z & "," & distH & "," & foc.Magnitud & "," & vAst.Central & "," & vAst.Dispersion & "," & foc.RegionOrigen & "," & epRelativo
+            Dim epRelativo As Double = Math.Abs(focoGeo.z / distH)
+            Dim str As String = focoGeo.x & "," & focoGeo.y & "," & focoGeo.z & "," & distH & "," & foc.Magnitud & "," & vAst.Central & "," & vAst.Dispersion & "," & foc.RegionOrigen & "," & epRelativo
             sw.WriteLine(str)
         Next
         sw.Close()
