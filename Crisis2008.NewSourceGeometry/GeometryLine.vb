@@ -254,9 +254,9 @@ Imports System.Drawing
         Next
 
         ' The unit vectors of the nearest segment set the orientation of the returned hypocenter.
-        Dim junuv As Triangulo = mvarSegmentoKN(segIndex).SacaVectoresUnitarios
+        Dim vectoresUnitarios As Triangulo = mvarSegmentoKN(segIndex).SacaVectoresUnitarios
         getClosestHypocenter = New Seismicity.Hypocenter()
-        getClosestHypocenter.FillHypoGeometry(junuv, ptOrg, 0, RuptureType, 0, 1.0, Nothing)
+        getClosestHypocenter.FillHypoGeometry(vectoresUnitarios, ptOrg, 0, RuptureType, 0, 1.0, Nothing)
     End Function
 
     ''' <summary>
