@@ -22,7 +22,7 @@ Public Class HazardGridAntiguo
     ''' <summary>
     ''' Base of the powers of ten that bound the intensity axis in ComputeHazardMapsNormal.
     ''' </summary>
-    Private Const Rmax As Double = 10.0
+    Private Const Base10 As Double = 10.0
     ''' <summary>Tipo de variable intercambiada</summary>
     Private mvarVariableType As Enumeraciones.TipoVariable
     ''' <summary>Tipo de amenaza</summary>
@@ -1065,24 +1065,24 @@ Public Class HazardGridAntiguo
                         ByVal Zini As Double, ByVal Zfin As Double) As ModGRN()
         Dim MRLin() As ModGRN
         Dim n As Integer = UBound(ReturnPeriod)
-        Dim RRPP As Double
+        Dim intensidad As Double
         If n <= 0 Then Return Nothing
 
         'En particular, para este modelo debo definir:
         'Copié para la parte Lineal los MISMOS valores que se empleaban para el Parámetrico!
         Dim MiOrdenada As Ordenadas = New Ordenadas ''¿qué voy a hacer con esto?
-        ' Linear mode uses a plain range. Xmax is three times Zfin, and ZMIN is a thousandth
-        ' of Xmax when Zini is 0 or less, otherwise a third of Zini. Zfin = 2 gives Xmax = 6
+        ' Linear mode uses a plain range. ZMAX is three times Zfin, and ZMIN is a thousandth
+        ' of ZMAX when Zini is 0 or less, otherwise a third of Zini. Zfin = 2 gives ZMAX = 6
         ' and ZMIN = 0.006.
-        Dim Xmax As Double = 3 * Zfin
+        Dim ZMAX As Double = 3 * Zfin
         Dim ZMIN As Double
         If Zini <= 0 Then
-            ZMIN = Xmax / 1000
+            ZMIN = ZMAX / 1000
         Else
             ZMIN = Zini / 3
         End If
 
-        MiOrdenada.Llena(ZMIN, Xmax, 1, "Nothing")
+        MiOrdenada.Llena(ZMIN, ZMAX, 1, "Nothing")
         ' ¿NO JODA? NINGÚN TABULADO QUIERE TANTO NÚMERO DE INTERVALOS! CON LO 100 SOBRA Y BASTA!
         ' DEBERÍAN RECOPILAR ALGO ASÍ EN LAS ABSOLUTE CONTROLS!!!
         Ordenadas.SetNA(NumIntensityPoints)
@@ -1196,19 +1196,19 @@ Public Class HazardGridAntiguo
                 MRLin(i) = New ModGRN(FileTypes.Enumeraciones.TipoVariable.SD, ComputationGrid.Nlo, ComputationGrid.Nla,
                                       ComputationGrid.Loi, ComputationGrid.Lof, ComputationGrid.Lai, ComputationGrid.Laf, 0, 0)
                 ZMIN = 1.0E+20
-                Xmax = -1.0E+20
+                ZMAX = -1.0E+20
                 For [Long] As Integer = 1 To ComputationGrid.Nlo
                     For lati As Integer = 1 To ComputationGrid.Nla
                         Dim punto As PointType = ComputationGrid.LongLat([Long], lati)
 
-                        RRPP = saAME.GetIntensidad(i, 1, 1, punto, Nothing)
-                        MRLin(i).SetZValue([Long], lati, RRPP)
-                        ZMIN = Math.Min(ZMIN, RRPP)
-                        Xmax = Math.Max(Xmax, RRPP)
+                        intensidad = saAME.GetIntensidad(i, 1, 1, punto, Nothing)
+                        MRLin(i).SetZValue([Long], lati, intensidad)
+                        ZMIN = Math.Min(ZMIN, intensidad)
+                        ZMAX = Math.Max(ZMAX, intensidad)
                     Next
                 Next 'final del Long
                 MRLin(i).SetZlo(ZMIN)
-                MRLin(i).SetZhi(Xmax)
+                MRLin(i).SetZhi(ZMAX)
             Else 'The RP = 0
                 MRLin(i) = Nothing
             End If
@@ -1254,7 +1254,7 @@ Public Class HazardGridAntiguo
         If n <= 0 Then Return Nothing
 
         'En particular, para este modelo debo definir:
-        Zmax = Rmax ^ (CInt(Math.Log10(Zfin)) + 1)
+        Zmax = Base10 ^ (CInt(Math.Log10(Zfin)) + 1)
         ' The intensity axis spans whole powers of ten, and CInt rounds log10 to the nearest
         ' integer. Zfin = 980 gives log10 of 2.99, rounded to 3, so Zmax = 10^4 = 10000. Zini
         ' = 0 then gives ZMIN = 1, while Zini = 5 gives log10 of 0.70, rounded to 1, so ZMIN =
@@ -1262,7 +1262,7 @@ Public Class HazardGridAntiguo
         If Zini = 0 Then
             ZMIN = Zmax / 10000
         Else
-            ZMIN = Rmax ^ (CInt(Math.Log10(Zini)) - 1)
+            ZMIN = Base10 ^ (CInt(Math.Log10(Zini)) - 1)
         End If
         MiOrdenada = New Ordenadas
         MiOrdenada.Llena(ZMIN, Zmax, 1, "Nothing")
