@@ -30,7 +30,7 @@ Partial Class Frminte
 	Public WithEvents Label4 As System.Windows.Forms.Label
 	Public WithEvents Label3 As System.Windows.Forms.Label
 	Public WithEvents Frame1 As System.Windows.Forms.GroupBox
-	Public WithEvents Exit_Renamed As System.Windows.Forms.Button
+	Public WithEvents cmdExit As System.Windows.Forms.Button
 	Public WithEvents Label12 As System.Windows.Forms.Label
 	'NOTE: The following procedure is required by the Windows Form Designer
 	'It can be modified using the Windows Form Designer.
@@ -52,7 +52,7 @@ Partial Class Frminte
         Me.Label4 = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
-        Me.Exit_Renamed = New System.Windows.Forms.Button
+        Me.cmdExit = New System.Windows.Forms.Button
         Me.Label12 = New System.Windows.Forms.Label
         Me.hlp = New System.Windows.Forms.HelpProvider
         CType(Me.numRegActiva, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -273,20 +273,20 @@ Partial Class Frminte
         Me.Label1.TabIndex = 15
         Me.Label1.Text = "Units"
         '
-        'Exit_Renamed
+        'cmdExit
         '
-        Me.Exit_Renamed.AutoSize = True
-        Me.Exit_Renamed.BackColor = System.Drawing.SystemColors.Control
-        Me.Exit_Renamed.Cursor = System.Windows.Forms.Cursors.Default
-        Me.Exit_Renamed.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Exit_Renamed.Location = New System.Drawing.Point(301, 249)
-        Me.Exit_Renamed.Margin = New System.Windows.Forms.Padding(2)
-        Me.Exit_Renamed.Name = "Exit_Renamed"
-        Me.Exit_Renamed.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Exit_Renamed.Size = New System.Drawing.Size(55, 27)
-        Me.Exit_Renamed.TabIndex = 6
-        Me.Exit_Renamed.Text = "Exit"
-        Me.Exit_Renamed.UseVisualStyleBackColor = True
+        Me.cmdExit.AutoSize = True
+        Me.cmdExit.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdExit.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmdExit.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.cmdExit.Location = New System.Drawing.Point(301, 249)
+        Me.cmdExit.Margin = New System.Windows.Forms.Padding(2)
+        Me.cmdExit.Name = "cmdExit"
+        Me.cmdExit.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmdExit.Size = New System.Drawing.Size(55, 27)
+        Me.cmdExit.TabIndex = 6
+        Me.cmdExit.Text = "Exit"
+        Me.cmdExit.UseVisualStyleBackColor = True
         '
         'Label12
         '
@@ -310,7 +310,7 @@ Partial Class Frminte
         Me.ControlBox = False
         Me.Controls.Add(Me.TxtNA)
         Me.Controls.Add(Me.Frame1)
-        Me.Controls.Add(Me.Exit_Renamed)
+        Me.Controls.Add(Me.cmdExit)
         Me.Controls.Add(Me.txtUnidades)
         Me.Controls.Add(Me.Label12)
         Me.Controls.Add(Me.Label1)

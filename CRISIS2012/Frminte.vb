@@ -9,7 +9,7 @@ Partial Friend Class Frminte
     ''' </summary>
     Dim OrdActiva As Integer, cargaforma As Short
 
-    Private Sub Salir(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Exit_Renamed.Click
+    Private Sub Salir(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExit.Click
         Dim i As Integer
         Dim MAvisos As String
 

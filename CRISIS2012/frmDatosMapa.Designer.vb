@@ -18,7 +18,7 @@ Partial Class frmDatosMapa
     Public ToolTip1 As System.Windows.Forms.ToolTip
     Public WithEvents picMapa As System.Windows.Forms.PictureBox
     Public WithEvents Draw As System.Windows.Forms.Button
-    Public WithEvents Exit_Renamed As System.Windows.Forms.Button
+    Public WithEvents cmdExit As System.Windows.Forms.Button
     Public cmdialog3Open As System.Windows.Forms.OpenFileDialog
     Public WithEvents Txtcityfile As System.Windows.Forms.TextBox
     Public WithEvents txtmapafile As System.Windows.Forms.TextBox
@@ -44,7 +44,7 @@ Partial Class frmDatosMapa
         Me.lblciudad = New System.Windows.Forms.Label()
         Me.picMapa = New System.Windows.Forms.PictureBox()
         Me.Draw = New System.Windows.Forms.Button()
-        Me.Exit_Renamed = New System.Windows.Forms.Button()
+        Me.cmdExit = New System.Windows.Forms.Button()
         Me.cmdialog3Open = New System.Windows.Forms.OpenFileDialog()
         Me.Frame1 = New System.Windows.Forms.GroupBox()
         Me.Label4 = New System.Windows.Forms.Label()
@@ -127,18 +127,18 @@ Partial Class frmDatosMapa
         Me.Draw.Text = "Draw"
         Me.Draw.UseVisualStyleBackColor = True
         '
-        'Exit_Renamed
+        'cmdExit
         '
-        Me.Exit_Renamed.BackColor = System.Drawing.SystemColors.Control
-        Me.Exit_Renamed.Cursor = System.Windows.Forms.Cursors.Default
-        Me.Exit_Renamed.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Exit_Renamed.Location = New System.Drawing.Point(503, 16)
-        Me.Exit_Renamed.Name = "Exit_Renamed"
-        Me.Exit_Renamed.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Exit_Renamed.Size = New System.Drawing.Size(70, 25)
-        Me.Exit_Renamed.TabIndex = 3
-        Me.Exit_Renamed.Text = "Exit"
-        Me.Exit_Renamed.UseVisualStyleBackColor = True
+        Me.cmdExit.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdExit.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmdExit.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.cmdExit.Location = New System.Drawing.Point(503, 16)
+        Me.cmdExit.Name = "cmdExit"
+        Me.cmdExit.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmdExit.Size = New System.Drawing.Size(70, 25)
+        Me.cmdExit.TabIndex = 3
+        Me.cmdExit.Text = "Exit"
+        Me.cmdExit.UseVisualStyleBackColor = True
         '
         'Frame1
         '
@@ -267,7 +267,7 @@ Partial Class frmDatosMapa
         Me.ControlBox = False
         Me.Controls.Add(Me.picMapa)
         Me.Controls.Add(Me.Draw)
-        Me.Controls.Add(Me.Exit_Renamed)
+        Me.Controls.Add(Me.cmdExit)
         Me.Controls.Add(Me.Frame1)
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Label1)

@@ -109,7 +109,7 @@ Friend Class frmDatosMapa
         lblxmax.Text = Format(miCuadro.Xmax, "##0.0## ")
 
     End Sub
-    Private Sub Exit_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Exit_Renamed.Click
+    Private Sub Exit_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExit.Click
 
         ' A non-empty error list has entries from index 1 up, so UBound > 0 means the read failed.
         ' Closing reads both files again from the text boxes.

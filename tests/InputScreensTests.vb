@@ -194,7 +194,7 @@ Public Class InputScreensTests
             f.Show()
             f.txtNT.Text = "2"
             f.txtT.Text = "0.5" : f.TxtAO.Text = "2" : f.TxtAU.Text = "2000" : f.TxtNA.Text = "15"
-            f.Exit_Renamed.PerformClick()
+            f.cmdExit.PerformClick()
             Assert.False(f.Visible)
         End Using
         GuardaYAbre()
@@ -204,7 +204,7 @@ Public Class InputScreensTests
         HM = New HazardModel
         Using f As New Frminte, r As New Respuestas(DialogResult.No)
             f.Show()
-            f.Exit_Renamed.PerformClick()
+            f.cmdExit.PerformClick()
             Assert.Equal({"Important"}, r.Titulos)
             Assert.True(f.Visible)
         End Using
