@@ -79,11 +79,7 @@ Public Class xmlRW
             If reader.NodeType = Xml.XmlNodeType.Element Then
                 If isElement Then
                     ' The pending element holds this one, or closed itself just before it.
-                    Dim P As New dato
-                    P.hasChilds = Not isEmptyEl
-                    P.key = nodeName
-                    P.parent = parent
-                    map.Add(map.Count + 1, P)
+                    Dim P As dato = AgregaElemento(nodeName, parent, Not isEmptyEl)
                     If Not isEmptyEl Then
                         isElement = False
                         readBranch(reader, P.GetHashCode, P.key, True)
@@ -105,11 +101,7 @@ Public Class xmlRW
             ElseIf reader.NodeType = Xml.XmlNodeType.Whitespace Then
                 If isElement Then
                     'Check if has data inside
-                    Dim D As New dato
-                    D.hasChilds = IIf(isEmptyEl, False, True)
-                    D.key = nodeName
-                    D.parent = parent
-                    map.Add(map.Count + 1, D)
+                    Dim D As dato = AgregaElemento(nodeName, parent, Not isEmptyEl)
                     ' Children take this entry's hash as parent, the same value addKE returns.
                     If Not isEmptyEl Then readBranch(reader, D.GetHashCode, D.key)
                     isElement = False
@@ -119,10 +111,7 @@ Public Class xmlRW
             ElseIf reader.NodeType = Xml.XmlNodeType.EndElement Then
                 If isElement Then
                     ' The pending element closed with no text: <e></e>, or <e/> just before this end tag.
-                    Dim E As New dato
-                    E.key = nodeName
-                    E.parent = parent
-                    map.Add(map.Count + 1, E)
+                    AgregaElemento(nodeName, parent, False)
                     isElement = False
                 End If
                 If reader.Name.Equals(parentName) Then Exit While
@@ -131,6 +120,16 @@ Public Class xmlRW
 
 
     End Sub
+
+    ''' <summary>Adds an entry with no text under parent, at the next map key, and returns it.</summary>
+    Private Function AgregaElemento(ByVal key As String, ByVal parent As Integer, ByVal hasChilds As Boolean) As dato
+        Dim D As New dato
+        D.hasChilds = hasChilds
+        D.key = key
+        D.parent = parent
+        map.Add(map.Count + 1, D)
+        Return D
+    End Function
 
     Public Sub writeXML(ByVal archivo As String)
         If archivo = "" Then
