@@ -609,12 +609,9 @@ Imports ClipperLib
         ' bounds, and vertex-count pairs of Single x, y.
         np = Flector.ReadInt32
         ReDim p(np)
-        ' An out-of-range Kpol returns 0 and leaves the polygon unchanged. The file is closed
-        ' first.
+        ' An out-of-range Kpol returns 0 and leaves the polygon unchanged. The Finally below
+        ' closes the file on every return.
         If ((Kpol <= 0) Or (Kpol > np)) Then
-            Fi.Close()
-            Fi.Dispose()
-            Flector.Close()
             Return (0)
         End If
         Me.Clear()
@@ -648,9 +645,6 @@ Imports ClipperLib
             mvarVertice(I) = New PointType(Flector.ReadSingle, Flector.ReadSingle, 0)
         Next
 
-        Fi.Close()
-        Flector.Close()
-        Fi.Dispose()
         Return (Nver)
         Finally
             Flector.Close()
