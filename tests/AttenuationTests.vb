@@ -7,13 +7,14 @@ Imports Crisis2008.Seismicity
 Imports Xunit
 
 Public Class AttenuationTests
+    ''' <summary>Magnitudes 4, 6, 8; distances 1, 10, 100 (epicentral); one period (PGA), sigma 0.5.</summary>
+    Private Shared ReadOnly LineasTabla() As String = {"# : DESCRIPTION : test table", "4 8 3", "1 100 3", "0 0.5",
+                                                 "20", "2", "0.2", "200", "5", "0.5", "2000", "50", "5"}
 
     <Fact>
     Public Sub TableGivesMedianInterpolatedInMagnitudeAndLogDistance()
-        ' Magnitudes 4, 6, 8; distances 1, 10, 100 (epicentral); one period (PGA), sigma 0.5.
         Dim f As String = Path.GetTempFileName()
-        File.WriteAllLines(f, {"# : DESCRIPTION : test table", "4 8 3", "1 100 3", "0 0.5",
-                               "20", "2", "0.2", "200", "5", "0.5", "2000", "50", "5"})
+        File.WriteAllLines(f, LineasTabla)
         Dim tabla As New AttenuationTable
         Assert.Empty(tabla.SetParameters(New Hashtable From {{"Attenuation Table", f}}))
         Assert.Empty(tabla.Validate())
@@ -53,13 +54,13 @@ Public Class AttenuationTests
     <Fact>
     Public Sub TableEndingInABlankLineLoadsAndAZeroIsReported()
         Dim f As String = Path.GetTempFileName()
-        File.WriteAllLines(f, {"# : DESCRIPTION : test table", "4 8 3", "1 100 3", "0 0.5",
-                               "20", "2", "0.2", "200", "5", "0.5", "2000", "50", "5", ""})
+        File.WriteAllLines(f, LineasTabla.Concat({""}))
         Dim tabla As New AttenuationTable
         Assert.Empty(tabla.SetParameters(New Hashtable From {{"Attenuation Table", f}}))
         Assert.Empty(tabla.Validate())
-        File.WriteAllLines(f, {"# : DESCRIPTION : test table", "4 8 3", "1 100 3", "0 0.5",
-                               "20", "0", "0.2", "200", "5", "0.5", "2000", "50", "5"})
+        Dim conCero() As String = CType(LineasTabla.Clone, String())
+        conCero(5) = "0"
+        File.WriteAllLines(f, conCero)
         tabla = New AttenuationTable
         Assert.Empty(tabla.SetParameters(New Hashtable From {{"Attenuation Table", f}}))
         Assert.Single(tabla.Validate())
