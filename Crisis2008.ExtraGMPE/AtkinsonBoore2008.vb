@@ -537,15 +537,15 @@ Public Class AtkinsonBoore2008
         ' Class 5 leaves VS30 at 0 because the velocity then comes from the Vs30 parameter.
         Select Case paramsiteclass
             Case 0
-                VS30 = 150
+                VS30 = 1880
             Case 1
-                VS30 = 250
+                VS30 = 960
             Case 2
                 VS30 = 490
             Case 3
-                VS30 = 960
+                VS30 = 250
             Case 4
-                VS30 = 1880
+                VS30 = 150
             Case 5
                 VS30 = 0
         End Select
@@ -629,12 +629,12 @@ Public Class AtkinsonBoore2008
 
 
         ' c and f depend only on FSW0 and the constants, so they are computed before PSAR is
-        ' classified. They satisfy c * d^2 + f * d^3 = 0, so the cubic terms vanish at both
-        ' ends of the a1 to a2 band. When FSW0 is 0 (siteVs30 of 760 or more), c, f and FSW are
-        ' all 0 and LOGYC reduces to FSW1.
+        ' classified. They satisfy c * d^2 + f * d^3 = e, so the cubic terms vanish at a1 and
+        ' add e at a2, where FSW meets the upper band. When FSW0 is 0 (siteVs30 of 760 or more),
+        ' c, f and FSW are all 0 and LOGYC reduces to FSW1.
         d = Math.Log(a2 / a1)
         e = FSW0 * Math.Log(a2 / PgaLow)
-        c = (2 * e - FSW0 * d) / (d ^ 2)
+        c = (3 * e - FSW0 * d) / (d ^ 2)
         f = (FSW0 * d - (2 * e)) / (d ^ 3)
         ' Three bands on the rock PGA in g: at or below 0.03, between 0.03 and 0.09, and above
         ' 0.09.

@@ -75,6 +75,24 @@ Public Class GMPETests
     End Sub
 
     <Fact>
+    Public Sub AtkinsonBoore2008SiteClassesAndSoilTermAcrossTheRockPgaBand()
+        ' Class A (hard rock) is the Vs30 of 1880 m/s, not the 150 m/s of class E.
+        Dim ab08 As New Crisis2008.ExtraGMPE.AtkinsonBoore2008
+        Assert.Empty(ab08.SetParameters(New Hashtable From {{"NEHRP Site class", 5}, {"Vs30", 1880}}))
+        Dim vs1880 As Double = Mediana(ab08, 7, 0, 30, 0).Central
+        Assert.Empty(ab08.SetParameters(New Hashtable From {{"NEHRP Site class", 0}}))
+        Assert.Equal(vs1880, Mediana(ab08, 7, 0, 30, 0).Central, 9)
+        ' On soft soil the median falls smoothly with distance while the rock PGA crosses 0.03-0.09 g.
+        Assert.Empty(ab08.SetParameters(New Hashtable From {{"NEHRP Site class", 5}, {"Vs30", 180}}))
+        Dim previa As Double = Mediana(ab08, 7, 0, 1, 0).Central
+        For x As Double = 1.05 To 300 Step 0.05
+            Dim sa As Double = Mediana(ab08, 7, 0, x, 0).Central
+            Assert.InRange(sa / previa, 0.97, 1.0)
+            previa = sa
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Kanno08DispersionInNaturalLog()
         ' The table's sigma 0.37 is in log10 units.
         Assert.Equal(0.37 * Math.Log(10), Mediana(New Crisis2008.ExtraGMPE.Kanno08, 7, 10, 50, 0).Dispersion, 9)
