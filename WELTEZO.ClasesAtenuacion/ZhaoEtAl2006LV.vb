@@ -236,7 +236,7 @@ Public Class ZhaoEtAl2006LV
         d(8) = 0.959
         e(8) = 0.01257
         Sr(8) = 0.248
-        Si(8) = 0
+        Si(8) = -0.041
         SS(8) = 2.432
         SSL(8) = -0.506
 
@@ -245,7 +245,7 @@ Public Class ZhaoEtAl2006LV
         d(9) = 1.008
         e(9) = 0.01114
         Sr(9) = 0.247
-        Si(9) = 0
+        Si(9) = -0.053
         SS(9) = 2.629
         SSL(9) = -0.554
 
@@ -254,7 +254,7 @@ Public Class ZhaoEtAl2006LV
         d(10) = 1.088
         e(10) = 0.01019
         Sr(10) = 0.233
-        Si(10) = 0
+        Si(10) = -0.103
         SS(10) = 2.702
         SSL(10) = -0.575
 
@@ -263,7 +263,7 @@ Public Class ZhaoEtAl2006LV
         d(11) = 1.084
         e(11) = 0.00979
         Sr(11) = 0.22
-        Si(11) = 0
+        Si(11) = -0.146
         SS(11) = 2.654
         SSL(11) = -0.572
 
@@ -272,7 +272,7 @@ Public Class ZhaoEtAl2006LV
         d(12) = 1.088
         e(12) = 0.00944
         Sr(12) = 0.232
-        Si(12) = 0
+        Si(12) = -0.164
         SS(12) = 2.48
         SSL(12) = -0.54
 
@@ -281,7 +281,7 @@ Public Class ZhaoEtAl2006LV
         d(13) = 1.109
         e(13) = 0.00972
         Sr(13) = 0.22
-        Si(13) = 0
+        Si(13) = -0.206
         SS(13) = 2.332
         SSL(13) = -0.522
 
@@ -290,7 +290,7 @@ Public Class ZhaoEtAl2006LV
         d(14) = 1.115
         e(14) = 0.01005
         Sr(14) = 0.211
-        Si(14) = 0
+        Si(14) = -0.239
         SS(14) = 2.233
         SSL(14) = -0.509
 
@@ -299,7 +299,7 @@ Public Class ZhaoEtAl2006LV
         d(15) = 1.083
         e(15) = 0.01003
         Sr(15) = 0.251
-        Si(15) = 0
+        Si(15) = -0.256
         SS(15) = 2.029
         SSL(15) = -0.469
 
@@ -308,7 +308,7 @@ Public Class ZhaoEtAl2006LV
         d(16) = 1.091
         e(16) = 0.00928
         Sr(16) = 0.248
-        Si(16) = 0
+        Si(16) = -0.306
         SS(16) = 1.589
         SSL(16) = -0.379
 
@@ -317,7 +317,7 @@ Public Class ZhaoEtAl2006LV
         d(17) = 1.055
         e(17) = 0.00833
         Sr(17) = 0.263
-        Si(17) = 0
+        Si(17) = -0.321
         SS(17) = 0.966
         SSL(17) = -0.248
 
@@ -326,7 +326,7 @@ Public Class ZhaoEtAl2006LV
         d(18) = 1.052
         e(18) = 0.00776
         Sr(18) = 0.262
-        Si(18) = 0
+        Si(18) = -0.337
         SS(18) = 0.789
         SSL(18) = -0.221
 
@@ -335,7 +335,7 @@ Public Class ZhaoEtAl2006LV
         d(19) = 1.025
         e(19) = 0.00644
         Sr(19) = 0.307
-        Si(19) = 0
+        Si(19) = -0.331
         SS(19) = 1.037
         SSL(19) = -0.263
 
@@ -344,7 +344,7 @@ Public Class ZhaoEtAl2006LV
         d(20) = 1.044
         e(20) = 0.0059
         Sr(20) = 0.353
-        Si(20) = 0
+        Si(20) = -0.39
         SS(20) = 0.561
         SSL(20) = -0.169
 
@@ -354,7 +354,7 @@ Public Class ZhaoEtAl2006LV
         e(21) = 0.0051
         Sr(21) = 0.248
         ' Si is zero for every period, so the interface source term never changes the result.
-        Si(21) = 0
+        Si(21) = -0.498
         SS(21) = 0.225
         SSL(21) = -0.12
 
@@ -572,7 +572,7 @@ Public Class ZhaoEtAl2006LV
         FJ1 = 0
 
         ' Mechanism 4 (crustal other) matches no case and leaves every source term at zero.
-        ' Interface uses Si, which is zero for every period, so interface and crustal other give
+        ' Interface uses Si, which is zero up to 0.3 s, so there interface and crustal other give
         ' the same result.
         Select Case CInt(Parameter(Me.mvarNombreParametro(2)).Value)
             Case 1 ' Interface

@@ -93,6 +93,16 @@ Public Class GMPETests
     End Sub
 
     <Fact>
+    Public Sub ZhaoInterfaceTermAtLongPeriods()
+        ' At T = 1 s an interface event has S_I = -0.239 in ln units against a crustal (other) one.
+        For Each zhao As IAttenuationModel In {New Crisis2008.ExtraGMPE.ZhaoEtAl2006, New WELTEZO.ClasesAtenuacion.ZhaoEtAl2006LV}
+            Dim otra = Mediana(zhao, 7, 20, 50, 1.0).Central
+            Assert.Empty(zhao.SetParameters(New Hashtable From {{"Source mechanism", 4}}))
+            Assert.Equal(Math.Exp(-0.239), otra / Mediana(zhao, 7, 20, 50, 1.0).Central, 9)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Kanno08DispersionInNaturalLog()
         ' The table's sigma 0.37 is in log10 units.
         Assert.Equal(0.37 * Math.Log(10), Mediana(New Crisis2008.ExtraGMPE.Kanno08, 7, 10, 50, 0).Dispersion, 9)
