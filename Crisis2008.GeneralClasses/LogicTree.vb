@@ -430,7 +430,7 @@ Public Class LogicTree
                     RaiseEvent ProgressSites(sitesCounter / firstHazMod.ComputationalGrid.TotalNumberOfSites * 100, 0, 0)
                 Next
             Next
-            mvarComputationTime = Me.TimeElapsed
+            mvarComputationTime = (My.Computer.Clock.TickCount - mvarIniTime) / 1000 / 60
             RaiseEvent ProgressMsg("Combination is finished")
             Me.WriteLTCToResFile(avisos)
 
@@ -639,7 +639,7 @@ Public Class LogicTree
             ' The last site count is usually not a multiple of tamP, so 100 percent is reported
             ' explicitly.
             RaiseEvent ProgressSites(100, 0, 0)
-            mvarComputationTime = Me.TimeElapsed
+            mvarComputationTime = (My.Computer.Clock.TickCount - mvarIniTime) / 1000 / 60
             RaiseEvent ProgressMsg("Combination is finished")
             Me.WriteLTCToResFile(avisos)
 
@@ -856,7 +856,7 @@ Public Class LogicTree
             ' The last site count is usually not a multiple of tamP, so 100 percent is reported
             ' explicitly.
             RaiseEvent ProgressSites(100, 0, 0)
-            mvarComputationTime = Me.TimeElapsed
+            mvarComputationTime = (My.Computer.Clock.TickCount - mvarIniTime) / 1000 / 60
             RaiseEvent ProgressMsg("Combination is finished")
             Me.WriteLTCToResFile(avisos)
 

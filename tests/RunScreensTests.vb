@@ -260,6 +260,7 @@ Empty
         Respuestas.Durante(AddressOf f.AbrirToolStripButton.PerformClick, ltc)
         Assert.Equal("0.750", f.DataGridView1.Item("Probability", 1).Value)
         f.RunToolStripButton.PerformClick()
+        Assert.True(CType(f.GetType.GetField("_lt", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), LogicTree).TotalComputationTime > 0)
         f.Close()
 
         ' The main screen now holds the combination: probabilities weighted 1/4 and 3/4.
