@@ -214,7 +214,7 @@ Imports System.Math
             Case TipoDistribucion.LogNormal
                 Return New RvLognormal(mvarCentral, mvarDispersion, mvarXmin, mvarXmax)
             Case TipoDistribucion.Normal
-                Return New RvLognormal(mvarCentral, mvarDispersion, mvarXmin, mvarXmax)
+                Return New RvTruncatedNormal(mvarCentral, mvarDispersion, mvarXmin, mvarXmax)
             Case Else
                 Throw New InvalidCastException("Interface IRandom not implemented for random variables of type " + mvarTipo.ToString)
         End Select

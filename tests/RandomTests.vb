@@ -12,6 +12,9 @@ Public Class RandomTests
         Dim t As IRandom = New RvLognormal(2, 0.5, 0, 2)
         Assert.Equal(0.0, t.ProbabilidadExcedencia(2), 12)
         Assert.Equal(2 * 0.1586553, 1 - t.ProbabilidadExcedencia(2 * Math.Exp(-0.5)), 0.0000004)
+        ' A normal variable handed on as IRandom keeps its normal tail: one sigma above the mean.
+        Dim n As IRandom = New VariableAleatoria(TipoDistribucion.Normal, 10, 2).ToIRandom
+        Assert.Equal(0.1586553, n.ProbabilidadExcedencia(12), 0.0000002)
     End Sub
 
     <Fact>
