@@ -183,7 +183,7 @@ Namespace AttenuationClasses
 
         Public ReadOnly Property TectonicRegion() As Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime Implements AttenuationInterfaces.IAttenuationModel.TectonicRegion
             Get
-                Return Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Interplate
+                Return Crisis2008.Enumeraciones.Enumeraciones.TectonicRegime.Subduction
             End Get
         End Property
 
