@@ -516,7 +516,7 @@ Imports WELTEZO.MiniGraph
         mean = System.Math.Exp(log_mean)
 
         Dim V As New VariableAleatoria(TipoDistribucion.Lognormal)
-        V.Central = mean
+        V.Central = mean * mvarSiteEffects.GetY(mvarPeriodo(I))
         ' The per-period dispersion goes into the result unchanged.
         V.Dispersion = v_t(I)
         Return V

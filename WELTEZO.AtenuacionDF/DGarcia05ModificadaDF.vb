@@ -312,7 +312,7 @@ Imports WELTEZO.MiniGraph
         ' Sa is about 82 cm/s/s.
         Dim log_Sa As Double = Coef_1(I) + Coef_2(I) * M + Coef_3(I) * Rad - Coef_4(I) * Math.Log10(Rad) + Coef_5(I) * prof_km
         Dim V As New VariableAleatoria(TipoDistribucion.Lognormal)
-        V.Central = 10 ^ log_Sa
+        V.Central = 10 ^ log_Sa * mvarDFSiteEffects.GetY(mvarPeriodo(I))
         ' This is the value already scaled by 0.8 in the shared constructor.
         V.Dispersion = Coef_Sigma(I)
 

@@ -105,7 +105,7 @@ Public Class Reyes1999
         Dim DeltaM As Double = hypo.Magnitud - 6.0#
         ' Math.Log needs distR > 0. At distR = 0 the log is -Infinity, and with A4 = -0.5 the
         ' median becomes +Infinity.
-        Dim distR As Double = hypo.GetDistance(SiteKn, Enumeraciones.TipoDistancia.JyB)
+        Dim distR As Double = hypo.GetDistance(SiteKn, Enumeraciones.TipoDistancia.Focal)
 
         xxm = A1(I) + A2(I) * DeltaM + A3(I) * DeltaM * DeltaM + A4(I) * Math.Log(distR) + A5(I) * distR
         ' The regression is in natural logs, so Exp of the mean log gives the median of the

@@ -398,7 +398,7 @@ Imports System.Drawing
         ' cm/s/s.
         Media = System.Math.Exp(PGA) * 981
 
-        Rta.Central = Media
+        Rta.Central = Media * mvarSiteEffects.GetY(mvarPeriodo(I))
 
         Return Rta
 

@@ -427,7 +427,7 @@ Imports System.Drawing
         ' becomes about 100.6 cm/s/s.
         Media = System.Math.Exp(PGA) * 981
 
-        Rta.Central = Media
+        Rta.Central = Media * mvarSiteEffects.GetY(mvarPeriodo(I))
 
         Return Rta
 

@@ -35,9 +35,18 @@ Public Class GMPETests
 
     <Fact>
     Public Sub Reyes1999AtCityDistance()
-        ' T = 1 s is row 11: ln SA = A1 + A2*(M-6) + A3*(M-6)^2 + A4*ln R + A5*R, R = 200 km.
+        ' T = 1 s is row 11: ln SA = A1 + A2*(M-6) + A3*(M-6)^2 + A4*ln R + A5*R, R the focal distance.
+        Dim R As Double = Math.Sqrt(200 ^ 2 + 20 ^ 2)
         Dim sa = Mediana(New WELTEZO.AtenuacionDF.Reyes1999, 7, 20, 200, 1.0)
-        Assert.Equal(Math.Exp(6.5638 + 1.3387 - 0.054287 - 0.5 * Math.Log(200) - 0.0066525 * 200), sa.Central, 9)
+        Assert.Equal(Math.Exp(6.5638 + 1.3387 - 0.054287 - 0.5 * Math.Log(R) - 0.0066525 * R), sa.Central, 9)
+    End Sub
+
+    <Fact>
+    Public Sub CityModelsCarryTheirSiteEffectOverTheRockModel()
+        ' At T = 1 s the Mexico City versions are their rock models times the site curve.
+        Assert.Equal(3.40291666666667, Mediana(New WELTEZO.AtenuacionDF.YoungsDF, 7, 20, 100, 1.0).Central / Mediana(New Crisis2008.NewAttenuation.AttenuationClasses.Youngs97, 7, 20, 100, 1.0).Central, 9)
+        Assert.Equal(3.40291666666667, Mediana(New WELTEZO.AtenuacionDF.ArroyoDF, 7, 20, 100, 1.0).Central / Mediana(New Crisis2008.ExtraGMPE.Arroyoetal10, 7, 20, 100, 1.0).Central, 9)
+        Assert.Equal(3.5, Mediana(New WELTEZO.AtenuacionDF.DGarcia05ModificadaDF, 7, 60, 100, 1.0).Central / Mediana(New WELTEZO.ClasesAtenuacion.DGarcia05Modificada, 7, 60, 100, 1.0).Central, 9)
     End Sub
 
     <Fact>
