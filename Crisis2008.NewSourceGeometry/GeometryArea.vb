@@ -238,7 +238,7 @@ Imports WELTEZO.FileTypes
         Dim dist As Double
         For i As Integer = 1 To NumVertex - 2
             Dim OnePoint As New PointType
-            Dim wT As Triangulo = mvarKNTri(i)
+            Dim wT As Triangulo = Triangulo.LlenaConVertices(mvarKNTri(i)(1), mvarKNTri(i)(2), mvarKNTri(i)(3))
             If distanceType = TipoDistancia.JyB Then
                 wT.Vertice(1).z = siteKn.z
                 wT.Vertice(2).z = siteKn.z

@@ -212,9 +212,9 @@ Imports System.IO
     For i = 1 To Me.NumVertex - 2
       Dim KP1 As PointType
       KP1 = New PointType
-      With mvarKNTri(i)
-        ' For the JyB distance, the triangle depths are set to the site depth, so
-        ' the vertical offset drops out.
+      With Triangulo.LlenaConVertices(mvarKNTri(i)(1), mvarKNTri(i)(2), mvarKNTri(i)(3))
+        ' For the JyB distance, the depths of a copy of the triangle are set to the site depth,
+        ' so the vertical offset drops out.
         If distanceType = TipoDistancia.JyB Then
           .Vertice(1).z = siteKn.z
           .Vertice(2).z = siteKn.z

@@ -276,9 +276,9 @@ Imports System.Drawing
         getClosestSite = New PointType()
         For n = 1 To NumVertex - 1
             Dim myPtOut As New PointType
-            myseg = mvarSegmentoKN(n)
-            ' For JyB distance both segment ends are set to the site depth. The vertical offset
-            ' then vanishes and only the horizontal distance is compared.
+            myseg = New Segmento(mvarSegmentoKN(n).Vertice(1), mvarSegmentoKN(n).Vertice(2))
+            ' For JyB distance both ends of this copy of the segment are set to the site depth. The
+            ' vertical offset then vanishes and only the horizontal distance is compared.
             If distanceType = Enumeraciones.Enumeraciones.TipoDistancia.JyB Then
                 myseg.Vertice(1).z = siteKn.z
                 myseg.Vertice(2).z = siteKn.z

@@ -32,6 +32,10 @@ Public Class SourceGeometryTests
     Public Sub AreaIsDividedFinerNearTheSiteAndKeptWholeFarAway()
         Dim a As IGeometry = Fuente(New GeometryArea, New PointType(-99, 19, 10), New PointType(-98.8, 19, 10), New PointType(-98.8, 19.2, 10), New PointType(-99, 19.2, 10))
         Dim sitio As New PointType(a.KNCentroid.x + 5, a.KNCentroid.y, 0)
+        ' A Joyner-Boore closest site leaves the source at its depth.
+        Dim centroide As PointType = a.KNCentroid
+        a.getClosestSite(sitio, TipoDistancia.JyB)
+        Assert.Equal(0.0, (a.KNCentroid - centroide).Magnitud, 9)
         Dim focos As List(Of Hypocenter) = a.getUniformFocii(Nothing, sitio, 500, 2, 3, False)
         CubrenLaFuente(focos, a.KNCentroid)
         Dim porDistancia = focos.OrderBy(Function(h) (h.CentroKn - sitio).Magnitud).ToList
@@ -48,6 +52,7 @@ Public Class SourceGeometryTests
     Public Sub LineGivesItsClosestPointAndFociAlongIt()
         Dim l As IGeometry = Fuente(New GeometryLine, New PointType(-99, 19, 10), New PointType(-98, 19, 10))
         Dim sitio As New PointType(50, 30, 0)
+        Assert.Equal(30.0, (l.getClosestSite(sitio, TipoDistancia.JyB) - sitio).Magnitud, 9)
         Dim p As PointType = l.getClosestSite(sitio, TipoDistancia.Focal)
         Assert.Equal(Math.Sqrt(30 ^ 2 + 10 ^ 2), (p - sitio).Magnitud, 9)
         Assert.Equal(0.0, (l.getClosestHypocenter(sitio).CentroKn - p).Magnitud, 9)
