@@ -40,8 +40,8 @@ Module modManFiles
             CARADIVAL = Chr(48 + Num)
         ElseIf Num >= 10 And Num < 36 Then
             CARADIVAL = Chr(55 + Num)
-        ElseIf Num >= 36 And Num < 61 Then
-            CARADIVAL = Chr(72 + Num)
+        ElseIf Num >= 36 And Num < 62 Then
+            CARADIVAL = Chr(61 + Num)
         Else
             CARADIVAL = Chr(0)
         End If

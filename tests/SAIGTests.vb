@@ -1,0 +1,16 @@
+Imports Xunit
+
+Public Class SAIGTests
+    ' modManFiles is a Friend module, so its functions are called by name.
+    Private Shared Function Llama(ByVal Nombre As String, ByVal ParamArray Args() As Object) As Object
+        Return Reflection.Assembly.Load("SAIG").GetType("SAIG.modManFiles").GetMethod(Nombre).Invoke(Nothing, Args)
+    End Function
+
+    <Fact>
+    Public Sub CARADIVALGivesDigitsThenUpperThenLowerCase()
+        Assert.Equal("9"c, CChar(Llama("CARADIVAL", 9)))
+        Assert.Equal("Z"c, CChar(Llama("CARADIVAL", 35)))
+        Assert.Equal("a"c, CChar(Llama("CARADIVAL", 36)))
+        Assert.Equal("z"c, CChar(Llama("CARADIVAL", 61)))
+    End Sub
+End Class
