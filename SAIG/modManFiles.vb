@@ -486,24 +486,22 @@ Module modManFiles
     End Function
 
     Public Function OrdenAlf(ByVal Str1 As String, ByVal Str2 As String) As Boolean
-        Dim i As Integer, j2 As Integer
+        Dim i As Integer
 
-        ' Returns False when no compared pair differs, including when either string is empty.
-        For i = 1 To Len(Str1)
-            For j2 = 1 To Len(Str2)
-                If Asc(Mid(Str1, i, 1)) < Asc(Mid(Str2, j2, 1)) Then
-                    OrdenAlf = False
-                    Exit Function
+        ' Characters are compared at the same place, up to the shorter length. Returns False when
+        ' no compared pair differs, including when either string is empty.
+        For i = 1 To Math.Min(Len(Str1), Len(Str2))
+            If Asc(Mid(Str1, i, 1)) < Asc(Mid(Str2, i, 1)) Then
+                OrdenAlf = False
+                Exit Function
 
-                End If
+            End If
 
-                If Asc(Mid(Str1, i, 1)) > Asc(Mid(Str2, j2, 1)) Then
-                    OrdenAlf = True
-                    Exit Function
+            If Asc(Mid(Str1, i, 1)) > Asc(Mid(Str2, i, 1)) Then
+                OrdenAlf = True
+                Exit Function
 
-                End If
-
-            Next j2
+            End If
 
         Next i
 

@@ -13,4 +13,11 @@ Public Class SAIGTests
         Assert.Equal("a"c, CChar(Llama("CARADIVAL", 36)))
         Assert.Equal("z"c, CChar(Llama("CARADIVAL", 61)))
     End Sub
+
+    <Fact>
+    Public Sub OrdenAlfComparesCharactersAtTheSamePlace()
+        Assert.True(CBool(Llama("OrdenAlf", "ac", "ab")))
+        Assert.False(CBool(Llama("OrdenAlf", "ab", "ac")))
+        Assert.False(CBool(Llama("OrdenAlf", "ab", "abc")))
+    End Sub
 End Class
