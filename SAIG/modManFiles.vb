@@ -703,8 +703,10 @@ Module modManFiles
         i = Len(NUM)
         While i >= 1
             Q = Mid(NUM, i, 1)
-            ' Letters are read as upper case, with "A" as 10, and each digit is weighted by Base
-            ' to the power of its position from the right: "FF" in base 16 gives 15*16+15 = 255.
+            ' Up to base 36 letters are read as upper case, with "A" as 10; above it the digits
+            ' DEC2BAS writes past "Z" are read as written. Each digit is weighted by Base to the
+            ' power of its position from the right: "ff" in base 16 gives 15*16+15 = 255.
+            If Base <= 36 Then Q = UCase(Q)
             If Asc(Q) >= 65 Then Temp = Asc(Q) - 55 Else Temp = ValNum(Q)
             Res = Base ^ (Len(NUM) - i)
             Temp *= Res

@@ -20,4 +20,12 @@ Public Class SAIGTests
         Assert.False(CBool(Llama("OrdenAlf", "ab", "ac")))
         Assert.False(CBool(Llama("OrdenAlf", "ab", "abc")))
     End Sub
+
+    <Fact>
+    Public Sub BAS2DECReadsLowerCaseHexadecimal()
+        Assert.Equal(255, CInt(Llama("BAS2DEC", "ff", 16)))
+        Assert.Equal(255, CInt(Llama("BAS2DEC", "FF", 16)))
+        ' Above base 36 the digits DEC2BAS writes past "Z" read back as written.
+        Assert.Equal(42, CInt(Llama("BAS2DEC", Llama("DEC2BAS", 42, 64, -1), 64)))
+    End Sub
 End Class
