@@ -49,6 +49,21 @@ Friend Class points
             Return arr
         End If
 
+        ' Text that is not a number, or a number of lines too large for a Short, would stop the
+        ' conversions below. A grid refuses it the same way; a list does not use these boxes, so
+        ' there they are written back as "0" like empty ones.
+        For Each caja As TextBox In {TxtLOI, TxtLAI, TxtNLO, TxtNLA, TxtDLO, TxtDLA}
+            If Not IsNumeric(caja.Text) OrElse ((caja Is TxtNLO Or caja Is TxtNLA) AndAlso Math.Abs(CDbl(caja.Text)) > Short.MaxValue) Then
+                If Sitios = Enumeraciones.TipoSitios.Lista Then
+                    caja.Text = "0"
+                Else
+                    Dim arr(1) As String
+                    arr(1) = "Wrong number in the grid of sites: " & caja.Text
+                    Return arr
+                End If
+            End If
+        Next
+
         HM.ComputationalGrid.LlenaMalla(CType(Sitios, Enumeraciones.TipoSitios), CDbl(TxtLOI.Text), CDbl(TxtLAI.Text), CShort(TxtNLO.Text), CShort(TxtNLA.Text), CDbl(TxtDLO.Text), CDbl(TxtDLA.Text), txtAddSites.Text)
         Return HM.ComputationalGrid.Validate()
 

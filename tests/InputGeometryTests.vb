@@ -152,6 +152,29 @@ Public Class InputGeometryTests
         Assert.Equal(Archivo("sites.asc"), HM.ComputationalGrid.Site_List.FileName)
         Assert.Equal(1, HM.ComputationalGrid.NPolGrid)
     End Sub
+    ''' <summary>
+    ''' A grid box with text that is not a number, or with more lines than a grid holds, is refused with a
+    ''' message by Draw and Exit, and the grid is kept; a list of sites does not use these boxes.
+    ''' </summary>
+    <Fact>
+    Public Sub GridOfSitesRefusesTextThatIsNotANumberOrTooManyLines()
+        File.WriteAllText(Archivo("sites.asc"), "1" & vbCrLf & """S"",""A"",-100.2,17.6" & vbCrLf)
+        Using f As New points
+            f.Show()
+            For Each caja As TextBox In {f.TxtLOI, f.TxtNLO}
+                caja.Text = If(caja Is f.TxtLOI, "abc", "40000")
+                Assert.Equal(1, Respuestas.Durante(AddressOf f.Draw.PerformClick, DialogResult.OK).Count)
+                Assert.Equal(1, Respuestas.Durante(AddressOf f.cmdExit.PerformClick, DialogResult.OK).Count)
+                Assert.True(f.Visible)
+                Assert.Equal({-100.5, 3.0}, {HM.ComputationalGrid.Loi, CDbl(HM.ComputationalGrid.Nlo)})
+            Next
+            f.optList.Checked = True
+            f.txtAddSites.Text = Archivo("sites.asc")
+            f.cmdExit.PerformClick()
+            Assert.False(f.Visible)
+        End Using
+        Assert.Equal(1, HM.ComputationalGrid.TotalNumberOfSites)
+    End Sub
     <Fact>
     Public Sub SourceVerticesEditedInTheGridsAreDrawnAskToBeSavedAndSurviveSaveAndOpen()
         Using f As New frmGeom
