@@ -511,10 +511,10 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
        Else
            PointExtreme = Proj2
        End If
-       ' The projection is snapped to node indices and returned as that node's coordinates in the
-       ' parameter header.
+       ' The projection is snapped to node indices and returned as that node's kilometric
+       ' coordinates, as the callers measure from kilometric sites.
        m_K = mvarKNGridHeader.SacaIndices(PointExtreme, TipoInterpolacion.Bilineal)
-       Return Me.MyGridHeader.GetCoordinates(m_K.X, m_K.Y)
+       Return Me.mvarKNGridHeader.GetCoordinates(m_K.X, m_K.Y)
    End Function
 
    Public ReadOnly Property KNCentroid() As PointType Implements IGeometry.KNCentroid

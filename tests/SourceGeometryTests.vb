@@ -3,9 +3,12 @@ Imports Crisis2008.NewSourceGeometry
 Imports Crisis2008.Seismicity
 Imports Crisis2008.Enumeraciones.Enumeraciones
 Imports Crisis2008.Exceptions
+Imports WELTEZO.FileTypes
 Imports Xunit
 
 Public Class SourceGeometryTests
+    Inherits CarpetaDePrueba
+
     Private Shared Function Fuente(ByVal g As BaseGeometry, ByVal ParamArray v() As PointType) As IGeometry
         Dim p As New Poligono(0)
         For Each q As PointType In v
@@ -26,6 +29,27 @@ Public Class SourceGeometryTests
         Next
         Assert.Equal(1.0, peso, 9)
         Assert.Equal(0.0, (c - centroide).Magnitud, 6)
+    End Sub
+
+    ''' <summary>A grid of 11 x 11 nodes 0.1° apart from (-99, 19), 15 km deep, clipped by the map file mapa.</summary>
+    Private Shared Function Malla(ByVal mapa As String) As IGeometry
+        Dim g As IGeometry = New GeometryGrid
+        CType(g, BaseGeometry).LoadData(New Hashtable From {{"Xmin", -99.0}, {"Xmax", -98.0}, {"Nx", 11}, {"Ymin", 19.0}, {"Ymax", 20.0}, {"Ny", 11},
+                                                            {"ShapeFile", mapa}, {"Depth", 15.0}}, "")
+        Assert.Empty(g.Validate())
+        Return g
+    End Function
+
+    <Fact>
+    Public Sub GridGivesItsClosestNodeInKilometres()
+        Dim g As IGeometry = Malla("Empty")
+        Dim esquina As PointType = New PointType(-98.0, 20.0, 0).KiloNormaliza(g.KNPoint)
+        ' 1 km from the middle node (6, 6) it gives that node; the hypocentre lies on it.
+        Dim sitio As New PointType(esquina.x / 2 + 1, esquina.y / 2 + 1, 0)
+        Dim p As PointType = g.getClosestSite(sitio, TipoDistancia.Focal)
+        Assert.Equal(esquina.x / 2, p.x, 6)
+        Assert.Equal(esquina.y / 2, p.y, 6)
+        Assert.Equal(0.0, (g.getClosestHypocenter(sitio).CentroKn - p).Magnitud, 9)
     End Sub
 
     <Fact>
