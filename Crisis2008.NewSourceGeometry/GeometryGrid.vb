@@ -469,7 +469,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
 ''' <remarks></remarks>
    Public Function getClosestHypocenter(ByVal siteKn As PointType) As Hypocenter Implements IGeometry.getClosestHypocenter
        Dim siteclKn As PointType = Me.getClosestSite(siteKn, TipoDistancia.Focal)
-       Dim m_K As Point = mvarKNGridHeader.SacaIndices(siteclKn, TipoInterpolacion.Bilineal)
+       Dim m_K As Point = mvarKNGridHeader.SacaIndices(siteclKn, TipoInterpolacion.VecinoMasCercano)
        Dim tri As Triangulo = Me.GetPlane(m_K.X, m_K.Y)
        Dim hp As New Hypocenter
        hp.FillHypoGeometry(tri, siteclKn, 1, Me.RuptureType, 0, 1, Nothing)
@@ -511,9 +511,9 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
        Else
            PointExtreme = Proj2
        End If
-       ' The projection is snapped to node indices and returned as that node's kilometric
+       ' The projection is snapped to the nearest node and returned as that node's kilometric
        ' coordinates, as the callers measure from kilometric sites.
-       m_K = mvarKNGridHeader.SacaIndices(PointExtreme, TipoInterpolacion.Bilineal)
+       m_K = mvarKNGridHeader.SacaIndices(PointExtreme, TipoInterpolacion.VecinoMasCercano)
        Return Me.mvarKNGridHeader.GetCoordinates(m_K.X, m_K.Y)
    End Function
 

@@ -50,6 +50,23 @@ Public Class SourceGeometryTests
         Assert.Equal(esquina.x / 2, p.x, 6)
         Assert.Equal(esquina.y / 2, p.y, 6)
         Assert.Equal(0.0, (g.getClosestHypocenter(sitio).CentroKn - p).Magnitud, 9)
+        ' Beyond the upper right corner it gives the corner node, not the one a cell before it.
+        p = g.getClosestSite(New PointType(esquina.x + 20, esquina.y + 30, 0), TipoDistancia.Focal)
+        Assert.Equal(esquina.x, p.x, 6)
+        Assert.Equal(esquina.y, p.y, 6)
+        ' With angle grids its hypocentre takes that node's plane, the only tilted one here.
+        For Each eje As String In {"X", "Y", "Z"}
+            Dim a As New ModGRN(WELTEZO.FileTypes.Enumeraciones.TipoVariable.Generica, 11S, 11S, -99, -98, 19, 20, 0, 1)
+            For i As Integer = 1 To 11
+                For j As Integer = 1 To 11
+                    a.SetZValue(i, j, If(eje = "Z" Or (eje = "X" And i + j = 22), 1.0, 0.0))
+                Next
+            Next
+            a.WriteToFile(Archivo(eje & ".grd"), VersionesGRNSoportadas.Ver3)
+        Next
+        CType(g, BaseGeometry).LoadData(New Hashtable From {{"AnglePathX", Archivo("X.grd")}, {"AnglePathY", Archivo("Y.grd")}, {"AnglePathZ", Archivo("Z.grd")}}, "")
+        Assert.Empty(g.Validate())
+        Assert.True(g.getClosestHypocenter(New PointType(esquina.x + 20, esquina.y + 30, 0)).Plano.Vertice(3).x > 0.5)
     End Sub
 
     <Fact>
