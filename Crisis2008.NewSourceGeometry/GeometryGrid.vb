@@ -27,7 +27,8 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
  'sub grid headers for every polygon. These subheaders give the portion of the
  'grid that fall inside every polygon.
  'The length of this list is one if shape file is empty.
- 'It is empty if there is no intersection between the grid and the polygons in the shape file 
+ 'Otherwise it has one subheader per polygon of mvarPolis, in the same order; a polygon
+ 'that does not intersect the grid gets a subheader with no nodes 
  Private mvarSubHeaders As New List(Of IBoundingBox)
  Private MallaAngX As New ModGRN(WELTEZO.FileTypes.Enumeraciones.TipoVariable.Generica)
  Private MallaAngY As New ModGRN(WELTEZO.FileTypes.Enumeraciones.TipoVariable.Generica)
@@ -615,23 +616,21 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
                    l.Add(mens)
                    Return l
                End If
-               ' Sub-boxes are rebuilt on each validation and only non-empty intersections are
-               ' kept, so the count can be lower than mvarPolis.Count.
+               ' Sub-boxes are rebuilt on each validation, one per polygon (empty where it misses
+               ' the grid), so sub-box k goes with polygon k in getUniformFocii.
                mvarSubHeaders.Clear()
                'ahora testeamos si la grilla intersecta al shape
                For Each p As Poligono In mvarPolis
                    Dim pBB As BoundingBox = p.Bounds
                    Dim sh As IBoundingBox = MyGridHeader.SubIntHeader(pBB)
-                   If sh.NumRows > 0 And sh.NumColumns > 0 Then
-                       mvarSubHeaders.Add(sh)
-                   End If
+                   mvarSubHeaders.Add(sh)
                    mens = ""
                    ' A complex polygon is reported, but the remaining polygons are still checked.
                    If p.IsComplex(mens) Then
                        l.Add("Complex polygon: " + mens)
                    End If
                Next
-               If mvarSubHeaders.Count = 0 Then
+               If mvarSubHeaders.TrueForAll(Function(b) b.NumRows <= 0 Or b.NumColumns <= 0) Then
                    l.Add("Shapefile and grid header do not intersect")
                End If
 
