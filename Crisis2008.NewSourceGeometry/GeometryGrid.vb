@@ -341,7 +341,8 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
                    For iy As Integer = sidi.Bottom To sidi.Top
                        Dim p0 As PointType = MyGridHeader.GetCoordinates(ix, iy)
                        Dim pKN As PointType = p0.KiloNormaliza(KNPoint)
-                       ' Zeroing z keeps the depth of KNPoint out of the distance to the site.
+                       ' Zeroing z makes the cut below a distance in plan; the hypocentre gets the
+                       ' source depth once it is kept.
                        pKN.z = 0
                        Dim d As Double = (pKN - SiteKn).Magnitud
                        ' Strict comparison: a node at exactly RMax is not returned.
@@ -367,6 +368,7 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
                                ' and Ny = 10 give 13.
                                Dim ID As Integer = (ix - 1) * MyGridHeader.Ny + iy
                                Dim VectoresUnitarios As Triangulo = N.GetUnitVectorsFromNormal
+                               pKN.z = Depth
                                Dim oHypo As New Hypocenter()
                                oHypo.FillHypoGeometry(VectoresUnitarios, pKN, aream2, TipoRuptura.Area, ID, 1, p0)
                                Hypos.Add(oHypo)
@@ -513,9 +515,9 @@ Public Class GeometryGrid : Inherits BaseGeometry : Implements IGeometry
            PointExtreme = Proj2
        End If
        ' The projection is snapped to the nearest node and returned as that node's kilometric
-       ' coordinates, as the callers measure from kilometric sites.
+       ' coordinates, at the source depth, as the callers measure from kilometric sites.
        m_K = mvarKNGridHeader.SacaIndices(PointExtreme, TipoInterpolacion.VecinoMasCercano)
-       Return Me.mvarKNGridHeader.GetCoordinates(m_K.X, m_K.Y)
+       Return Me.mvarKNGridHeader.GetCoordinates(m_K.X, m_K.Y) + New PointType(0, 0, Depth)
    End Function
 
    Public ReadOnly Property KNCentroid() As PointType Implements IGeometry.KNCentroid

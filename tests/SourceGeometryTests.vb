@@ -50,6 +50,10 @@ Public Class SourceGeometryTests
         Assert.Equal(esquina.x / 2, p.x, 6)
         Assert.Equal(esquina.y / 2, p.y, 6)
         Assert.Equal(0.0, (g.getClosestHypocenter(sitio).CentroKn - p).Magnitud, 9)
+        ' Its nodes lie at the source depth: 15 km below the site over the middle node.
+        Assert.Equal(15.0, p.z, 9)
+        Dim encima As Hypocenter = g.getUniformFocii(Nothing, sitio, 1.5, 0, 0, True).Single
+        Assert.Equal(15.0, encima.GetDistance(New PointType(esquina.x / 2, esquina.y / 2, 0), TipoDistancia.Focal), 9)
         ' Beyond the upper right corner it gives the corner node, not the one a cell before it.
         p = g.getClosestSite(New PointType(esquina.x + 20, esquina.y + 30, 0), TipoDistancia.Focal)
         Assert.Equal(esquina.x, p.x, 6)
