@@ -52,25 +52,6 @@ Public Class InputGeometryTests
         Return New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)
     End Function
 
-    Private Sub Shape(ByVal nombre As String, ByVal tipo As TiposShape, ByVal campos As String(), ByVal filas As Object()())
-        Dim s As New Shape
-        s.OpenCreate(Archivo(nombre), tipo, campos.Select(Function(c) New DBFFieldDescriptor(c, "C"c, 20, 0)))
-        For Each fila As Object() In filas
-            Dim r As New ShapeRecord(tipo)
-            r.StartPart()
-            Dim xy() As Double = CType(fila(0), Double())
-            For k As Integer = 0 To xy.Length - 1 Step 2
-                r.AddPoint(New PointType(xy(k), xy(k + 1), 0))
-            Next
-            Dim d As New DBFRecord(True, campos.Length)
-            For k As Integer = 1 To campos.Length
-                d.Valor(k) = fila(k)
-            Next
-            s.AddRecord(d, r)
-        Next
-        s.Close()
-    End Sub
-
     <Fact>
     Public Sub MapAndCityFilesInAsciiAndShapeLoadDrawAndSurviveSaveAndOpen()
         File.WriteAllText(Archivo("map.asc"), "1" & vbCrLf & "Coast" & vbCrLf & "4" & vbCrLf & "-102,16.5" & vbCrLf & "-97,16.5" & vbCrLf & "-97,19" & vbCrLf & "-102,19" & vbCrLf)

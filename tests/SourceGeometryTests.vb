@@ -73,29 +73,12 @@ Public Class SourceGeometryTests
         Assert.True(g.getClosestHypocenter(New PointType(esquina.x + 20, esquina.y + 30, 0)).Plano.Vertice(3).x > 0.5)
     End Sub
 
-    ''' <summary>A polygon map file named nombre with one record per ring (x, y pairs, closed).</summary>
-    Private Function Mapa(ByVal nombre As String, ByVal ParamArray anillos()() As Double) As String
-        Dim s As New Shape
-        s.OpenCreate(Archivo(nombre), TiposShape.Polygon, {New DBFFieldDescriptor("NAME", "C"c, 20, 0)})
-        For Each xy() As Double In anillos
-            Dim r As New ShapeRecord(TiposShape.Polygon)
-            r.StartPart()
-            For k As Integer = 0 To xy.Length - 1 Step 2
-                r.AddPoint(New PointType(xy(k), xy(k + 1), 0))
-            Next
-            Dim d As New DBFRecord(True, 1)
-            d.Valor(1) = "P"
-            s.AddRecord(d, r)
-        Next
-        s.Close()
-        Return Archivo(nombre)
-    End Function
-
     <Fact>
     Public Sub GridClippedByAMapGivesTheNodesInsideItsPolygons()
         ' One polygon over the lower left 5 x 5 nodes and one north of the grid (the union lists it first).
-        Dim g As IGeometry = Malla(Mapa("m.shp", {-99.05, 18.95, -99.05, 19.45, -98.55, 19.45, -98.55, 18.95, -99.05, 18.95},
-                                              {-99, 21, -99, 22, -98, 22, -98, 21, -99, 21}))
+        Shape("m.shp", TiposShape.Polygon, {"NAME"}, {New Object() {New Double() {-99.05, 18.95, -99.05, 19.45, -98.55, 19.45, -98.55, 18.95, -99.05, 18.95}, "P"},
+                                                      New Object() {New Double() {-99, 21, -99, 22, -98, 22, -98, 21, -99, 21}, "P"}})
+        Dim g As IGeometry = Malla(Archivo("m.shp"))
         Dim focos As List(Of Hypocenter) = g.getUniformFocii(Nothing, g.KNCentroid, 1000, 0, 0, True)
         Assert.Equal(25, focos.Count)
         Assert.True(focos.TrueForAll(Function(h) h.CentroGeo.x < -98.55 And h.CentroGeo.y < 19.45))
