@@ -122,12 +122,18 @@ Public Class LogicTree
     Public ReadOnly Property TimeElapsed() As Double
         Get
             If Me.IsRunning Then
-                ' TickCount is in milliseconds, and dividing by 1000 and by 60 gives minutes, so
-                ' TotalComputationTime and the remaining time are in minutes too.
-                Return (My.Computer.Clock.TickCount - mvarIniTime) / 1000 / 60
+                Return MinutesSinceStart
             Else
                 Return 0.0
             End If
+        End Get
+    End Property
+
+    Private ReadOnly Property MinutesSinceStart() As Double
+        Get
+            ' TickCount is in milliseconds, and dividing by 1000 and by 60 gives minutes, so
+            ' TotalComputationTime and the remaining time are in minutes too.
+            Return (My.Computer.Clock.TickCount - mvarIniTime) / 1000 / 60
         End Get
     End Property
 
@@ -430,7 +436,7 @@ Public Class LogicTree
                     RaiseEvent ProgressSites(sitesCounter / firstHazMod.ComputationalGrid.TotalNumberOfSites * 100, 0, 0)
                 Next
             Next
-            mvarComputationTime = (My.Computer.Clock.TickCount - mvarIniTime) / 1000 / 60
+            mvarComputationTime = Me.MinutesSinceStart
             RaiseEvent ProgressMsg("Combination is finished")
             Me.WriteLTCToResFile(avisos)
 
@@ -639,7 +645,7 @@ Public Class LogicTree
             ' The last site count is usually not a multiple of tamP, so 100 percent is reported
             ' explicitly.
             RaiseEvent ProgressSites(100, 0, 0)
-            mvarComputationTime = (My.Computer.Clock.TickCount - mvarIniTime) / 1000 / 60
+            mvarComputationTime = Me.MinutesSinceStart
             RaiseEvent ProgressMsg("Combination is finished")
             Me.WriteLTCToResFile(avisos)
 
@@ -856,7 +862,7 @@ Public Class LogicTree
             ' The last site count is usually not a multiple of tamP, so 100 percent is reported
             ' explicitly.
             RaiseEvent ProgressSites(100, 0, 0)
-            mvarComputationTime = (My.Computer.Clock.TickCount - mvarIniTime) / 1000 / 60
+            mvarComputationTime = Me.MinutesSinceStart
             RaiseEvent ProgressMsg("Combination is finished")
             Me.WriteLTCToResFile(avisos)
 
