@@ -746,10 +746,10 @@ Module modManFiles
         Code = UCase("(" & Code & ")")
 
         'Cambiamos algunas constantes y algunas funciones:
-        Code = BuscaReemplaza(Code, "PI()", Math.PI)
+        Code = BuscaReemplaza(Code, "PI()", Str(Math.PI))
 
         ' Rnd() is drawn once per call, so every "RND()" in the same formula gets the same value.
-        Code = BuscaReemplaza(Code, "RND()", Rnd())
+        Code = BuscaReemplaza(Code, "RND()", Str(Rnd()))
 
         'Iniciamos el proceso de evaluacion de la cadena:
         i = InStr(Code, "E")
@@ -863,7 +863,7 @@ Module modManFiles
                         ElChar = Mid(Code, i, 1)
                     End While
 
-                    Arreglo(Puntero) = CStr(ValNum(Arreglo(Puntero)))
+                    Arreglo(Puntero) = CStr(Val(Arreglo(Puntero)))
 
                     'El constructor de numeros sube de nivel entonces:
                     Puntero += 1
@@ -1026,7 +1026,7 @@ Module modManFiles
                             If Arreglo(i) = "LN" Then
                                 ' Zero passes this test and Math.Log returns negative infinity.
                                 ' LOG below rejects zero.
-                                If Check(Arreglo(i + 1)) Or CDbl(Arreglo(i + 1)) < 0 Then
+                                If Check(Arreglo(i + 1)) OrElse CDbl(Arreglo(i + 1)) < 0 Then
                                     ErrorInfo = TipErrorEvaluar.Tipo_Dato_No_Identificado
                                     Exit Function
                                 End If

@@ -28,4 +28,31 @@ Public Class SAIGTests
         ' Above base 36 the digits DEC2BAS writes past "Z" read back as written.
         Assert.Equal(42, CInt(Llama("BAS2DEC", Llama("DEC2BAS", 42, 64, -1), 64)))
     End Sub
+
+    <Fact>
+    Public Sub EvaluarReadsConstantsPiAndBadLogArgumentsUnderAnyCulture()
+        Dim hilo = Threading.Thread.CurrentThread, cultura = hilo.CurrentCulture, culturaUI = hilo.CurrentUICulture
+        Dim sinError = [Enum].ToObject(Reflection.Assembly.Load("SAIG").GetType("SAIG.modManFiles+TipErrorEvaluar"), 0)
+        Dim args() As Object = {"1.5*2", 0.0, sinError, "X"}
+        Try
+            ' Decimal comma, and the point as the group separator. Mono's Application.CurrentCulture
+            ' reads the UI culture.
+            hilo.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            hilo.CurrentUICulture = hilo.CurrentCulture
+            Assert.Equal(3.0, CDbl(Llama("Evaluar", args)), 12)
+            args(0) = "2*PI()"
+            Assert.Equal(2 * Math.PI, CDbl(Llama("Evaluar", args)), 12)
+            Assert.Equal(0S, CShort(args(2)))
+            args(0) = "RND()-RND()"
+            Assert.Equal(0.0, CDbl(Llama("Evaluar", args)))
+            Assert.Equal(0S, CShort(args(2)))
+        Finally
+            hilo.CurrentCulture = cultura
+            hilo.CurrentUICulture = culturaUI
+        End Try
+        ' LN before a function name gives the error code instead of an exception.
+        args(0) = "LN SIN 3"
+        Llama("Evaluar", args)
+        Assert.Equal(-4S, CShort(args(2)))
+    End Sub
 End Class
