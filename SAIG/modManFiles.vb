@@ -49,20 +49,21 @@ Module modManFiles
     End Function
 
     ''' <summary>
-    ''' Opening for Output creates or truncates the file, and the delete then removes it, so an
-    ''' existing file of that name is lost. Any failure returns False.
+    ''' Opening for Append creates the file or leaves an existing one as it is; only a file created
+    ''' here is deleted again. Any failure returns False.
     ''' </summary>
     Public Function FileDisponible(ByVal Nombre As String) As Boolean
-        Dim F As Integer, E As Exception
+        Dim F As Integer, E As Exception, Existia As Boolean
 
         If Not NomFileValido(Nombre) Then Return False
 
         F = FreeFile()
 
         Try
-            FileOpen(F, Nombre, OpenMode.Output)
+            Existia = My.Computer.FileSystem.FileExists(Nombre)
+            FileOpen(F, Nombre, OpenMode.Append)
             FileClose(F)
-            My.Computer.FileSystem.DeleteFile(Nombre)
+            If Not Existia Then My.Computer.FileSystem.DeleteFile(Nombre)
 
             FileDisponible = True
         Catch E

@@ -55,4 +55,16 @@ Public Class SAIGTests
         Llama("Evaluar", args)
         Assert.Equal(-4S, CShort(args(2)))
     End Sub
+
+    <Fact>
+    Public Sub FileDisponibleKeepsAnExistingFile()
+        Dim nombre = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(nombre, "datos")
+        Try
+            Assert.True(CBool(Llama("FileDisponible", nombre)))
+            Assert.Equal("datos", IO.File.ReadAllText(nombre))
+        Finally
+            IO.File.Delete(nombre)
+        End Try
+    End Sub
 End Class
